@@ -1,0 +1,55 @@
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnDeleteTextLyrics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnDeleteUSLTLyrics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelectNoLyricsOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelectAllLyricsOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelectTextLyricsOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelectUSLTLyricsOnly As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnMultiSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelectNone As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMultiSelectInverse As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbOpen As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents chkExpand As System.Windows.Forms.CheckBox
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents SC3 As System.Windows.Forms.SplitContainer
+    Friend WithEvents clmLVAlbum As System.Windows.Forms.ColumnHeader
+    Friend WithEvents clmLVTrack As System.Windows.Forms.ColumnHeader
+    Friend WithEvents pnlLyricsViewBase As System.Windows.Forms.Panel
+    Friend WithEvents lblLyricsTest As System.Windows.Forms.Label
+    Friend WithEvents pnlLyricsView As System.Windows.Forms.Panel
+    Friend WithEvents tss2_1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnLVLyricsSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnCopyLyrics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnPasteLyrics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tss2_3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnLVLyricsOption As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents conMenu2_1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnLLOptCutJTotal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLLOptRepeatTreat As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLLOptDeleteNoInfoLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnChangeArtist As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents clmLVArtistKeyword As System.Windows.Forms.ColumnHeader
+    Friend WithEvents mnGetCassiniCharType As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents conMenu2_2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnLVLyricsCharTypeEurope As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLVLyricsCharTypeUTF8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnDirectLink1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnDirectLink2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents conFavorite2_1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents conFavorite2_2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tbConnectPlayer As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents conPlayers As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents tbPlayerWMP As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayeriTunes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerWinamp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerMediaMonkey As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerfooHuygens As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerFb2k As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerQCDQMP As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,51 @@
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tbPlayerJetAudio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerkbMedia As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerLilith As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerFittle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerApollo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerXMPlay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerAIMP As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbPlayerKMPlayer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtLyrics As NoCopyTextBox
+    Friend WithEvents Timer3 As System.Windows.Forms.Timer
+    Friend WithEvents conHelps As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnVersionInformation As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbHelp As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents tbAlbumArt As System.Windows.Forms.ToolStripButton
+    Friend WithEvents SC4 As System.Windows.Forms.SplitContainer
+    Friend WithEvents picPreview As System.Windows.Forms.PictureBox
+    Friend WithEvents TimerPicRefresh As System.Windows.Forms.Timer
+    Friend WithEvents TimerPicRefresh2 As System.Windows.Forms.Timer
+    Friend WithEvents conPicPreview As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnPicPreviewInfo2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnPicPreviewInfo1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnPicPreviewNext As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnPicPreviewBack As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnPicPreviewHide As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NIMain As System.Windows.Forms.NotifyIcon
+    Friend WithEvents conNIMain As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnNIMainDisplayWindow As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnNIMainQuit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbSave As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents conSave As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnSaveLyrics As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnSaveLyricsA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnCopyLyricsA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnCopyLyricsB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnAllAutoMode2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents conPlayersSubMenu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnRunPlayer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnPlayerPath As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OFDP As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents mnEditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnReload As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents conMenu_2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnMenu2_Select As System.Windows.Forms.ToolStripMenuItem
+End Class

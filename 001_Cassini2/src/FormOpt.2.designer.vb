@@ -1,0 +1,49 @@
+Partial Class FormOpt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkAutoStop As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents optKeyword3 As System.Windows.Forms.RadioButton
+    Friend WithEvents optKeyword2 As System.Windows.Forms.RadioButton
+    Friend WithEvents optKeyword1 As System.Windows.Forms.RadioButton
+    Friend WithEvents chkRestrictMaxPage As System.Windows.Forms.CheckBox
+    Friend WithEvents lblMaxPage As System.Windows.Forms.Label
+    Friend WithEvents txtMaxPage As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents tbpgGetLyrics As System.Windows.Forms.TabPage
+    Friend WithEvents cmdFormatTitle As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents chkCutCode As System.Windows.Forms.CheckBox
+    Friend WithEvents txtLyricsFormat As System.Windows.Forms.TextBox
+    Friend WithEvents cmdFormatMusic As System.Windows.Forms.Button
+    Friend WithEvents cmdFormatLyrics As System.Windows.Forms.Button
+    Friend WithEvents cmdFormatArtist As System.Windows.Forms.Button
+    Friend WithEvents cmdFormatSentence As System.Windows.Forms.Button
+    Friend WithEvents cmdFormatNormal As System.Windows.Forms.Button
+    Friend WithEvents cmdFormatURL As System.Windows.Forms.Button
+    Friend WithEvents cmdFormatSite As System.Windows.Forms.Button
+    Friend WithEvents chkRepeatTreat As System.Windows.Forms.CheckBox
+    Friend WithEvents MNF As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnAddFutaiKeyword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnDelFutaiKeyword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnUpFutaiKeyword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnDownFutaiKeyword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnNormalFutaiKeyword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbpgFutai As System.Windows.Forms.TabPage
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents lstFutaiKeyword As System.Windows.Forms.ListBox
+    Friend WithEvents txtFutaiCharacter As System.Windows.Forms.TextBox
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents TableLayoutPanel2 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents cmdFutaiCharacterNormal As System.Windows.Forms.Button
+    Friend WithEvents cmdFutaiKeyword As System.Windows.Forms.Button
+    Friend WithEvents Panel6 As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Panel5 As System.Windows.Forms.Panel
+    Friend WithEvents Panel7 As System.Windows.Forms.Panel
+End Class

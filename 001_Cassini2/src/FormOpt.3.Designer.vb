@@ -1,0 +1,57 @@
+Partial Class FormOpt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Panel8 As System.Windows.Forms.Panel
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents Panel9 As System.Windows.Forms.Panel
+    Friend WithEvents cmbFButtonMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel10 As System.Windows.Forms.Panel
+    Friend WithEvents Panel11 As System.Windows.Forms.Panel
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents cmbFPrevMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel12 As System.Windows.Forms.Panel
+    Friend WithEvents Panel13 As System.Windows.Forms.Panel
+    Friend WithEvents Panel14 As System.Windows.Forms.Panel
+    Friend WithEvents cmbFAllPrevMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents cmbFAfterMethodArtist As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbFAfterMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents cmbFButtonMethodArtist As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbFPrevMethodArtist As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel15 As System.Windows.Forms.Panel
+    Friend WithEvents cmbFAllPrevMethodArtist As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel16 As System.Windows.Forms.Panel
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Panel17 As System.Windows.Forms.Panel
+    Friend WithEvents cmbFAllAfterMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents Panel18 As System.Windows.Forms.Panel
+    Friend WithEvents cmbFAllAfterMethodArtist As System.Windows.Forms.ComboBox
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents txtFutaiCharacterArtist As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents cmdFutaiCut As System.Windows.Forms.Button
+    Friend WithEvents MNC As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnFutaiCutNone As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnFutaiCutNormal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnFutaiCutAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkAllAutoStopSave As System.Windows.Forms.CheckBox
+    Friend WithEvents mnCheck As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MNUse As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnCheckAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnCheckJPOP As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnCheckAbroard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label23 As System.Windows.Forms.Label
+    Friend WithEvents txtTimeOut As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents rdoDblClkAssociated As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoDblClkMediaPlayer As System.Windows.Forms.RadioButton
+    Friend WithEvents tbpgConnect As System.Windows.Forms.TabPage
+End Class

@@ -1,0 +1,54 @@
+Partial Class FormOpt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox6 As System.Windows.Forms.GroupBox
+    Friend WithEvents rdoConnectMethodAllAuto As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoConnectMethodNormal As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents btniKararenkei As System.Windows.Forms.Button
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents chkConnectKBM As System.Windows.Forms.CheckBox
+    Friend WithEvents chkConnectITN As System.Windows.Forms.CheckBox
+    Friend WithEvents chkConnectAMP As System.Windows.Forms.CheckBox
+    Friend WithEvents chkConnectWMP As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkPlusPath As System.Windows.Forms.CheckBox
+    Friend WithEvents chkGetUSLT As System.Windows.Forms.CheckBox
+    Friend WithEvents chkIncludingLyrics As System.Windows.Forms.CheckBox
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents cmbLyricsFileName As System.Windows.Forms.ComboBox
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents cmbTxtExt As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSaveExt As System.Windows.Forms.Label
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkIncludeSameTimeStamp As System.Windows.Forms.CheckBox
+    Friend WithEvents lblLinkToHelp As System.Windows.Forms.LinkLabel
+    Friend WithEvents lblIncludingMethod As System.Windows.Forms.Label
+    Friend WithEvents cmbIncludingMethod As System.Windows.Forms.ComboBox
+    Friend WithEvents mnMySelect1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMySelect2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMySelect3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnRegistMySelect As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MNRegist As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnRegistMySelect1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnRegistMySelect2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnRegistMySelect3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnCheckOneSite As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkFirstSearchLastSite As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbSaveCharType As System.Windows.Forms.ComboBox
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents chkReadUSLTAtFirst As System.Windows.Forms.CheckBox
+    Friend WithEvents grpAllAutoMode As System.Windows.Forms.GroupBox
+    Friend WithEvents chkReSearchLyrics As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTaskTrayinAllAutoMode As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTaskTrayinSearchENd As System.Windows.Forms.CheckBox
+    Friend WithEvents tbpgGetInformation As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox10 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox11 As System.Windows.Forms.GroupBox
+    Friend WithEvents TV As System.Windows.Forms.TreeView
+End Class

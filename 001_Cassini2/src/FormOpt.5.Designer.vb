@@ -1,0 +1,56 @@
+Partial Class FormOpt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmbm3uArtistTitle As System.Windows.Forms.ComboBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents tbpgGeneral As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox12 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents rdoIni As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoRegistry As System.Windows.Forms.RadioButton
+    Friend WithEvents btnIniSave As System.Windows.Forms.Button
+    Friend WithEvents btnIniLoad As System.Windows.Forms.Button
+    Friend WithEvents lblIniFile As System.Windows.Forms.Label
+    Friend WithEvents SFD As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents OFD As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents btnfb2k As System.Windows.Forms.Button
+    Friend WithEvents btnEazyWizard As System.Windows.Forms.Button
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents txtTitleTopCutLength As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents GroupBox13 As System.Windows.Forms.GroupBox
+    Friend WithEvents cmbTitleTopCutTiming As System.Windows.Forms.ComboBox
+    Friend WithEvents chkTitleTopCutNumeric As System.Windows.Forms.CheckBox
+    Friend WithEvents Panel19 As System.Windows.Forms.Panel
+    Friend WithEvents chkToolBarText As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbCNTDisplayStart As System.Windows.Forms.ComboBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents cmbCNTDisplayUndecided As System.Windows.Forms.ComboBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents cmbCNTDisplayNotFound As System.Windows.Forms.ComboBox
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents cmbCNTDisplayConnectEnd As System.Windows.Forms.ComboBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnLyricsVerticalPosition As System.Windows.Forms.Button
+    Friend WithEvents btnLyricsBackColor As System.Windows.Forms.Button
+    Friend WithEvents btnLyricsColor As System.Windows.Forms.Button
+    Friend WithEvents btnLyricsFont As System.Windows.Forms.Button
+    Friend WithEvents FND As System.Windows.Forms.FontDialog
+    Friend WithEvents CLD As System.Windows.Forms.ColorDialog
+    Friend WithEvents MNLF As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnLyricsLeft As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLyricsCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnLyricsRight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents chkNotExpandWidth As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox15 As System.Windows.Forms.GroupBox
+    Friend WithEvents chkEraseToolBar As System.Windows.Forms.CheckBox
+    Friend WithEvents tbpgViewLyrics As System.Windows.Forms.TabPage
+    Friend WithEvents txtLyricsFileNameFormat As System.Windows.Forms.TextBox
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents txtLyricsFolderPlusPath As System.Windows.Forms.TextBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents lblEditMode As System.Windows.Forms.Label
+    Friend WithEvents btnViewVerticalPosition As System.Windows.Forms.Button
+    Friend WithEvents btnViewBackColor As System.Windows.Forms.Button
+End Class

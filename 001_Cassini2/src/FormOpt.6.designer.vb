@@ -1,0 +1,49 @@
+Partial Class FormOpt
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnViewForeColor As System.Windows.Forms.Button
+    Friend WithEvents btnViewFont As System.Windows.Forms.Button
+    Friend WithEvents lblViewMode1 As System.Windows.Forms.Label
+    Friend WithEvents MNLF2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnViewLeft As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnViewCenter As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnViewRight As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel21 As System.Windows.Forms.Panel
+    Friend WithEvents Panel20 As System.Windows.Forms.Panel
+    Friend WithEvents btnTagBackColor As System.Windows.Forms.Button
+    Friend WithEvents btnTagForeColor As System.Windows.Forms.Button
+    Friend WithEvents lblViewMode3 As System.Windows.Forms.Label
+    Friend WithEvents lblViewMode2 As System.Windows.Forms.Label
+    Friend WithEvents lblTest As System.Windows.Forms.Label
+    Friend WithEvents GroupBox16 As System.Windows.Forms.GroupBox
+    Friend WithEvents lblOffset As System.Windows.Forms.Label
+    Friend WithEvents chkWinampTimePlayer As System.Windows.Forms.CheckBox
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents txtOffset As System.Windows.Forms.TextBox
+    Friend WithEvents chkToolBarMiniIcon As System.Windows.Forms.CheckBox
+    Friend WithEvents btnInitialize As System.Windows.Forms.Button
+    Friend WithEvents tbpgSHOUTcast As System.Windows.Forms.TabPage
+    Friend WithEvents chkSHOUTcast As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSHOUTget As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSHOUTKana As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbSHOUTSites As System.Windows.Forms.ComboBox
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents chkSHOUTInverseFamilyName As System.Windows.Forms.CheckBox
+    Friend WithEvents chkfb2kAutoCheck As System.Windows.Forms.CheckBox
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents txtSHOUTscrollspeed As System.Windows.Forms.MaskedTextBox
+    Friend WithEvents chkDeleteNoInfoLine As System.Windows.Forms.CheckBox
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents cmbOverWriteAnnounce As System.Windows.Forms.ComboBox
+    Friend WithEvents chkLyricsWordWrap As System.Windows.Forms.CheckBox
+    Friend WithEvents rdoLyricsViewAutoNone As System.Windows.Forms.RadioButton
+    Friend WithEvents rdoLyricsViewAutoWordWrap As System.Windows.Forms.RadioButton
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents rdoLyricsViewAutoShrink As System.Windows.Forms.RadioButton
+    Friend WithEvents chkUseExcelGetPhonetic As System.Windows.Forms.CheckBox
+    Friend WithEvents chkNoSaveAtMissingIncluding As System.Windows.Forms.CheckBox
+    Friend WithEvents chkGetSaveOnDoubleClick As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSkipAtIncludingKeyword As System.Windows.Forms.CheckBox
+    Friend WithEvents btnDeleteRegistry As System.Windows.Forms.Button
+End Class
