@@ -15,25 +15,6 @@ Public Class FormJetAudio
 
     Const WM_APP As Integer = &H8000
 
-#Region " FindWindow "
-    Private Declare Auto Function FindWindow Lib "user32" _
-    (ByVal lpClassName As String, _
-    ByVal lpWindowName As String) As IntPtr
-#End Region
-
-#Region " SendMessage "
-    '
-    ' Use this signature if you do not plan to modify the values of 
-    ' WParam or LParam when the function returns:
-    '
-    Private Declare Auto Function SendMessage Lib "user32" _
-    (ByVal hwnd As IntPtr, _
-    ByVal wMsg As Integer, _
-    ByVal wParam As Integer, _
-    ByVal lParam As IntPtr) As IntPtr
-
-#End Region
-
     Const WM_REMOCON_SENDCOMMAND As Integer = WM_APP + 741
     Const WM_REMOCON_GETSTATUS As Integer = WM_APP + 740
     Const JRC_ID_SEEK As Integer = 5192

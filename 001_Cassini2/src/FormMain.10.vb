@@ -15,8 +15,6 @@ Imports CASupporter
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
-    Private bAutoSave As Boolean
-    Friend WithEvents tbSave As System.Windows.Forms.ToolStripSplitButton
 
 #Region " Config Category "
     ' Confにおけるコンプライアンス設定メソッド

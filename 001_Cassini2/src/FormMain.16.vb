@@ -25,7 +25,7 @@ Partial Public Class FormMain
     ''' In multi-select mode, a selection that is not exactly one item only refreshes the preview
     ''' panel. The lyrics, player and tags stay as they were.
     ''' </summary>
-    Private Sub LV_ItemSelectionChanged() Handles LV.ItemSelectionChanged
+    Private Sub LV_ItemSelectionChanged()
 
         If bMultiSelectMode And LV.SelectedItems.Count <> 1 Then
             AlbumArtPreviewShowChange()

@@ -5,7 +5,6 @@ Imports System.ComponentModel
 Imports System.IO
 
 Imports NDde.Client
-Imports Interop
 Imports Microsoft.Win32
 Imports System.Text
 Imports System.Security.Cryptography

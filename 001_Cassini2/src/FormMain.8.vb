@@ -8,11 +8,6 @@ Imports Microsoft.Win32
 Imports System.Runtime.InteropServices.Marshal
 Imports iTunes = WMPLib
 
-Imports mod_Cassini2.Declarations
-Imports mod_Cassini2.Opt
-Imports mod_Cassini2.InstantDialog
-Imports mod_Cassini2.RunApp
-Imports mod_Cassini2.Common
 Imports CASClass
 Imports Cassini2.CustomClass
 
@@ -20,10 +15,9 @@ Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Loads every setting from the XML file sIniFile into the module-level option variables and
-    ''' the form's controls. Returns False only when sIniFile does not exist as given. If the file
-    ''' exists but cannot be deserialized, InitXML defaults are used and the method still returns
-    ''' True.
+    ''' Loads every setting from the XML file sIniFile into Opt and the form's controls. Returns
+    ''' False only when sIniFile does not exist as given. If the file exists but cannot be
+    ''' deserialized, InitXML defaults are used and the method still returns True.
     ''' </summary>
     Public Function GetSetXml(ByVal sIniFile As String) As Boolean
         Dim fs As System.IO.FileStream
@@ -56,27 +50,27 @@ Partial Public Class FormMain
         With Xml.PlayerPath
             ' Cleared first so each call rebuilds the player map from the loaded values instead of
             ' adding the same keys again.
-            dPlayerPath.Clear()
-            dPlayerPath.Add("WindowsMediaPlayer", .WindowsMediaPlayer)
-            dPlayerPath.Add("iTunes", .iTunes)
-            dPlayerPath.Add("fb2k", .fb2k)
-            dPlayerPath.Add("XMPlay", .XMPlay)
-            dPlayerPath.Add("Winamp", .Winamp)
-            dPlayerPath.Add("QCD/QMP", .QCDQMP)
-            dPlayerPath.Add("Apollo", .Apollo)
-            dPlayerPath.Add("KMPlayer", .KMPlayer)
-            dPlayerPath.Add("AIMP2", .AIMP2)
-            dPlayerPath.Add("MediaMonkey", .MediaMonkey)
-            dPlayerPath.Add("kbMedia Player", .kbMedia_Player)
-            dPlayerPath.Add("Fittle", .Fittle)
-            dPlayerPath.Add("JetAudio", .JetAudio)
-            dPlayerPath.Add("Lilith", .Lilith)
+            Opt.dPlayerPath.Clear()
+            Opt.dPlayerPath.Add("WindowsMediaPlayer", .WindowsMediaPlayer)
+            Opt.dPlayerPath.Add("iTunes", .iTunes)
+            Opt.dPlayerPath.Add("fb2k", .fb2k)
+            Opt.dPlayerPath.Add("XMPlay", .XMPlay)
+            Opt.dPlayerPath.Add("Winamp", .Winamp)
+            Opt.dPlayerPath.Add("QCD/QMP", .QCDQMP)
+            Opt.dPlayerPath.Add("Apollo", .Apollo)
+            Opt.dPlayerPath.Add("KMPlayer", .KMPlayer)
+            Opt.dPlayerPath.Add("AIMP2", .AIMP2)
+            Opt.dPlayerPath.Add("MediaMonkey", .MediaMonkey)
+            Opt.dPlayerPath.Add("kbMedia Player", .kbMedia_Player)
+            Opt.dPlayerPath.Add("Fittle", .Fittle)
+            Opt.dPlayerPath.Add("JetAudio", .JetAudio)
+            Opt.dPlayerPath.Add("Lilith", .Lilith)
         End With
 
         With Xml.Init
-            bCompliance = .Compliance
-            bInstalledItunes = IsItunesInstalled()
-            bInstalledMM = IsMMInstalled()
+            Opt.bCompliance = .Compliance
+            Opt.bInstalledItunes = IsItunesInstalled()
+            Opt.bInstalledMM = IsMMInstalled()
             ' Typed as Object so the comparisons and SetBounds below convert the values
             ' late-bound. Each clamp has its own Try, so a value that cannot be compared skips
             ' only that clamp.
@@ -136,25 +130,25 @@ Partial Public Class FormMain
             End Try
             tbCheckClearList.Checked = .ClearList
             ' bAddList is always the inverse of the ClearList checkbox state just restored.
-            bAddList = Not tbCheckClearList.Checked
+            Opt.bAddList = Not tbCheckClearList.Checked
 
-            bToolBarText = CType(.ToolBarText, Boolean)
-            bToolBarMiniIcon = .ToolBarMiniIcon
+            Opt.bToolBarText = CType(.ToolBarText, Boolean)
+            Opt.bToolBarMiniIcon = .ToolBarMiniIcon
             ' bToolBarMiniIcon must be set before the save-button image is chosen in the Save
             ' section, which reads it.
-            TBText(bToolBarText, bToolBarMiniIcon)
-            bTopMost = .TopMost
-            bUseProxy = .UseProxy
+            TBText(Opt.bToolBarText, Opt.bToolBarMiniIcon)
+            Opt.bTopMost = .TopMost
+            Opt.bUseProxy = .UseProxy
 
-            sProxyAddress = .ProxyAddress
-            sProxyPort = .ProxyPort
+            Opt.sProxyAddress = .ProxyAddress
+            Opt.sProxyPort = .ProxyPort
             ' The proxy is turned off whenever address or port is empty, whatever UseProxy says.
-            If sProxyAddress = "" Or sProxyPort = "" Then
-                bUseProxy = False
+            If Opt.sProxyAddress = "" Or Opt.sProxyPort = "" Then
+                Opt.bUseProxy = False
             End If
 
-            sBrowserExePath = .BrowserExePath
-            bUseAssociatedBrowser = .UseAssociatedBrowser
+            Opt.sBrowserExePath = .BrowserExePath
+            Opt.bUseAssociatedBrowser = .UseAssociatedBrowser
 
             Dim lyricFontSize As Integer = 10
 
@@ -187,10 +181,10 @@ Partial Public Class FormMain
             End Try
             ' This is set from the size value even when creating the font for lblLyricsTest
             ' failed.
-            lLyricsViewMaxSize = lyricFontSize
+            Opt.lLyricsViewMaxSize = lyricFontSize
             txtLyrics.WordWrap = CType(.LyricsWordWrap, Boolean)
-            bLyricsViewAutoShrink = .LyricsViewAutoShrink
-            bLyricsViewWordWrap = .LyricsViewAutoWordWrap
+            Opt.bLyricsViewAutoShrink = .LyricsViewAutoShrink
+            Opt.bLyricsViewWordWrap = .LyricsViewAutoWordWrap
 
             ' Equal fore and back colours would make the text invisible, so both are reset to a
             ' readable pair. The reset is written back into Xml, so the corrected pair is what
@@ -204,10 +198,10 @@ Partial Public Class FormMain
             ' reads all 32 bits as a signed value, so "FF000000" gives -16777216 and "FFFFFFFF"
             ' gives -1. Color.FromArgb(Int32) takes these as opaque black and opaque white.
             sDrive = GetColorCode(.LyricsForeColor, "FF000000")
-            lLyricsForeColor = Convert.ToInt32(sDrive, 16)
+            Opt.lLyricsForeColor = Convert.ToInt32(sDrive, 16)
 
             sDrive = GetColorCode(.LyricsBackColor, "FFFFFFFF")
-            lLyricsBackColor = Convert.ToInt32(sDrive, 16)
+            Opt.lLyricsBackColor = Convert.ToInt32(sDrive, 16)
 
             If .LyricsViewBackColor = .LyricsViewForeColor Then
                 .LyricsViewBackColor = "#FFFFFF"
@@ -215,13 +209,13 @@ Partial Public Class FormMain
             End If
 
             sDrive = GetColorCode(.LyricsViewForeColor, "FFFFFFFF")
-            lLyricsViewForeColor = Convert.ToInt32(sDrive, 16)
+            Opt.lLyricsViewForeColor = Convert.ToInt32(sDrive, 16)
 
             sDrive = GetColorCode(.LyricsViewBackColor, "FF000000")
-            lLyricsViewBackColor = Convert.ToInt32(sDrive, 16)
+            Opt.lLyricsViewBackColor = Convert.ToInt32(sDrive, 16)
 
-            lblLyricsTest.ForeColor = Color.FromArgb(lLyricsViewForeColor)
-            lblLyricsTest.BackColor = Color.FromArgb(lLyricsViewBackColor)
+            lblLyricsTest.ForeColor = Color.FromArgb(Opt.lLyricsViewForeColor)
+            lblLyricsTest.BackColor = Color.FromArgb(Opt.lLyricsViewBackColor)
 
             If .LyricsTagForeColor = .LyricsTagBackColor Then
                 .LyricsTagBackColor = "#000080"
@@ -229,10 +223,10 @@ Partial Public Class FormMain
             End If
 
             sDrive = GetColorCode(.LyricsTagForeColor, "FFFFFFFF")
-            lLyricsTagForeColor = Convert.ToInt32(sDrive, 16)
+            Opt.lLyricsTagForeColor = Convert.ToInt32(sDrive, 16)
 
             sDrive = GetColorCode(.LyricsTagBackColor, "FF000080")
-            lLyricsTagBackColor = Convert.ToInt32(sDrive, 16)
+            Opt.lLyricsTagBackColor = Convert.ToInt32(sDrive, 16)
 
             Try
                 ' CType to an enum does not check the value. Assigning an out-of-range alignment
@@ -244,11 +238,11 @@ Partial Public Class FormMain
                 lblLyricsTest.TextAlign = CType(.LyricsViewVerticalPosition, ContentAlignment)
             Catch ex As Exception
             End Try
-            bNotExpandWidth = .NotExpandWidth
-            bEraseToolBar = .EraseToolBar
-            bWinampTimePlayer = .WinampTimePlayer
-            lOffset = .Offset
-            lViewMode = .ViewMode
+            Opt.bNotExpandWidth = .NotExpandWidth
+            Opt.bEraseToolBar = .EraseToolBar
+            Opt.bWinampTimePlayer = .WinampTimePlayer
+            Opt.lOffset = .Offset
+            Opt.lViewMode = .ViewMode
 
             ' bInitMax is only ever set to True here, never cleared.
             If .Maximize Then
@@ -259,157 +253,157 @@ Partial Public Class FormMain
             lstSC2M = .Spl2Max
             lstSC4M = .Spl4Max
 
-            bTaskTrayAlways = .TaskTrayAlways
-            bTaskTrayAtMinimized = .TaskTrayAtMinimized
+            Opt.bTaskTrayAlways = .TaskTrayAlways
+            Opt.bTaskTrayAtMinimized = .TaskTrayAtMinimized
             ' Always-in-tray and tray-on-minimize are exclusive; always-in-tray wins.
-            If bTaskTrayAlways And bTaskTrayAtMinimized Then
-                bTaskTrayAtMinimized = False
+            If Opt.bTaskTrayAlways And Opt.bTaskTrayAtMinimized Then
+                Opt.bTaskTrayAtMinimized = False
             End If
 
-            bInvisibleAtMinimized = .InvisibleAtMinimized
+            Opt.bInvisibleAtMinimized = .InvisibleAtMinimized
             ' Hiding on minimize is kept only when one of the tray modes is on.
-            If bTaskTrayAtMinimized = False And bTaskTrayAlways = False Then
-                bInvisibleAtMinimized = False
+            If Opt.bTaskTrayAtMinimized = False And Opt.bTaskTrayAlways = False Then
+                Opt.bInvisibleAtMinimized = False
             End If
 
         End With
 
         With Xml.File
-            bExecuteOnSaved = .bExecuteOnSaved
-            sExecutePathOnSaved = .sExecutePathOnSaved
-            sCommandLineOnSaved = .sCommandLineOnSaved
-            lTiming1OnSaved = .lTiming1OnSaved
-            lTiming2OnSaved = .lTiming2OnSaved
-            bGetUSLT = .bGetUSLT
-            bReadUSLTAtFirst = .bReadUSLTAtFirst
-            bIncludingLyrics = .bIncludingLyrics
-            bIncludeSameTimeStamp = .bIncludeSameTimeStamp
-            bNoSaveAtMissingIncluding = .bNoSaveAtMissingIncluding
-            bBothSave = .bBothSave
-            bIncludingByiTunes = .bIncludingByiTunes
+            Opt.bExecuteOnSaved = .bExecuteOnSaved
+            Opt.sExecutePathOnSaved = .sExecutePathOnSaved
+            Opt.sCommandLineOnSaved = .sCommandLineOnSaved
+            Opt.lTiming1OnSaved = .lTiming1OnSaved
+            Opt.lTiming2OnSaved = .lTiming2OnSaved
+            Opt.bGetUSLT = .bGetUSLT
+            Opt.bReadUSLTAtFirst = .bReadUSLTAtFirst
+            Opt.bIncludingLyrics = .bIncludingLyrics
+            Opt.bIncludeSameTimeStamp = .bIncludeSameTimeStamp
+            Opt.bNoSaveAtMissingIncluding = .bNoSaveAtMissingIncluding
+            Opt.bBothSave = .bBothSave
+            Opt.bIncludingByiTunes = .bIncludingByiTunes
             ' When bInstalledItunes is False and embedding via that route is selected, the user is
             ' told and the flags are cleared.
-            If bInstalledItunes = False And bIncludingByiTunes = True And bIncludingLyrics = True Then
+            If Opt.bInstalledItunes = False And Opt.bIncludingByiTunes = True And Opt.bIncludingLyrics = True Then
                 MsgBox("iTunesが見つからないので、" & vbCrLf & "iTunesによる歌詞埋め込み機能をオフにして、" & vbCrLf & "WMP OCX 利用に切り替えます", MsgBoxStyle.Information)
-                bIncludingByiTunes = False
-                bIncludingByMM = False
+                Opt.bIncludingByiTunes = False
+                Opt.bIncludingByMM = False
             End If
-            bIncludingByMM = .bIncludingByMM
+            Opt.bIncludingByMM = .bIncludingByMM
             ' Same check for MediaMonkey, using bInstalledMM.
-            If bInstalledMM = False And bIncludingByMM = True And bIncludingLyrics = True Then
+            If Opt.bInstalledMM = False And Opt.bIncludingByMM = True And Opt.bIncludingLyrics = True Then
                 MsgBox("MediaMonkeyが見つからないので、" & vbCrLf & "MediaMonkeyによる歌詞埋め込み機能をオフにして、" & vbCrLf & "WMP OCX 利用に切り替えます", MsgBoxStyle.Information)
-                bIncludingByiTunes = False
-                bIncludingByMM = False
+                Opt.bIncludingByiTunes = False
+                Opt.bIncludingByMM = False
             End If
-            bIncludingComposer = .bIncludingComposer
-            bIncludingLyricist = .bIncludingLyricist
-            bFilter = .bFilter
-            bFilterReg = .bFilterReg
-            sFilter = .sFilter
+            Opt.bIncludingComposer = .bIncludingComposer
+            Opt.bIncludingLyricist = .bIncludingLyricist
+            Opt.bFilter = .bFilter
+            Opt.bFilterReg = .bFilterReg
+            Opt.sFilter = .sFilter
             ' An empty filter string turns the filter off.
-            If sFilter = "" Then bFilter = False
-            bExtFilter = .bExtFilter
+            If Opt.sFilter = "" Then Opt.bFilter = False
+            Opt.bExtFilter = .bExtFilter
             ' dExtCount is the last index in dExtKeys, not a count. For example, dExtCount = 2
             ' reads dExtKeys(0), dExtKeys(1) and dExtKeys(2). -1 selects the built-in list. Any
             ' value below -1 leaves dExt empty.
             Dim lExtCount As Integer = .dExtCount
-            dExt.Clear()
+            Opt.dExt.Clear()
             If lExtCount = -1 Then
-                dExt.Add("mp3", 1)
-                dExt.Add("rmp", 1)
-                dExt.Add("wav", 1)
-                dExt.Add("avi", 1)
-                dExt.Add("wma", 1)
-                dExt.Add("vqf", 1)
-                dExt.Add("ogg", 1)
-                dExt.Add("ape", 1)
-                dExt.Add("mp4", 1)
-                dExt.Add("m4a", 1)
-                dExt.Add("cue", 1)
-                dExt.Add("flac", 1)
-                dExt.Add("tak", 1)
-                dExt.Add("mka", 1)
-                dExt.Add("mkv", 1)
-                dExt.Add("cda", 1)
+                Opt.dExt.Add("mp3", 1)
+                Opt.dExt.Add("rmp", 1)
+                Opt.dExt.Add("wav", 1)
+                Opt.dExt.Add("avi", 1)
+                Opt.dExt.Add("wma", 1)
+                Opt.dExt.Add("vqf", 1)
+                Opt.dExt.Add("ogg", 1)
+                Opt.dExt.Add("ape", 1)
+                Opt.dExt.Add("mp4", 1)
+                Opt.dExt.Add("m4a", 1)
+                Opt.dExt.Add("cue", 1)
+                Opt.dExt.Add("flac", 1)
+                Opt.dExt.Add("tak", 1)
+                Opt.dExt.Add("mka", 1)
+                Opt.dExt.Add("mkv", 1)
+                Opt.dExt.Add("cda", 1)
             ElseIf lExtCount >= 0 Then
                 ' Empty keys are skipped. A key that repeats one already in dExt makes Add throw,
                 ' and nothing in this method catches it.
                 For lC As Integer = 0 To lExtCount
                     Dim lKey As String = .dExtKeys(lC)
                     If lKey <> "" Then
-                        dExt.Add(lKey, 1)
+                        Opt.dExt.Add(lKey, 1)
                     End If
                     ' When sOldCasVer reads below 2.519 as a decimal, "cda" is added. The check
                     ' sits inside the loop, but the ContainsKey guard means it is added at most
                     ' once.
                     If CDec(sOldCasVer) < 2.519D Then
-                        If dExt.ContainsKey("cda") = False Then
-                            dExt.Add("cda", 1)
+                        If Opt.dExt.ContainsKey("cda") = False Then
+                            Opt.dExt.Add("cda", 1)
                         End If
                     End If
                 Next lC
             End If
-            sMkvextract = .Mkvextract
+            Opt.sMkvextract = .Mkvextract
             ' With no saved path, the mkvmergeGUI registry value is tried. Registry.GetValue
             ' returns Nothing when the key is absent, and the > "" test treats that the same as
             ' empty.
-            If sMkvextract = "" Then
+            If Opt.sMkvextract = "" Then
                 Dim insPath As String = My.Computer.Registry.GetValue("HKEY_CURRENT_USER\Software\mkvmergeGUI\GUI", "installation_path", "")
                 If insPath > "" Then
                     ' Only when mkvextract.exe really exists under that path is it used, and only
                     ' then are mka and mkv added to the extensions if missing.
                     If System.IO.File.Exists(System.IO.Path.Combine(insPath, "mkvextract.exe")) Then
-                        sMkvextract = System.IO.Path.Combine(insPath, "mkvextract.exe")
-                        If dExt.ContainsKey("mka") = False Then
-                            dExt.Add("mka", 1)
+                        Opt.sMkvextract = System.IO.Path.Combine(insPath, "mkvextract.exe")
+                        If Opt.dExt.ContainsKey("mka") = False Then
+                            Opt.dExt.Add("mka", 1)
                         End If
-                        If dExt.ContainsKey("mkv") = False Then
-                            dExt.Add("mkv", 1)
+                        If Opt.dExt.ContainsKey("mkv") = False Then
+                            Opt.dExt.Add("mkv", 1)
                         End If
                     End If
                 End If
             End If
-            lCueCode = .CueCode
-            bOpenFolder = .OpenFolder
-            bAllSearchOnOpenFiles = .AllSearchOnOpenFiles
+            Opt.lCueCode = .CueCode
+            Opt.bOpenFolder = .OpenFolder
+            Opt.bAllSearchOnOpenFiles = .AllSearchOnOpenFiles
 
-            bSubFolder = .SubFolder
-            b1SubFolder = .SubFolder1
+            Opt.bSubFolder = .SubFolder
+            Opt.b1SubFolder = .SubFolder1
 
-            bDblClkPlay = .bDblClkPlay
-            bDblClkSearch = .bDblClkSearch
-            bDblCklMediaPlayer = .bDblClkMediaPlayer
+            Opt.bDblClkPlay = .bDblClkPlay
+            Opt.bDblClkSearch = .bDblClkSearch
+            Opt.bDblCklMediaPlayer = .bDblClkMediaPlayer
 
-            sTagEditorPath = .sTagEditorPath
-            sOutputPlayList = .sOutputPlayList
+            Opt.sTagEditorPath = .sTagEditorPath
+            Opt.sOutputPlayList = .sOutputPlayList
         End With
 
         Dim Search As clsXml.clsXSearch = Xml.Search
         With Search
             Dim lKeywordNum As Integer = .NumFutaiKeyword
-            dFutaiKeyword.Clear()
+            Opt.dFutaiKeyword.Clear()
             ' NumFutaiKeyword = -1 loads the built-in keyword list.
             If lKeywordNum = -1 Then
-                dFutaiKeyword.Clear()
-                dFutaiKeyword.Add(1, "instrumental version")
-                dFutaiKeyword.Add(2, "instrumental ver.")
-                dFutaiKeyword.Add(3, "instrumental")
-                dFutaiKeyword.Add(4, "inst.")
-                dFutaiKeyword.Add(5, "inst")
-                dFutaiKeyword.Add(6, "オリジナルカラオケ")
-                dFutaiKeyword.Add(7, "オリジナル・カラオケ")
-                dFutaiKeyword.Add(8, "オリジナル カラオケ")
-                dFutaiKeyword.Add(9, "original karaoke")
-                dFutaiKeyword.Add(10, "karaoke")
-                dFutaiKeyword.Add(11, "カラオケ")
+                Opt.dFutaiKeyword.Clear()
+                Opt.dFutaiKeyword.Add(1, "instrumental version")
+                Opt.dFutaiKeyword.Add(2, "instrumental ver.")
+                Opt.dFutaiKeyword.Add(3, "instrumental")
+                Opt.dFutaiKeyword.Add(4, "inst.")
+                Opt.dFutaiKeyword.Add(5, "inst")
+                Opt.dFutaiKeyword.Add(6, "オリジナルカラオケ")
+                Opt.dFutaiKeyword.Add(7, "オリジナル・カラオケ")
+                Opt.dFutaiKeyword.Add(8, "オリジナル カラオケ")
+                Opt.dFutaiKeyword.Add(9, "original karaoke")
+                Opt.dFutaiKeyword.Add(10, "karaoke")
+                Opt.dFutaiKeyword.Add(11, "カラオケ")
 
-                dFutaiKeyword.Add(12, "off vocal")
-                dFutaiKeyword.Add(13, "less vocal")
-                dFutaiKeyword.Add(14, "vocal less")
-                dFutaiKeyword.Add(15, "back track")
-                dFutaiKeyword.Add(16, "without vocal")
-                dFutaiKeyword.Add(17, "backing track")
-                dFutaiKeyword.Add(18, "voiceless")
+                Opt.dFutaiKeyword.Add(12, "off vocal")
+                Opt.dFutaiKeyword.Add(13, "less vocal")
+                Opt.dFutaiKeyword.Add(14, "vocal less")
+                Opt.dFutaiKeyword.Add(15, "back track")
+                Opt.dFutaiKeyword.Add(16, "without vocal")
+                Opt.dFutaiKeyword.Add(17, "backing track")
+                Opt.dFutaiKeyword.Add(18, "voiceless")
             ElseIf lKeywordNum >= 0 Then
                 ' Otherwise NumFutaiKeyword is the last index, so it reads FutaiKeyword(0) to
                 ' FutaiKeyword(N). Empty entries are skipped, and keys are renumbered from Count +
@@ -418,65 +412,65 @@ Partial Public Class FormMain
                 For i As Integer = 1 To lKeywordNum + 1
                     Dim lKeyW As String = .FutaiKeyword(i - 1)
                     If lKeyW <> "" Then
-                        dFutaiKeyword.Add(dFutaiKeyword.Count + 1, lKeyW)
+                        Opt.dFutaiKeyword.Add(Opt.dFutaiKeyword.Count + 1, lKeyW)
                     End If
                 Next i
             End If
-            lTimeOut = .TimeOut
-            bUseExcelGetPhonetic = .UseExcelGetPhonetic
-            bAllowBadSpell = .AllowBadSpell
-            bGetSaveOnDoubleClick = .GetSaveOnDoubleClick
-            bRemoveSymbol = .RemoveSymbol
-            bCutCode = .CutCode
-            lKeyword = .Keyword
-            lKeywordDetail1 = .KeywordDetail1
-            lKeywordDetail2 = .KeywordDetail2
-            lKeywordDetail3 = .KeywordDetail3
-            lKeywordDetail4 = .KeywordDetail4
-            bRestrictMaxPage = .RestrictMaxPage
-            lMaxPage = .MaxPage
-            lMaxHit = .MaxHit
+            Opt.lTimeOut = .TimeOut
+            Opt.bUseExcelGetPhonetic = .UseExcelGetPhonetic
+            Opt.bAllowBadSpell = .AllowBadSpell
+            Opt.bGetSaveOnDoubleClick = .GetSaveOnDoubleClick
+            Opt.bRemoveSymbol = .RemoveSymbol
+            Opt.bCutCode = .CutCode
+            Opt.lKeyword = .Keyword
+            Opt.lKeywordDetail1 = .KeywordDetail1
+            Opt.lKeywordDetail2 = .KeywordDetail2
+            Opt.lKeywordDetail3 = .KeywordDetail3
+            Opt.lKeywordDetail4 = .KeywordDetail4
+            Opt.bRestrictMaxPage = .RestrictMaxPage
+            Opt.lMaxPage = .MaxPage
+            Opt.lMaxHit = .MaxHit
             ' Zero, negative or above 999 becomes 999, so lMaxHit always ends in 1..999.
-            If lMaxHit <= 0 Or lMaxHit > 999 Then
-                lMaxHit = 999
+            If Opt.lMaxHit <= 0 Or Opt.lMaxHit > 999 Then
+                Opt.lMaxHit = 999
             End If
-            sFutaiCharacterTitle = .FutaiCharacterTitle
-            sFutaiCharacterArtist = .FutaiCharacterArtist
-            bFBtnSimpleTitle = .FBtnSimpleTitle
-            bFBtnSimpleArtist = .FBtnSimpleArtist
-            bFPrevNoCutTitle = .FPrevNoCutTitle
-            bFPrevNoCutArtist = .FPrevNoCutArtist
-            bFPrevSimpleTitle = .FPrevSimpleTitle
-            bFPrevSimpleArtist = .FPrevSimpleArtist
-            bFAfterNoneTitle = .FAfterNoneTitle
-            bFAfterNoneArtist = .FAfterNoneArtist
-            bFAfterSimpleTitle = .FAfterSimpleTitle
-            bFAfterSimpleArtist = .FAfterSimpleArtist
-            bFAllPrevNoCutTitle = .FAllPrevNoCutTitle
-            bFAllPrevNoCutArtist = .FAllPrevNoCutArtist
-            bFAllPrevSimpleTitle = .FAllPrevSimpleTitle
-            bFAllPrevSimpleArtist = .FAllPrevSimpleArtist
-            bFAllAfterNoneTitle = .FAllAfterNoneTitle
-            bFAllAfterNoneArtist = .FAllAfterNoneArtist
-            bFAllAfterSimpleTitle = .FAllAfterSimpleTitle
-            bFAllAfterSimpleArtist = .FAllAfterSimpleArtist
-            bFAfterAllTitle = .FAfterAllTitle
-            bFAfterAllArtist = .FAfterAllArtist
-            bFAllAfterAllTitle = .FAllAfterAllTitle
-            bFAllAfterAllArtist = .FAllAfterAllArtist
+            Opt.sFutaiCharacterTitle = .FutaiCharacterTitle
+            Opt.sFutaiCharacterArtist = .FutaiCharacterArtist
+            Opt.bFBtnSimpleTitle = .FBtnSimpleTitle
+            Opt.bFBtnSimpleArtist = .FBtnSimpleArtist
+            Opt.bFPrevNoCutTitle = .FPrevNoCutTitle
+            Opt.bFPrevNoCutArtist = .FPrevNoCutArtist
+            Opt.bFPrevSimpleTitle = .FPrevSimpleTitle
+            Opt.bFPrevSimpleArtist = .FPrevSimpleArtist
+            Opt.bFAfterNoneTitle = .FAfterNoneTitle
+            Opt.bFAfterNoneArtist = .FAfterNoneArtist
+            Opt.bFAfterSimpleTitle = .FAfterSimpleTitle
+            Opt.bFAfterSimpleArtist = .FAfterSimpleArtist
+            Opt.bFAllPrevNoCutTitle = .FAllPrevNoCutTitle
+            Opt.bFAllPrevNoCutArtist = .FAllPrevNoCutArtist
+            Opt.bFAllPrevSimpleTitle = .FAllPrevSimpleTitle
+            Opt.bFAllPrevSimpleArtist = .FAllPrevSimpleArtist
+            Opt.bFAllAfterNoneTitle = .FAllAfterNoneTitle
+            Opt.bFAllAfterNoneArtist = .FAllAfterNoneArtist
+            Opt.bFAllAfterSimpleTitle = .FAllAfterSimpleTitle
+            Opt.bFAllAfterSimpleArtist = .FAllAfterSimpleArtist
+            Opt.bFAfterAllTitle = .FAfterAllTitle
+            Opt.bFAfterAllArtist = .FAfterAllArtist
+            Opt.bFAllAfterAllTitle = .FAllAfterAllTitle
+            Opt.bFAllAfterAllArtist = .FAllAfterAllArtist
             ' A restart flag is True unless both its Title and Artist "None" flags are set.
-            bFAfterRestart = Not (bFAfterNoneTitle = True And bFAfterNoneArtist = True)
-            bFAllAfterRestart = Not (bFAllAfterNoneTitle = True And bFAllAfterNoneArtist = True)
-            bSkipAtIncludingKeyword = .SkipAtIncludingKeyword
-            lTitleTopCutLength = .TitleTopCutLength
-            lTitleTopCutTiming = .TitleTopCutTiming
-            bTitleTopCutNumeric = .TitleTopCutNumeric
-            bTitleTopCutStartEnd = .TitleTopCutStartEnd
-            sTitleTopCutStartChar = .TitleTopCutStartChar
-            sTitleTopCutEndChar = .TitleTopCutEndChar
-            bAllAutoStopSave = .AllAutoStopSave
-            bReSearchLyrics = .ReSearchLyrics
-            lOverWriteAnnounce = .OverWriteAnnounce
+            Opt.bFAfterRestart = Not (Opt.bFAfterNoneTitle = True And Opt.bFAfterNoneArtist = True)
+            Opt.bFAllAfterRestart = Not (Opt.bFAllAfterNoneTitle = True And Opt.bFAllAfterNoneArtist = True)
+            Opt.bSkipAtIncludingKeyword = .SkipAtIncludingKeyword
+            Opt.lTitleTopCutLength = .TitleTopCutLength
+            Opt.lTitleTopCutTiming = .TitleTopCutTiming
+            Opt.bTitleTopCutNumeric = .TitleTopCutNumeric
+            Opt.bTitleTopCutStartEnd = .TitleTopCutStartEnd
+            Opt.sTitleTopCutStartChar = .TitleTopCutStartChar
+            Opt.sTitleTopCutEndChar = .TitleTopCutEndChar
+            Opt.bAllAutoStopSave = .AllAutoStopSave
+            Opt.bReSearchLyrics = .ReSearchLyrics
+            Opt.lOverWriteAnnounce = .OverWriteAnnounce
 
             sDrive = .LyricsFormat
             ' One leading and one trailing double quote are removed. A lone quote becomes ""
@@ -486,23 +480,23 @@ Partial Public Class FormMain
             ' [crlf] becomes a real line break, so "a[crlf]b" is stored as "a", CRLF, "b".
             Opt.sLyricsFormat = Replace(sDrive, "[crlf]", vbCrLf)
 
-            bRepeatTreat = .RepeatTreat
-            bDeleteNoInfoLine = .DeleteNoInfoLine
-            bReplaceString = .ReplaceString
-            sReplaceStrings = .ReplaceStrings
+            Opt.bRepeatTreat = .RepeatTreat
+            Opt.bDeleteNoInfoLine = .DeleteNoInfoLine
+            Opt.bReplaceString = .ReplaceString
+            Opt.sReplaceStrings = .ReplaceStrings
             ' Clear empties the existing dictionary instance before the variable is pointed at the
             ' one ReplaceStringOpt2Dic returns.
             dStrReplace.Clear()
-            dStrReplace = ReplaceStringOpt2Dic(sReplaceStrings)
+            dStrReplace = ReplaceStringOpt2Dic(Opt.sReplaceStrings)
 
-            lReplaceAlphabet = .ReplaceAlphabet
+            Opt.lReplaceAlphabet = .ReplaceAlphabet
 
-            dSite.Clear()
+            Opt.dSite.Clear()
             ' Each site's lSiteNo is its 1-based position. It selects the saved Time, Site and
             ' Score slot (index lSiteNo - 1) and must match the key at the same position in the
             ' default dSiteOrder.
-            dSite.Add("net", New clsSite)
-            With dSite("net")
+            Opt.dSite.Add("net", New clsSite)
+            With Opt.dSite("net")
                 .lSiteNo = 1
                 .sName = "歌ネット"
                 .Caption = "歌ネット"
@@ -522,8 +516,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            dSite.Add("navi", New clsSite)
-            With dSite("navi")
+            Opt.dSite.Add("navi", New clsSite)
+            With Opt.dSite("navi")
                 .lSiteNo = 2
                 .sName = "歌詞ナビ"
                 .Caption = "歌詞ナビ"
@@ -543,17 +537,17 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            bUseNavi = Search.UseNavi
-            bUseNaviNow = True
-            bUseUtasuki = .UseUtasuki
-            bUseUtasukiNow = bUseUtasuki
-            sUtasukiID = .UtasukiID
-            sUtasukiPass = .UtasukiPass
-            If bUseNaviNow = False Then
-                dSite.Item("navi").bUse = False
+            Opt.bUseNavi = Search.UseNavi
+            Opt.bUseNaviNow = True
+            Opt.bUseUtasuki = .UseUtasuki
+            Opt.bUseUtasukiNow = Opt.bUseUtasuki
+            Opt.sUtasukiID = .UtasukiID
+            Opt.sUtasukiPass = .UtasukiPass
+            If Opt.bUseNaviNow = False Then
+                Opt.dSite.Item("navi").bUse = False
             End If
-            dSite.Add("yahoo", New clsSite)
-            With dSite("yahoo")
+            Opt.dSite.Add("yahoo", New clsSite)
+            With Opt.dSite("yahoo")
                 .lSiteNo = 3
                 .sName = "Yahoo"
                 .Caption = "Yahoo!ミュージック - 歌詞"
@@ -576,8 +570,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            dSite.Add("ten", New clsSite)
-            With dSite("ten")
+            Opt.dSite.Add("ten", New clsSite)
+            With Opt.dSite("ten")
                 .lSiteNo = 4
                 .sName = "UtaTen"
                 .Caption = "UtaTen うたてん"
@@ -597,8 +591,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            dSite.Add("map", New clsSite)
-            With dSite("map")
+            Opt.dSite.Add("map", New clsSite)
+            With Opt.dSite("map")
                 .lSiteNo = 5
                 .sName = "うたまっぷ"
                 .Caption = "うたまっぷ"
@@ -618,8 +612,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            dSite.Add("eve", New clsSite)
-            With dSite("eve")
+            Opt.dSite.Add("eve", New clsSite)
+            With Opt.dSite("eve")
                 .lSiteNo = 6
                 .sName = "イベスタ"
                 .Caption = "イベスタ 歌詞とる"
@@ -639,8 +633,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            dSite.Add("mune", New clsSite)
-            With dSite("mune")
+            Opt.dSite.Add("mune", New clsSite)
+            With Opt.dSite("mune")
                 .lSiteNo = 7
                 .sName = "歌詞胸キュン"
                 .Caption = "歌詞で胸キュン！"
@@ -661,8 +655,8 @@ Partial Public Class FormMain
                 .bKana = True
                 .bNoUse = True
             End With
-            dSite.Add("get", New clsSite)
-            With dSite("get")
+            Opt.dSite.Add("get", New clsSite)
+            With Opt.dSite("get")
                 .lSiteNo = 8
                 .sName = "歌詞GET"
                 .Caption = "歌詞GET"
@@ -682,8 +676,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = False
             End With
-            dSite.Add("saku", New clsSite)
-            With dSite("saku")
+            Opt.dSite.Add("saku", New clsSite)
+            With Opt.dSite("saku")
                 .lSiteNo = 9
                 .sName = "歌詞サク"
                 .Caption = "歌詞サク"
@@ -705,8 +699,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("jtotal", New clsSite)
-            With dSite("jtotal")
+            Opt.dSite.Add("jtotal", New clsSite)
+            With Opt.dSite("jtotal")
                 .lSiteNo = 10
                 .sName = "J-Total"
                 .Caption = "J-Total Music"
@@ -726,8 +720,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = False
             End With
-            dSite.Add("goo", New clsSite)
-            With dSite("goo")
+            Opt.dSite.Add("goo", New clsSite)
+            With Opt.dSite("goo")
                 .lSiteNo = 11
                 .sName = "goo音楽"
                 .Caption = "goo音楽"
@@ -748,8 +742,8 @@ Partial Public Class FormMain
                 .bKana = True
                 .bNoUse = True
             End With
-            dSite.Add("astra", New clsSite)
-            With dSite("astra")
+            Opt.dSite.Add("astra", New clsSite)
+            With Opt.dSite("astra")
                 .lSiteNo = 12
                 .sName = "Astraweb"
                 .Caption = "Astraweb"
@@ -769,8 +763,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("sing365", New clsSite)
-            With dSite("sing365")
+            Opt.dSite.Add("sing365", New clsSite)
+            With Opt.dSite("sing365")
                 .lSiteNo = 13
                 .sName = "sing365"
                 .Caption = "sing365"
@@ -790,8 +784,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("usen", New clsSite)
-            With dSite("usen")
+            Opt.dSite.Add("usen", New clsSite)
+            With Opt.dSite("usen")
                 .lSiteNo = 14
                 .sName = "USEN"
                 .Caption = "USEN"
@@ -812,8 +806,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = False
             End With
-            dSite.Add("time", New clsSite)
-            With dSite("time")
+            Opt.dSite.Add("time", New clsSite)
+            With Opt.dSite("time")
                 .lSiteNo = 15
                 .sName = "歌詞タイム"
                 .Caption = "歌詞タイム"
@@ -833,8 +827,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = True
             End With
-            dSite.Add("metro", New clsSite)
-            With dSite("metro")
+            Opt.dSite.Add("metro", New clsSite)
+            With Opt.dSite("metro")
                 .lSiteNo = 16
                 .sName = "metrolyrics"
                 .Caption = "metrolyrics"
@@ -854,8 +848,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("lod", New clsSite)
-            With dSite("lod")
+            Opt.dSite.Add("lod", New clsSite)
+            With Opt.dSite("lod")
                 .lSiteNo = 17
                 .sName = "LyricsOnDemand"
                 .Caption = "LyricsOnDemand"
@@ -876,8 +870,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("ani", New clsSite)
-            With dSite("ani")
+            Opt.dSite.Add("ani", New clsSite)
+            With Opt.dSite("ani")
                 .lSiteNo = 18
                 .sName = "アニカシ"
                 .Caption = "アニカシ"
@@ -899,8 +893,8 @@ Partial Public Class FormMain
                 .sPost = "txt_singer_name=&txt_song_name=[TITLE]&txt_production_name=&txt_lyric="
                 .bNoUse = True
             End With
-            dSite.Add("listen", New clsSite)
-            With dSite("listen")
+            Opt.dSite.Add("listen", New clsSite)
+            With Opt.dSite("listen")
                 .lSiteNo = 19
                 .sName = "Listen Japan"
                 .Caption = "Listen Japan"
@@ -921,8 +915,8 @@ Partial Public Class FormMain
                 .bKana = True
                 .bNoUse = True
             End With
-            dSite.Add("mania", New clsSite)
-            With dSite("mania")
+            Opt.dSite.Add("mania", New clsSite)
+            With Opt.dSite("mania")
                 .lSiteNo = 20
                 .sName = "LyricsMania"
                 .Caption = "LyricsMania"
@@ -941,8 +935,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("leo", New clsSite)
-            With dSite("leo")
+            Opt.dSite.Add("leo", New clsSite)
+            With Opt.dSite("leo")
                 .lSiteNo = 21
                 .sName = "Leo'sLyrics"
                 .Caption = "Leo's Lyrics"
@@ -962,8 +956,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bNoUse = True
             End With
-            dSite.Add("dark", New clsSite)
-            With dSite("dark")
+            Opt.dSite.Add("dark", New clsSite)
+            With Opt.dSite("dark")
                 .lSiteNo = 22
                 .sName = "DarkLyrics"
                 .Caption = "DarkLyrics"
@@ -983,8 +977,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("oldie", New clsSite)
-            With dSite("oldie")
+            Opt.dSite.Add("oldie", New clsSite)
+            With Opt.dSite("oldie")
                 .lSiteNo = 23
                 .sName = "OldieLyrics"
                 .Caption = "OldieLyrics"
@@ -1004,8 +998,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("az", New clsSite)
-            With dSite("az")
+            Opt.dSite.Add("az", New clsSite)
+            With Opt.dSite("az")
                 .lSiteNo = 24
                 .sName = "A-Z Lyrics"
                 .Caption = "A-Z Lyrics"
@@ -1025,8 +1019,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("freak", New clsSite)
-            With dSite("freak")
+            Opt.dSite.Add("freak", New clsSite)
+            With Opt.dSite("freak")
                 .lSiteNo = 25
                 .sName = "LyricsFreak"
                 .Caption = "LyricsFreak"
@@ -1046,8 +1040,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("lnet", New clsSite)
-            With dSite("lnet")
+            Opt.dSite.Add("lnet", New clsSite)
+            With Opt.dSite("lnet")
                 .lSiteNo = 26
                 .sName = "Lyrics.net"
                 .Caption = "Lyrics.net"
@@ -1067,8 +1061,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("ldown", New clsSite)
-            With dSite("ldown")
+            Opt.dSite.Add("ldown", New clsSite)
+            With Opt.dSite("ldown")
                 .lSiteNo = 27
                 .sName = "LyricsDownload"
                 .Caption = "LyricsDownload"
@@ -1089,8 +1083,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bNoUse = True
             End With
-            dSite.Add("lmode", New clsSite)
-            With dSite("lmode")
+            Opt.dSite.Add("lmode", New clsSite)
+            With Opt.dSite("lmode")
                 .lSiteNo = 28
                 .sName = "lyricsmode"
                 .Caption = "lyricsmode"
@@ -1110,8 +1104,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("sln", New clsSite)
-            With dSite("sln")
+            Opt.dSite.Add("sln", New clsSite)
+            With Opt.dSite("sln")
                 .lSiteNo = 29
                 .sName = "Songs-Lyrics"
                 .Caption = "Songs-Lyrics.net"
@@ -1131,8 +1125,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("card", New clsSite)
-            With dSite("card")
+            Opt.dSite.Add("card", New clsSite)
+            With Opt.dSite("card")
                 .lSiteNo = 30
                 .sName = "歌詞カード"
                 .Caption = "歌詞カード.jp"
@@ -1153,8 +1147,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("daps", New clsSite)
-            With dSite("daps")
+            Opt.dSite.Add("daps", New clsSite)
+            With Opt.dSite("daps")
                 .lSiteNo = 31
                 .sName = "DAPS"
                 .Caption = "DAPS Lyrics"
@@ -1174,8 +1168,8 @@ Partial Public Class FormMain
                 .bJPOP = False
                 .bAbroad = True
             End With
-            dSite.Add("lyricz", New clsSite)
-            With dSite("lyricz")
+            Opt.dSite.Add("lyricz", New clsSite)
+            With Opt.dSite("lyricz")
                 .lSiteNo = 32
                 .sName = "lyricz"
                 .Caption = "lyricz.info"
@@ -1199,14 +1193,14 @@ Partial Public Class FormMain
             End With
             ' lyricz is always disabled here. bUseLyricz is forced to False, so its bUse is
             ' cleared whatever was saved.
-            bUseLyricz = False
-            bUseLyriczAlbum = False
-            bUseLyriczNow = bUseLyricz
-            If bUseLyricz = False Then
-                dSite.Item("lyricz").bUse = False
+            Opt.bUseLyricz = False
+            Opt.bUseLyriczAlbum = False
+            Opt.bUseLyriczNow = Opt.bUseLyricz
+            If Opt.bUseLyricz = False Then
+                Opt.dSite.Item("lyricz").bUse = False
             End If
-            dSite.Add("kashizo", New clsSite)
-            With dSite("kashizo")
+            Opt.dSite.Add("kashizo", New clsSite)
+            With Opt.dSite("kashizo")
                 .lSiteNo = 33
                 .sName = "歌詞蔵"
                 .Caption = "歌詞蔵"
@@ -1226,8 +1220,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = False
             End With
-            dSite.Add("bakka", New clsSite)
-            With dSite("bakka")
+            Opt.dSite.Add("bakka", New clsSite)
+            With Opt.dSite("bakka")
                 .lSiteNo = 34
                 .sName = "歌詞ばかっ"
                 .Caption = "歌詞ばかっ"
@@ -1248,8 +1242,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("cherry", New clsSite)
-            With dSite("cherry")
+            Opt.dSite.Add("cherry", New clsSite)
+            With Opt.dSite("cherry")
                 .lSiteNo = 35
                 .sName = "歌空"
                 .Caption = "歌空"
@@ -1270,8 +1264,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("tv", New clsSite)
-            With dSite("tv")
+            Opt.dSite.Add("tv", New clsSite)
+            With Opt.dSite("tv")
                 .lSiteNo = 36
                 .sName = "Kashi.tv"
                 .Caption = "Kashi.tv"
@@ -1293,8 +1287,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .sPost = "Lyrics_SearchTitleName=[TITLE]&Lyrics_SearchArtist=&Lyrics_SearchMedia="
             End With
-            dSite.Add("jly", New clsSite)
-            With dSite("jly")
+            Opt.dSite.Add("jly", New clsSite)
+            With Opt.dSite("jly")
                 .lSiteNo = 37
                 .sName = "J-lyric"
                 .Caption = "J-lyric"
@@ -1314,8 +1308,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = False
             End With
-            dSite.Add("house", New clsSite)
-            With dSite("house")
+            Opt.dSite.Add("house", New clsSite)
+            With Opt.dSite("house")
                 .lSiteNo = 38
                 .sName = "歌詞ハウス"
                 .Caption = "歌詞ハウス"
@@ -1336,8 +1330,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("lets", New clsSite)
-            With dSite("lets")
+            Opt.dSite.Add("lets", New clsSite)
+            With Opt.dSite("lets")
                 .lSiteNo = 39
                 .sName = "LetsSingIt"
                 .Caption = "LetsSingIt"
@@ -1358,8 +1352,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .sPost = "a=search_quick&l=song&s=[TITLE]"
             End With
-            dSite.Add("slc", New clsSite)
-            With dSite("slc")
+            Opt.dSite.Add("slc", New clsSite)
+            With Opt.dSite("slc")
                 .lSiteNo = 40
                 .sName = "SONG LYRICS"
                 .Caption = "SONG LYRICS"
@@ -1379,8 +1373,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("ask", New clsSite)
-            With dSite("ask")
+            Opt.dSite.Add("ask", New clsSite)
+            With Opt.dSite("ask")
                 .lSiteNo = 41
                 .sName = "asklyrics"
                 .Caption = "asklyrics"
@@ -1400,8 +1394,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("mp3lyr", New clsSite)
-            With dSite("mp3lyr")
+            Opt.dSite.Add("mp3lyr", New clsSite)
+            With Opt.dSite("mp3lyr")
                 .lSiteNo = 42
                 .sName = "mp3lyrics"
                 .Caption = "mp3lyrics"
@@ -1421,8 +1415,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("l007", New clsSite)
-            With dSite("l007")
+            Opt.dSite.Add("l007", New clsSite)
+            With Opt.dSite("l007")
                 .lSiteNo = 43
                 .sName = "LYRICS007"
                 .Caption = "LYRICS007"
@@ -1442,8 +1436,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("lyred", New clsSite)
-            With dSite("lyred")
+            Opt.dSite.Add("lyred", New clsSite)
+            With Opt.dSite("lyred")
                 .lSiteNo = 44
                 .sName = "Lyred"
                 .Caption = "Lyred"
@@ -1463,8 +1457,8 @@ Partial Public Class FormMain
                 .bAbroad = True
                 .bKana = False
             End With
-            dSite.Add("dot", New clsSite)
-            With dSite("dot")
+            Opt.dSite.Add("dot", New clsSite)
+            With Opt.dSite("dot")
                 .lSiteNo = 45
                 .sName = "LYRICSDOT"
                 .Caption = "LYRICSDOT"
@@ -1485,8 +1479,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("musico", New clsSite)
-            With dSite("musico")
+            Opt.dSite.Add("musico", New clsSite)
+            With Opt.dSite("musico")
                 .lSiteNo = 46
                 .sName = "MUSICO"
                 .Caption = "MUSICO"
@@ -1507,8 +1501,8 @@ Partial Public Class FormMain
                 .bKana = True
                 .bNoUse = True
             End With
-            dSite.Add("wiki", New clsSite)
-            With dSite("wiki")
+            Opt.dSite.Add("wiki", New clsSite)
+            With Opt.dSite("wiki")
                 .lSiteNo = 47
                 .sName = "lyricwiki"
                 .Caption = "lyricwiki"
@@ -1530,8 +1524,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("mobm", New clsSite)
-            With dSite("mobm")
+            Opt.dSite.Add("mobm", New clsSite)
+            With Opt.dSite("mobm")
                 .lSiteNo = 48
                 .sName = "モブメロ"
                 .Caption = "モブメロ"
@@ -1552,8 +1546,8 @@ Partial Public Class FormMain
                 .bKana = False
                 .bNoUse = True
             End With
-            dSite.Add("hmiku", New clsSite)
-            With dSite("hmiku")
+            Opt.dSite.Add("hmiku", New clsSite)
+            With Opt.dSite("hmiku")
                 .lSiteNo = 49
                 .sName = "初音ミクWiki"
                 .Caption = "初音ミクWiki"
@@ -1573,8 +1567,8 @@ Partial Public Class FormMain
                 .bAbroad = False
                 .bKana = False
             End With
-            dSite.Add("anison", New clsSite)
-            With dSite("anison")
+            Opt.dSite.Add("anison", New clsSite)
+            With Opt.dSite("anison")
                 .lSiteNo = 50
                 .sName = "アニメソング"
                 .Caption = "アニメソングの歌詞ならここにおまかせ？"
@@ -1613,8 +1607,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(50)
                 Search.Score(50) = 0
             End If
-            dSite.Add("ism", New clsSite)
-            With dSite("ism")
+            Opt.dSite.Add("ism", New clsSite)
+            With Opt.dSite("ism")
                 .lSiteNo = 51
                 .sName = "歌詞ISM"
                 .Caption = "歌詞ISM"
@@ -1649,8 +1643,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(51)
                 Search.Score(51) = 0
             End If
-            dSite.Add("gakki", New clsSite)
-            With dSite("gakki")
+            Opt.dSite.Add("gakki", New clsSite)
+            With Opt.dSite("gakki")
                 .lSiteNo = 52
                 .sName = "楽器.me"
                 .Caption = "楽器.me"
@@ -1683,8 +1677,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(52)
                 Search.Score(52) = 0
             End If
-            dSite.Add("abc", New clsSite)
-            With dSite("abc")
+            Opt.dSite.Add("abc", New clsSite)
+            With Opt.dSite("abc")
                 .lSiteNo = 53
                 .sName = "歌詞ABC"
                 .Caption = "歌詞ABC"
@@ -1717,8 +1711,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(53)
                 Search.Score(53) = 0
             End If
-            dSite.Add("gyao", New clsSite)
-            With dSite("gyao")
+            Opt.dSite.Add("gyao", New clsSite)
+            With Opt.dSite("gyao")
                 .lSiteNo = 54
                 .sName = "GyaO"
                 .Caption = "GyaO - 歌詞"
@@ -1751,8 +1745,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(54)
                 Search.Score(54) = 0
             End If
-            dSite.Add("jpl", New clsSite)
-            With dSite("jpl")
+            Opt.dSite.Add("jpl", New clsSite)
+            With Opt.dSite("jpl")
                 .lSiteNo = 55
                 .sName = "JP歌詞"
                 .Caption = "JP歌詞"
@@ -1785,8 +1779,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(55)
                 Search.Score(55) = 0
             End If
-            dSite.Add("oo", New clsSite)
-            With dSite("oo")
+            Opt.dSite.Add("oo", New clsSite)
+            With Opt.dSite("oo")
                 .lSiteNo = 56
                 .sName = "Oo歌詞"
                 .Caption = "Oo歌詞"
@@ -1819,8 +1813,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(56)
                 Search.Score(56) = 0
             End If
-            dSite.Add("petit", New clsSite)
-            With dSite("petit")
+            Opt.dSite.Add("petit", New clsSite)
+            With Opt.dSite("petit")
                 .lSiteNo = 57
                 .sName = "プチリリ"
                 .Caption = "プチリリ"
@@ -1853,8 +1847,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(57)
                 Search.Score(57) = 0
             End If
-            dSite.Add("utasuki", New clsSite)
-            With dSite("utasuki")
+            Opt.dSite.Add("utasuki", New clsSite)
+            With Opt.dSite("utasuki")
                 .lSiteNo = 58
                 .sName = "うたスキ"
                 .Caption = "うたスキ"
@@ -1887,8 +1881,8 @@ Partial Public Class FormMain
                 ReDim Preserve Search.Score(58)
                 Search.Score(58) = 0
             End If
-            dSite.Add("rockjp", New clsSite)
-            With dSite("rockjp")
+            Opt.dSite.Add("rockjp", New clsSite)
+            With Opt.dSite("rockjp")
                 .lSiteNo = 59
                 .sName = "ROCK LYRICS"
                 .Caption = "ROCK LYRICS"
@@ -1912,82 +1906,82 @@ Partial Public Class FormMain
             ' This runs after every site is added, so bNoUse overrides both the saved Site flag
             ' and any bUse set in the blocks above. A site marked bNoUse is always off when this
             ' method ends.
-            For Each s As String In dSite.Keys
-                If dSite(s).bNoUse = True Then
-                    dSite(s).bUse = False
+            For Each s As String In Opt.dSite.Keys
+                If Opt.dSite(s).bNoUse = True Then
+                    Opt.dSite(s).bUse = False
                 End If
             Next
 
             ' lSiteMax must equal the highest lSiteNo above. Both the default order and the
             ' saved-order loop use it as the number of positions.
             lSiteMax = 59
-            dSiteOrder.Clear()
+            Opt.dSiteOrder.Clear()
             ' sSiteVer is compared with the saved SiteVer. Any mismatch throws away the user's
             ' saved search order, so this value must change whenever sites are added, removed or
             ' renumbered. Otherwise SiteOrder from the old list is reused against the new one.
-            sSiteVer = "5.90"
+            Opt.sSiteVer = "5.90"
             ' A mismatch rebuilds dSiteOrder as position N mapped to the key whose lSiteNo is N.
             ' This table must stay in step with the lSiteNo values assigned above.
-            If .SiteVer <> sSiteVer Then
-                dSiteOrder.Add(1, "net")
-                dSiteOrder.Add(2, "navi")
-                dSiteOrder.Add(3, "yahoo")
-                dSiteOrder.Add(4, "ten")
-                dSiteOrder.Add(5, "map")
-                dSiteOrder.Add(6, "eve")
-                dSiteOrder.Add(7, "mune")
-                dSiteOrder.Add(8, "get")
-                dSiteOrder.Add(9, "saku")
-                dSiteOrder.Add(10, "jtotal")
-                dSiteOrder.Add(11, "goo")
-                dSiteOrder.Add(12, "astra")
-                dSiteOrder.Add(13, "sing365")
-                dSiteOrder.Add(14, "usen")
-                dSiteOrder.Add(15, "time")
-                dSiteOrder.Add(16, "metro")
-                dSiteOrder.Add(17, "lod")
-                dSiteOrder.Add(18, "ani")
-                dSiteOrder.Add(19, "listen")
-                dSiteOrder.Add(20, "mania")
-                dSiteOrder.Add(21, "leo")
-                dSiteOrder.Add(22, "dark")
-                dSiteOrder.Add(23, "oldie")
-                dSiteOrder.Add(24, "az")
-                dSiteOrder.Add(25, "freak")
-                dSiteOrder.Add(26, "lnet")
-                dSiteOrder.Add(27, "ldown")
-                dSiteOrder.Add(28, "lmode")
-                dSiteOrder.Add(29, "sln")
-                dSiteOrder.Add(30, "card")
-                dSiteOrder.Add(31, "daps")
-                dSiteOrder.Add(32, "lyricz")
-                dSiteOrder.Add(33, "kashizo")
-                dSiteOrder.Add(34, "bakka")
-                dSiteOrder.Add(35, "cherry")
-                dSiteOrder.Add(36, "tv")
-                dSiteOrder.Add(37, "jly")
-                dSiteOrder.Add(38, "house")
-                dSiteOrder.Add(39, "lets")
-                dSiteOrder.Add(40, "slc")
-                dSiteOrder.Add(41, "ask")
-                dSiteOrder.Add(42, "mp3lyr")
-                dSiteOrder.Add(43, "l007")
-                dSiteOrder.Add(44, "lyred")
-                dSiteOrder.Add(45, "dot")
-                dSiteOrder.Add(46, "musico")
-                dSiteOrder.Add(47, "wiki")
-                dSiteOrder.Add(48, "mobm")
-                dSiteOrder.Add(49, "hmiku")
-                dSiteOrder.Add(50, "anison")
-                dSiteOrder.Add(51, "ism")
-                dSiteOrder.Add(52, "gakki")
-                dSiteOrder.Add(53, "abc")
-                dSiteOrder.Add(54, "gyao")
-                dSiteOrder.Add(55, "jpl")
-                dSiteOrder.Add(56, "oo")
-                dSiteOrder.Add(57, "petit")
-                dSiteOrder.Add(58, "utasuki")
-                dSiteOrder.Add(59, "rockjp")
+            If .SiteVer <> Opt.sSiteVer Then
+                Opt.dSiteOrder.Add(1, "net")
+                Opt.dSiteOrder.Add(2, "navi")
+                Opt.dSiteOrder.Add(3, "yahoo")
+                Opt.dSiteOrder.Add(4, "ten")
+                Opt.dSiteOrder.Add(5, "map")
+                Opt.dSiteOrder.Add(6, "eve")
+                Opt.dSiteOrder.Add(7, "mune")
+                Opt.dSiteOrder.Add(8, "get")
+                Opt.dSiteOrder.Add(9, "saku")
+                Opt.dSiteOrder.Add(10, "jtotal")
+                Opt.dSiteOrder.Add(11, "goo")
+                Opt.dSiteOrder.Add(12, "astra")
+                Opt.dSiteOrder.Add(13, "sing365")
+                Opt.dSiteOrder.Add(14, "usen")
+                Opt.dSiteOrder.Add(15, "time")
+                Opt.dSiteOrder.Add(16, "metro")
+                Opt.dSiteOrder.Add(17, "lod")
+                Opt.dSiteOrder.Add(18, "ani")
+                Opt.dSiteOrder.Add(19, "listen")
+                Opt.dSiteOrder.Add(20, "mania")
+                Opt.dSiteOrder.Add(21, "leo")
+                Opt.dSiteOrder.Add(22, "dark")
+                Opt.dSiteOrder.Add(23, "oldie")
+                Opt.dSiteOrder.Add(24, "az")
+                Opt.dSiteOrder.Add(25, "freak")
+                Opt.dSiteOrder.Add(26, "lnet")
+                Opt.dSiteOrder.Add(27, "ldown")
+                Opt.dSiteOrder.Add(28, "lmode")
+                Opt.dSiteOrder.Add(29, "sln")
+                Opt.dSiteOrder.Add(30, "card")
+                Opt.dSiteOrder.Add(31, "daps")
+                Opt.dSiteOrder.Add(32, "lyricz")
+                Opt.dSiteOrder.Add(33, "kashizo")
+                Opt.dSiteOrder.Add(34, "bakka")
+                Opt.dSiteOrder.Add(35, "cherry")
+                Opt.dSiteOrder.Add(36, "tv")
+                Opt.dSiteOrder.Add(37, "jly")
+                Opt.dSiteOrder.Add(38, "house")
+                Opt.dSiteOrder.Add(39, "lets")
+                Opt.dSiteOrder.Add(40, "slc")
+                Opt.dSiteOrder.Add(41, "ask")
+                Opt.dSiteOrder.Add(42, "mp3lyr")
+                Opt.dSiteOrder.Add(43, "l007")
+                Opt.dSiteOrder.Add(44, "lyred")
+                Opt.dSiteOrder.Add(45, "dot")
+                Opt.dSiteOrder.Add(46, "musico")
+                Opt.dSiteOrder.Add(47, "wiki")
+                Opt.dSiteOrder.Add(48, "mobm")
+                Opt.dSiteOrder.Add(49, "hmiku")
+                Opt.dSiteOrder.Add(50, "anison")
+                Opt.dSiteOrder.Add(51, "ism")
+                Opt.dSiteOrder.Add(52, "gakki")
+                Opt.dSiteOrder.Add(53, "abc")
+                Opt.dSiteOrder.Add(54, "gyao")
+                Opt.dSiteOrder.Add(55, "jpl")
+                Opt.dSiteOrder.Add(56, "oo")
+                Opt.dSiteOrder.Add(57, "petit")
+                Opt.dSiteOrder.Add(58, "utasuki")
+                Opt.dSiteOrder.Add(59, "rockjp")
                 ' The reset message appears only when SiteNum is above zero. A settings object
                 ' with no saved sites gets the default order silently.
                 If .SiteNum > 0 Then
@@ -2000,20 +1994,20 @@ Partial Public Class FormMain
                 For i As Integer = 1 To lSiteMax
                     Dim sName As String = .SiteOrder(i - 1)
                     If sName = "" Then
-                        For Each k As String In dSite.Keys
-                            Dim s As clsSite = dSite(k)
+                        For Each k As String In Opt.dSite.Keys
+                            Dim s As clsSite = Opt.dSite(k)
                             If s.lSiteNo = i Then
                                 sName = k
                                 Exit For
                             End If
                         Next
                     End If
-                    dSiteOrder.Add(i, sName)
+                    Opt.dSiteOrder.Add(i, sName)
                 Next
             End If
             ' bSecretMode must be read before the favourites menus are built, because it decides
             ' whether bSecret sites are listed.
-            bSecretMode = .bSecretMode
+            Opt.bSecretMode = .bSecretMode
             ' The favourites menus are built only once. The "cfCassini" item added at the end
             ' marks that the build is done, so calling this method again does not duplicate menu
             ' entries. Changes to dSite after the first call are not reflected in the menus.
@@ -2023,15 +2017,15 @@ Partial Public Class FormMain
                 Dim dFav As New SortedDictionary(Of String, String)
                 Dim tsmi As ToolStripItem
                 Dim bOk As Boolean
-                For Each key As String In dSite.Keys
-                    Dim s As clsSite = dSite(key)
+                For Each key As String In Opt.dSite.Keys
+                    Dim s As clsSite = Opt.dSite(key)
                     bOk = True
                     ' Sites with bNoUse are never listed. Sites with bSecret are listed only when
                     ' bSecretMode, read just above, is True.
                     If s.bNoUse = True Then
                         bOk = False
                     ElseIf s.bSecret = True Then
-                        If bSecretMode = False Then
+                        If Opt.bSecretMode = False Then
                             bOk = False
                         End If
                     End If
@@ -2044,7 +2038,7 @@ Partial Public Class FormMain
                     End If
                 Next
                 For Each key As String In dFav.Keys
-                    Dim s As clsSite = dSite(dFav(key))
+                    Dim s As clsSite = Opt.dSite(dFav(key))
                     tsmi = conFavorite2_1.Items.Add(AndAnd(s.Caption))
                     ' The Tag is the site key and its sURL joined by a Tab character.
                     ' tbFavoriteMenu_MouseDown receives this string, and ILFavicon must hold an
@@ -2054,13 +2048,13 @@ Partial Public Class FormMain
                     AddHandler tsmi.MouseDown, AddressOf tbFavoriteMenu_MouseDown
                 Next key
                 dFav.Clear()
-                For Each key As String In dSite.Keys
-                    Dim s As clsSite = dSite(key)
+                For Each key As String In Opt.dSite.Keys
+                    Dim s As clsSite = Opt.dSite(key)
                     bOk = True
                     If s.bNoUse = True Then
                         bOk = False
                     ElseIf s.bSecret = True Then
-                        If bSecretMode = False Then
+                        If Opt.bSecretMode = False Then
                             bOk = False
                         End If
                     End If
@@ -2071,7 +2065,7 @@ Partial Public Class FormMain
                     End If
                 Next
                 For Each key As String In dFav.Keys
-                    Dim s As clsSite = dSite(dFav(key))
+                    Dim s As clsSite = Opt.dSite(dFav(key))
                     tsmi = conFavorite2_2.Items.Add(AndAnd(s.Caption))
                     tsmi.Tag = dFav(key) & Chr(9) & s.sURL
                     tsmi.Image = ILFavicon.Images(dFav(key))
@@ -2086,103 +2080,103 @@ Partial Public Class FormMain
                 AddHandler tsmi.MouseDown, AddressOf tbFavoriteMenu_MouseDown
             End If
 
-            bAutoStop = .bAutoStop
-            bAutoSave = .bAutoSave
-            bAutoMultiSave = .bAutoMultiSave
-            iAutoMultiSave = .iAutoMultiSave
-            bAutoMultiSaveAll = .bAutoMultiSaveAll
-            iAutoMultiSaveAll = .iAutoMultiSaveAll
-            sMySelect1 = .MySelect1
-            sMySelect2 = .MySelect2
-            sMySelect3 = .MySelect3
+            Opt.bAutoStop = .bAutoStop
+            Opt.bAutoSave = .bAutoSave
+            Opt.bAutoMultiSave = .bAutoMultiSave
+            Opt.iAutoMultiSave = .iAutoMultiSave
+            Opt.bAutoMultiSaveAll = .bAutoMultiSaveAll
+            Opt.iAutoMultiSaveAll = .iAutoMultiSaveAll
+            Opt.sMySelect1 = .MySelect1
+            Opt.sMySelect2 = .MySelect2
+            Opt.sMySelect3 = .MySelect3
             ' The MySelect strings hold site keys, each followed by "|". Keys of sites marked
             ' bNoUse are removed so those sites cannot be selected.
-            For Each key As String In dSite.Keys
-                If dSite(key).bNoUse = True Then
-                    sMySelect1 = Replace(sMySelect1, key & "|", "")
-                    sMySelect2 = Replace(sMySelect2, key & "|", "")
-                    sMySelect3 = Replace(sMySelect3, key & "|", "")
+            For Each key As String In Opt.dSite.Keys
+                If Opt.dSite(key).bNoUse = True Then
+                    Opt.sMySelect1 = Replace(Opt.sMySelect1, key & "|", "")
+                    Opt.sMySelect2 = Replace(Opt.sMySelect2, key & "|", "")
+                    Opt.sMySelect3 = Replace(Opt.sMySelect3, key & "|", "")
                 End If
             Next
 
             sDrive = .MySelect1Name
             ' An empty saved name falls back to the default label for that slot.
             If sDrive <> "" Then
-                sMySelect1Name = sDrive
+                Opt.sMySelect1Name = sDrive
             Else
-                sMySelect1Name = "マイセレクト１"
+                Opt.sMySelect1Name = "マイセレクト１"
             End If
             sDrive = .MySelect2Name
             If sDrive <> "" Then
-                sMySelect2Name = sDrive
+                Opt.sMySelect2Name = sDrive
             Else
-                sMySelect2Name = "マイセレクト２"
+                Opt.sMySelect2Name = "マイセレクト２"
             End If
             sDrive = .MySelect3Name
             If sDrive <> "" Then
-                sMySelect3Name = sDrive
+                Opt.sMySelect3Name = sDrive
             Else
-                sMySelect3Name = "マイセレクト３"
+                Opt.sMySelect3Name = "マイセレクト３"
             End If
-            mnSelectMySelectSites1.Text = sMySelect1Name
-            mnSelectMySelectSites2.Text = sMySelect2Name
-            mnSelectMySelectSites3.Text = sMySelect3Name
+            mnSelectMySelectSites1.Text = Opt.sMySelect1Name
+            mnSelectMySelectSites2.Text = Opt.sMySelect2Name
+            mnSelectMySelectSites3.Text = Opt.sMySelect3Name
 
-            bFirstSearchLastSite = .bFirstSearchLastSite
-            bTaskTrayinAllAutoMode = .bTaskTrayinAllAutoMode
-            bTaskTrayinSearchEnd = .bTaskTrayinSearchEnd
-            bAutoSortbyPoint = .bAutoSortByPoint
-            bAutoSortbyScore = .bAutoSortByScore
+            Opt.bFirstSearchLastSite = .bFirstSearchLastSite
+            Opt.bTaskTrayinAllAutoMode = .bTaskTrayinAllAutoMode
+            Opt.bTaskTrayinSearchEnd = .bTaskTrayinSearchEnd
+            Opt.bAutoSortbyPoint = .bAutoSortByPoint
+            Opt.bAutoSortbyScore = .bAutoSortByScore
             ' Sorting by point and by score are exclusive; point wins.
-            If bAutoSortbyPoint And bAutoSortbyScore Then
-                bAutoSortbyScore = False
+            If Opt.bAutoSortbyPoint And Opt.bAutoSortbyScore Then
+                Opt.bAutoSortbyScore = False
             End If
-            bDoubleEngine = .bDoubleEngine
-            bSelectNewSearchResult = .bSelectNewSearchResult
+            Opt.bDoubleEngine = .bDoubleEngine
+            Opt.bSelectNewSearchResult = .bSelectNewSearchResult
         End With
 
         With Xml.Save
-            bLyricsFolderSame = .bLyricsFolderSame
-            sLyricsFolder = .sLyricsFolder
+            Opt.bLyricsFolderSame = .bLyricsFolderSame
+            Opt.sLyricsFolder = .sLyricsFolder
             ' An empty or missing lyrics folder forces bLyricsFolderSame to True, so sLyricsFolder
             ' is not relied on.
-            If sLyricsFolder = "" Then
-                bLyricsFolderSame = True
-            ElseIf My.Computer.FileSystem.DirectoryExists(sLyricsFolder) = False Then
-                bLyricsFolderSame = True
+            If Opt.sLyricsFolder = "" Then
+                Opt.bLyricsFolderSame = True
+            ElseIf My.Computer.FileSystem.DirectoryExists(Opt.sLyricsFolder) = False Then
+                Opt.bLyricsFolderSame = True
             End If
-            bSameTimeStamp = .bSameTimeStamp
-            bLyricsFolderPlusPath = .bLyricsFolderPlusPath
-            sLyricsFolderPlusPath = .sLyricsFolderPlusPath
-            lLyricsFileName = .lLyricsFileName
-            sLyricsFileNameFormat = .sLyricsFileNameFormat
+            Opt.bSameTimeStamp = .bSameTimeStamp
+            Opt.bLyricsFolderPlusPath = .bLyricsFolderPlusPath
+            Opt.sLyricsFolderPlusPath = .sLyricsFolderPlusPath
+            Opt.lLyricsFileName = .lLyricsFileName
+            Opt.sLyricsFileNameFormat = .sLyricsFileNameFormat
             ' These overwrite the values read from Xml.File above, so the Save section's values
             ' are the ones that stay in force.
-            bSubFolder = .SubFolder
-            b1SubFolder = .SubFolder1
+            Opt.bSubFolder = .SubFolder
+            Opt.b1SubFolder = .SubFolder1
 
-            bSaveA = .bSaveDialog
+            Opt.bSaveA = .bSaveDialog
             ' One of four images is chosen from bSaveA and bToolBarMiniIcon. bToolBarMiniIcon was
             ' set from Init above.
-            If bSaveA = True Then
-                If bToolBarMiniIcon = True Then
+            If Opt.bSaveA = True Then
+                If Opt.bToolBarMiniIcon = True Then
                     tbSave.Image = My.Resources.tb_SaveA24
                 Else
                     tbSave.Image = My.Resources.tb_SaveA32
                 End If
             Else
-                If bToolBarMiniIcon = True Then
+                If Opt.bToolBarMiniIcon = True Then
                     tbSave.Image = My.Resources.tb_Save24
                 Else
                     tbSave.Image = My.Resources.tb_Save32
                 End If
             End If
-            sTxtExt = .TxtExt
+            Opt.sTxtExt = .TxtExt
 
-            dLyricsExt.Clear()
+            Opt.dLyricsExt.Clear()
             sDrive = .ReadExt
             ' With no ReadExt list, the save extension alone is used.
-            If sDrive = "" Then sDrive = sTxtExt
+            If sDrive = "" Then sDrive = Opt.sTxtExt
             Dim sExt As String() = Split(sDrive, "|")
             For Each s As String In sExt
                 ' Entries are normalised by removing dots, trimming and lower-casing. For example,
@@ -2190,115 +2184,115 @@ Partial Public Class FormMain
                 ' make Add throw.
                 s = LCase(Trim(Replace(s, ".", ""))) '堅牢化
                 If s > "" Then
-                    dLyricsExt.Add(s, 0)
+                    Opt.dLyricsExt.Add(s, 0)
                 End If
             Next
-            If dLyricsExt.Count = 0 Then
-                dLyricsExt.Add(sTxtExt, 0)
+            If Opt.dLyricsExt.Count = 0 Then
+                Opt.dLyricsExt.Add(Opt.sTxtExt, 0)
             End If
             ' The save extension is always readable, even when ReadExt leaves it out.
-            If dLyricsExt.ContainsKey(sTxtExt) = False Then
-                dLyricsExt.Add(sTxtExt, 0)
+            If Opt.dLyricsExt.ContainsKey(Opt.sTxtExt) = False Then
+                Opt.dLyricsExt.Add(Opt.sTxtExt, 0)
             End If
-            lSaveCharType = .SaveCharType
+            Opt.lSaveCharType = .SaveCharType
         End With
 
         Dim Connect As clsXml.clsXConnect = Xml.Connect
         With Connect
-            bNoSearchAtConnectMode = .bNoSearchAtConnectMode
-            dbConnect.Clear()
-            dbConnect.Add("wmp", .wmp)
-            dbConnect.Add("amp", .amp)
-            dbConnect.Add("itn", .itn)
+            Opt.bNoSearchAtConnectMode = .bNoSearchAtConnectMode
+            Opt.dbConnect.Clear()
+            Opt.dbConnect.Add("wmp", .wmp)
+            Opt.dbConnect.Add("amp", .amp)
+            Opt.dbConnect.Add("itn", .itn)
             ' Checked right after "itn" is added and before the later keys. A missing install
             ' turns the link off and tells the user.
-            If bInstalledItunes = False And dbConnect("itn") = True Then
+            If Opt.bInstalledItunes = False And Opt.dbConnect("itn") = True Then
                 MsgBox("iTunesが見つからないので、" & vbCrLf & "iTunes連携機能をオフにします", MsgBoxStyle.Information)
-                dbConnect("itn") = False
+                Opt.dbConnect("itn") = False
             End If
-            dbConnect.Add("kbm", .kbm)
-            dbConnect.Add("ftl", .ftl)
-            dbConnect.Add("jet", .jet)
-            dbConnect.Add("llt", .llt)
-            dbConnect.Add("fhy", .fhy)
-            dbConnect.Add("mm", .mm)
+            Opt.dbConnect.Add("kbm", .kbm)
+            Opt.dbConnect.Add("ftl", .ftl)
+            Opt.dbConnect.Add("jet", .jet)
+            Opt.dbConnect.Add("llt", .llt)
+            Opt.dbConnect.Add("fhy", .fhy)
+            Opt.dbConnect.Add("mm", .mm)
             ' Same check for "mm" when bInstalledMM is False.
-            If bInstalledMM = False And dbConnect("mm") = True Then
+            If Opt.bInstalledMM = False And Opt.dbConnect("mm") = True Then
                 MsgBox("MediaMonkeyが見つからないので、" & vbCrLf & "MediaMonkey連携機能をオフにします", MsgBoxStyle.Information)
-                dbConnect("mm") = False
+                Opt.dbConnect("mm") = False
             End If
-            bConnectMethodAllAuto = .bConnectMethodAllAuto
-            bTaskTray = .bTaskTray
-            bExpandLyricsWindow = .bExpandLyricsWindow
-            bShrinkLyricsWindow = .bShrinkLyricsWindow
-            bUseTransparent = .bUseTransparent
+            Opt.bConnectMethodAllAuto = .bConnectMethodAllAuto
+            Opt.bTaskTray = .bTaskTray
+            Opt.bExpandLyricsWindow = .bExpandLyricsWindow
+            Opt.bShrinkLyricsWindow = .bShrinkLyricsWindow
+            Opt.bUseTransparent = .bUseTransparent
             ' Same ARGB hex conversion, giving the colour used as the transparency key.
             sDrive = GetColorCode(.TransparencyKey, "FF010101")
-            iTransparencyKey = Convert.ToInt32(sDrive, 16)
-            bToWindowOnUndecieded = .bToWindowOnUndecieded
-            bToWindowOnNotfound = .bToWindowOnNotfound
-            bToWindowOnConnectEnd = .bToWindowOnConnectEnd
-            bAutoScroll = .bAutoScroll
-            lAutoScrollPitch = .lAutoScrollPitch
+            Opt.iTransparencyKey = Convert.ToInt32(sDrive, 16)
+            Opt.bToWindowOnUndecieded = .bToWindowOnUndecieded
+            Opt.bToWindowOnNotfound = .bToWindowOnNotfound
+            Opt.bToWindowOnConnectEnd = .bToWindowOnConnectEnd
+            Opt.bAutoScroll = .bAutoScroll
+            Opt.lAutoScrollPitch = .lAutoScrollPitch
             ' Zero is replaced with a default: pitch 1, normal timing 500, time-tag timing 50.
             ' Negative values are kept as read.
-            If lAutoScrollPitch = 0 Then lAutoScrollPitch = 1
-            lConnectTimeNormal = .lConnectTimeNormal
-            If lConnectTimeNormal = 0 Then lConnectTimeNormal = 500
-            lConnectTimeTimeTag = .lConnectTimeTimeTag
-            If lConnectTimeTimeTag = 0 Then lConnectTimeTimeTag = 50
-            sFittlePath = .FittlePath
-            sLilithPath = .LilithPath
-            suLilithPath = .uLilithPath
-            sAIMP2Path = .AIMP2Path
-            sXMPlayPath = .XMPlayPath
-            sH2k6Path = .H2k6Path
+            If Opt.lAutoScrollPitch = 0 Then Opt.lAutoScrollPitch = 1
+            Opt.lConnectTimeNormal = .lConnectTimeNormal
+            If Opt.lConnectTimeNormal = 0 Then Opt.lConnectTimeNormal = 500
+            Opt.lConnectTimeTimeTag = .lConnectTimeTimeTag
+            If Opt.lConnectTimeTimeTag = 0 Then Opt.lConnectTimeTimeTag = 50
+            Opt.sFittlePath = .FittlePath
+            Opt.sLilithPath = .LilithPath
+            Opt.suLilithPath = .uLilithPath
+            Opt.sAIMP2Path = .AIMP2Path
+            Opt.sXMPlayPath = .XMPlayPath
+            Opt.sH2k6Path = .H2k6Path
         End With
 
         With Xml.Info
-            bReadInfomp3infp = .bReadInfoBymp3infp
-            bReadInfoShell32 = .bReadInfoByShell32
-            bReadInfoMediaInfo = .bReadInfoByMediaInfo
+            Opt.bReadInfomp3infp = .bReadInfoBymp3infp
+            Opt.bReadInfoShell32 = .bReadInfoByShell32
+            Opt.bReadInfoMediaInfo = .bReadInfoByMediaInfo
             ' At least one tag reader is always on; with none selected, MediaInfo is used.
-            If bReadInfoMediaInfo = False And bReadInfomp3infp = False And bReadInfoShell32 = False Then
-                bReadInfoMediaInfo = True
+            If Opt.bReadInfoMediaInfo = False And Opt.bReadInfomp3infp = False And Opt.bReadInfoShell32 = False Then
+                Opt.bReadInfoMediaInfo = True
             End If
-            dReadInfo.Clear()
+            Opt.dReadInfo.Clear()
             ' ReadInfo must hold at least three entries; they are stored under keys 1 to 3.
-            dReadInfo.Add(1, .ReadInfo(0))
-            dReadInfo.Add(2, .ReadInfo(1))
-            dReadInfo.Add(3, .ReadInfo(2))
-            bHanZen = .bHanZen
-            bIgnoreApe = .bIgnoreApe
-            bNDCNTamp = .bNDCNTamp
-            bNDCNTitunes = .bNDCNTitunes
-            bNDCNTwmp = .bNDCNTwmp
-            bNDCPLamp = .bNDCPLamp
-            bNDCPLitunes = .bNDCPLitunes
-            bNDCPLwmp = .bNDCPLwmp
-            bNDPLFkbm = .bNDPLFkbm
-            bNDPLFm3u = .bNDPLFm3u
-            bNDPLFxml = .bNDPLFxml
-            bNDCNTikara = .bNDCNTikara
-            bNDCNTfb2k = .bNDCNTfb2k
-            bNDCNTFittle = .bNDCNTFittle
-            bNDCNTlilith = .bNDCNTlilith
-            bNDCNTfhy = .bNDCNTfhy
-            bNDCNTQCD = .bNDCNTQCD
-            bNDCNTMM = .bNDCNTMM
-            bm3uArtistTitle = .bm3uArtistTitle
-            bfb2kAutoCheck = .bfb2kAutoCheck
-            sfb2kClassName = .sfb2kClassName
+            Opt.dReadInfo.Add(1, .ReadInfo(0))
+            Opt.dReadInfo.Add(2, .ReadInfo(1))
+            Opt.dReadInfo.Add(3, .ReadInfo(2))
+            Opt.bHanZen = .bHanZen
+            Opt.bIgnoreApe = .bIgnoreApe
+            Opt.bNDCNTamp = .bNDCNTamp
+            Opt.bNDCNTitunes = .bNDCNTitunes
+            Opt.bNDCNTwmp = .bNDCNTwmp
+            Opt.bNDCPLamp = .bNDCPLamp
+            Opt.bNDCPLitunes = .bNDCPLitunes
+            Opt.bNDCPLwmp = .bNDCPLwmp
+            Opt.bNDPLFkbm = .bNDPLFkbm
+            Opt.bNDPLFm3u = .bNDPLFm3u
+            Opt.bNDPLFxml = .bNDPLFxml
+            Opt.bNDCNTikara = .bNDCNTikara
+            Opt.bNDCNTfb2k = .bNDCNTfb2k
+            Opt.bNDCNTFittle = .bNDCNTFittle
+            Opt.bNDCNTlilith = .bNDCNTlilith
+            Opt.bNDCNTfhy = .bNDCNTfhy
+            Opt.bNDCNTQCD = .bNDCNTQCD
+            Opt.bNDCNTMM = .bNDCNTMM
+            Opt.bm3uArtistTitle = .bm3uArtistTitle
+            Opt.bfb2kAutoCheck = .bfb2kAutoCheck
+            Opt.sfb2kClassName = .sfb2kClassName
         End With
 
         ' These SHOUTcast values come from Connect, read outside its With block.
-        bSHOUTcast = Connect.bSHOUTcast
-        sSHOUTsites = Connect.sSHOUTsites
-        bSHOUTkana = Connect.bSHOUTkana
-        bSHOUTInverseFamilyName = Connect.bSHOUTInverseFamilyName
-        bSHOUTget = Connect.bSHOUTget
-        lSHOUTscrollspeed = Connect.lSHOUTscrollspeed
-        bTimeTagReadNormal = True
+        Opt.bSHOUTcast = Connect.bSHOUTcast
+        Opt.sSHOUTsites = Connect.sSHOUTsites
+        Opt.bSHOUTkana = Connect.bSHOUTkana
+        Opt.bSHOUTInverseFamilyName = Connect.bSHOUTInverseFamilyName
+        Opt.bSHOUTget = Connect.bSHOUTget
+        Opt.lSHOUTscrollspeed = Connect.lSHOUTscrollspeed
+        Opt.bTimeTagReadNormal = True
 
         ' bCompliance was set from Init at the start. ComplianceSetting runs after all the option
         ' values above are assigned.
@@ -2308,14 +2302,14 @@ Partial Public Class FormMain
 
         Dim AlbumArt_ As clsXml.clsXAlbumArt = Xml.AlbumArt
         With AlbumArt_
-            lAlbumArtIndex = .SettingIndex
-            lAlbumArtMax = .SettingMax
-            AlbumArt.Clear()
+            Opt.lAlbumArtIndex = .SettingIndex
+            Opt.lAlbumArtMax = .SettingMax
+            Opt.AlbumArt.Clear()
             ' SettingMax entries are built with 1-based keys, so each AlbumArt array needs
             ' SettingMax elements. Zero or a negative value leaves AlbumArt empty.
-            For i As Integer = 1 To lAlbumArtMax
-                AlbumArt.Add(i, New clsAlbumArtOption)
-                With AlbumArt(i)
+            For i As Integer = 1 To Opt.lAlbumArtMax
+                Opt.AlbumArt.Add(i, New clsAlbumArtOption)
+                With Opt.AlbumArt(i)
                     .sName = AlbumArt_.SettingName(i - 1)
                     .sImagePath = AlbumArt_.ImagePath(i - 1)
                     .bAmazonCoJp = AlbumArt_.AmazonCoJp(i - 1)
@@ -2375,77 +2369,77 @@ Partial Public Class FormMain
                     .bMediaMonkey = AlbumArt_.MediaMonkey(i - 1)
                 End With
             Next
-            lAlbumArtLeft = .Left
-            lAlbumArtTop = .Top
-            lAlbumArtWidth = .Width
-            lAlbumArtHeight = .Height
-            lAlbumArtSC1 = .SC1
-            lAlbumArtSC2 = .SC2
-            lAlbumArtSC3 = .SC3
-            lAlbumArtWindowState = .WindowState
-            lAlbumArtSortColumn = .SortColumn
-            sAlbumArtOuterExePath = .OuterExePath
-            sAlbumArtOuterExeCommandLine = .OuterExeCommandLine
-            bAlbumArtOuterExeSync = .OuterExeSync
-            bAlbumArtOmnibusReadByWMP = .OmnibusReadByWMP
-            bAlbumArtFirstArtist = .FirstArtist
-            bAlbumArtFixedArtist = .FixedArtist
-            bAlbumArtPrefixArtist = .PrefixArtist
+            Opt.lAlbumArtLeft = .Left
+            Opt.lAlbumArtTop = .Top
+            Opt.lAlbumArtWidth = .Width
+            Opt.lAlbumArtHeight = .Height
+            Opt.lAlbumArtSC1 = .SC1
+            Opt.lAlbumArtSC2 = .SC2
+            Opt.lAlbumArtSC3 = .SC3
+            Opt.lAlbumArtWindowState = .WindowState
+            Opt.lAlbumArtSortColumn = .SortColumn
+            Opt.sAlbumArtOuterExePath = .OuterExePath
+            Opt.sAlbumArtOuterExeCommandLine = .OuterExeCommandLine
+            Opt.bAlbumArtOuterExeSync = .OuterExeSync
+            Opt.bAlbumArtOmnibusReadByWMP = .OmnibusReadByWMP
+            Opt.bAlbumArtFirstArtist = .FirstArtist
+            Opt.bAlbumArtFixedArtist = .FixedArtist
+            Opt.bAlbumArtPrefixArtist = .PrefixArtist
             ' Exactly one artist mode ends up True. First beats Fixed, and Prefix is used only
             ' when neither is set.
-            If bAlbumArtFirstArtist = True Then
-                bAlbumArtFixedArtist = False
-                bAlbumArtPrefixArtist = False
-            ElseIf bAlbumArtFixedArtist = True Then
-                bAlbumArtFirstArtist = False
-                bAlbumArtPrefixArtist = False
+            If Opt.bAlbumArtFirstArtist = True Then
+                Opt.bAlbumArtFixedArtist = False
+                Opt.bAlbumArtPrefixArtist = False
+            ElseIf Opt.bAlbumArtFixedArtist = True Then
+                Opt.bAlbumArtFirstArtist = False
+                Opt.bAlbumArtPrefixArtist = False
             Else
-                bAlbumArtFirstArtist = False
-                bAlbumArtFixedArtist = False
-                bAlbumArtPrefixArtist = True
+                Opt.bAlbumArtFirstArtist = False
+                Opt.bAlbumArtFixedArtist = False
+                Opt.bAlbumArtPrefixArtist = True
             End If
-            sAlbumArtFixedArtistString = .FixedArtistString
-            bAlbumArtNoSearchByFixedArtistString = .NoSearchByFixedArtistString
-            bAlbumArtTitleForNoAlbum = .TitleForNoAlbum
-            sAlbumArtInfoCopy = .InfoCopy
-            bAlbumArtInfoCopyIncludeName = .InfoCopyIncludeName
-            bAlbumArtInfoCopyIncludeNoInfo = .InfoCopyIncludeNoInfo
-            bAlbumArtInfoSave = .InfoSave
+            Opt.sAlbumArtFixedArtistString = .FixedArtistString
+            Opt.bAlbumArtNoSearchByFixedArtistString = .NoSearchByFixedArtistString
+            Opt.bAlbumArtTitleForNoAlbum = .TitleForNoAlbum
+            Opt.sAlbumArtInfoCopy = .InfoCopy
+            Opt.bAlbumArtInfoCopyIncludeName = .InfoCopyIncludeName
+            Opt.bAlbumArtInfoCopyIncludeNoInfo = .InfoCopyIncludeNoInfo
+            Opt.bAlbumArtInfoSave = .InfoSave
         End With
 
         With Xml.AlbumArtPreview
-            bAlbumArtPreview = .AlbumArtPreview
-            lAlbumArtPreviewViewMode = .ViewMode
+            Opt.bAlbumArtPreview = .AlbumArtPreview
+            Opt.lAlbumArtPreviewViewMode = .ViewMode
             ' -1 maps to view mode 0.
-            If lAlbumArtPreviewViewMode = -1 Then
-                lAlbumArtPreviewViewMode = 0
+            If Opt.lAlbumArtPreviewViewMode = -1 Then
+                Opt.lAlbumArtPreviewViewMode = 0
             End If
-            lAlbumArtPreviewNextPicSec = .NextPicSec
+            Opt.lAlbumArtPreviewNextPicSec = .NextPicSec
             sDrive = GetColorCode(.BackGroundColor, "FFFFFFFF")
-            lAlbumArtPreviewBackGroundColor = Convert.ToInt32(sDrive, 16)
-            picPreview.BackColor = Color.FromArgb(lAlbumArtPreviewBackGroundColor)
-            SC4.BackColor = Color.FromArgb(lAlbumArtPreviewBackGroundColor)
+            Opt.lAlbumArtPreviewBackGroundColor = Convert.ToInt32(sDrive, 16)
+            picPreview.BackColor = Color.FromArgb(Opt.lAlbumArtPreviewBackGroundColor)
+            SC4.BackColor = Color.FromArgb(Opt.lAlbumArtPreviewBackGroundColor)
 
             Dim lPreviewPath As Integer = .PreviewPathMax
-            dAlbumArtPreviewPath.Clear()
+            Opt.dAlbumArtPreviewPath.Clear()
             ' Unlike dExtCount and NumFutaiKeyword, PreviewPathMax is a count: 3 reads
             ' PreviewPath(0) to PreviewPath(2). -1 gives the single default path, and 0 leaves the
             ' list empty.
             If lPreviewPath = -1 Then
-                dAlbumArtPreviewPath.Add(1, "%folder%\cover")
+                Opt.dAlbumArtPreviewPath.Add(1, "%folder%\cover")
             ElseIf lPreviewPath > 0 Then
                 For lC As Integer = 1 To lPreviewPath
                     sDrive = .PreviewPath(lC - 1)
                     If sDrive <> "" Then
                         ' Keys are renumbered 1..n from the current count, so skipped empty paths
                         ' leave no gaps.
-                        dAlbumArtPreviewPath.Add(dAlbumArtPreviewPath.Count + 1, sDrive)
+                        Opt.dAlbumArtPreviewPath.Add(Opt.dAlbumArtPreviewPath.Count + 1, sDrive)
                     End If
                 Next lC
             End If
-            sAlbumArtPreviewExt = .Ext
+            Opt.sAlbumArtPreviewExt = .Ext
 
-            bAlbumArtPreviewTitleForNoAlbum = .TitleForNoAlbum
+            Opt.bAlbumArtPreviewTitleForNoAlbum = .TitleForNoAlbum
             ' Called after every preview value is set, so it sees the complete preview settings.
             AlbumArtPreviewShowChange()
         End With

@@ -232,13 +232,4 @@ Partial Public Class FormMain
     Private sMultiSaveFileName As String
 
     Private MeLoc As System.Drawing.Point
-
-    ''' <summary>
-    ''' Wraps the Windows shell call that turns a byte count into short text in the user's
-    ''' locale, e.g. 1536 comes back as "1.50 KB". Long is 64-bit in VB.NET, so it matches the
-    ''' 64-bit qdw argument. Because pszBuf is passed ByRef under Ansi, the text is converted to
-    ''' and from the current ANSI code page. The API writes into that buffer, so the string
-    ''' passed must already hold at least uiBufSize characters before the call.
-    ''' </summary>
-    Private Declare Ansi Function StrFormatByteSize64A Lib "SHLWAPI.DLL" (ByVal qdw As Long, ByRef pszBuf As String, ByVal uiBufSize As Integer) As Integer
 End Class

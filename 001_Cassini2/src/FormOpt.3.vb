@@ -49,7 +49,7 @@ Partial Public Class FormOpt
                 LVI.SubItems.Add(oSite.lScore.ToString)
                 ' Pads to six characters and keeps the rightmost six, so "1.5" becomes "   1.5"; a
                 ' longer time loses its leading characters.
-                LVI.SubItems.Add(Right("      " & oSite.sTime, 6))
+                LVI.SubItems.Add(Strings.Right("      " & oSite.sTime, 6))
                 LVI.SubItems.Add("")
                 LVI.Checked = oSite.bUse
 

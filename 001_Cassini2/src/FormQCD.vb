@@ -1,6 +1,4 @@
 Public Class FormQCD
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As System.IntPtr
-    Private Declare Auto Function SendMessage Lib "user32" (ByVal hwnd As System.IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As System.IntPtr) As System.IntPtr
 
     ''' <summary>
     ''' The WM_QCD codes are offsets added to WM_USER, not message ids on their own.

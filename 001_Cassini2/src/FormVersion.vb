@@ -15,12 +15,6 @@ Public Class FormVersion
 
     Private Const URLMON_OPTION_USERAGENT As Integer = &H10000001
 
-    Private Declare Function UrlMkGetSessionOption Lib "urlmon.dll" (ByVal dwOption As Integer, _
-                                                        ByVal pBuffer As StringBuilder, _
-                                                        ByVal dwBufferLength As Integer, _
-                                                        ByRef pdwBufferLength As Integer, _
-                                                        ByVal dwReserved As Integer) As Integer
-
     Private Sub FormVersion_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         cPM.EndProcessInformation()
         Me.Dispose()

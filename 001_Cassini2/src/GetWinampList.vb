@@ -5,12 +5,6 @@ Imports System.Text
 ''' up again, and results are empty when no window is found.
 ''' </summary>
 Public Class GetWinampList
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
-    Private Declare Auto Function SendMessage Lib "user32" (ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As IntPtr
-    Private Declare Function GetWindowThreadProcessId Lib "user32" (ByVal hwnd As IntPtr, ByRef lpdwProcessId As IntPtr) As IntPtr
-    Private Declare Function OpenProcess Lib "kernel32" (ByVal dwDesiredAccess As Integer, ByVal bIneritHandle As Boolean, ByVal dwProcessId As IntPtr) As IntPtr
-    Private Declare Function ReadProcessMemory Lib "kernel32" (ByVal hProcess As IntPtr, ByVal lpBase As IntPtr, ByVal lpBuffer() As Byte, ByVal nSize As Integer, ByRef lpNumberOfBytesWritten As Integer) As Boolean
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Boolean
     Private Const PROCESS_VM_READ As Long = &H10L
     Private Const IPC_GETPLAYLISTFILE As Integer = 211
     Private Const IPC_GETPLAYLISTTITLE As Integer = 212

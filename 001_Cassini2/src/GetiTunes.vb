@@ -2,10 +2,6 @@ Imports iTunesLib
 
 Public Class GetiTunes
 
-    <System.Runtime.InteropServices.DllImport("user32", EntryPoint:="FindWindow", CharSet:=System.Runtime.InteropServices.CharSet.Auto, SetLastError:=True, ExactSpelling:=False)> _
-    Private Shared Function FindWindow(<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpClassName As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.VBByRefStr)> ByRef lpWindowName As String) As IntPtr
-    End Function
-
     ' return value = 0 : not found
     Public Function IsiTunes() As IntPtr
         Dim h As IntPtr

@@ -40,32 +40,6 @@ Public Class clsGetHuygens
     Private Const HUY_INFO_PLUGIN As Integer = 0
     Private Const HUY_GETVERSION As Integer = 0
 
-    Private Declare Auto Function FindWindow _
-       Lib "user32" ( _
-       ByVal lpClassName As String, _
-       ByVal lpWindowName As String) As IntPtr
-
-    Private Declare Auto Function SendMessage _
-        Lib "user32" ( _
-        ByVal hwnd As IntPtr, _
-        ByVal wMsg As Integer, _
-        ByVal wParam As Integer, _
-        ByVal lParam As Integer) As IntPtr
-
-    Private Declare Function GetWindowThreadProcessId _
-      Lib "user32" (ByVal hwnd As IntPtr, ByRef lpdwProcessId As IntPtr) As IntPtr
-
-    Private Declare Function OpenProcess Lib "kernel32" ( _
-                 ByVal dwDesiredAccess As Integer, _
-                 ByVal bIneritHandle As Boolean, _
-                 ByVal dwProcessId As IntPtr) As IntPtr
-
-    Private Declare Function ReadProcessMemory Lib "kernel32" ( _
-                ByVal hProcess As IntPtr, ByVal lpBase As IntPtr, ByVal lpBuffer() As Byte, ByVal nSize As Integer, _
-                ByRef lpNumberOfBytesWritten As Integer) As Boolean
-
-    Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As Boolean
-
     Private Function IsNullPtr(ByVal ptr As IntPtr) As Boolean
         IsNullPtr = ptr.Equals(IntPtr.Zero)
     End Function

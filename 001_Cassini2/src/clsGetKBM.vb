@@ -6,9 +6,6 @@ Imports NDde.Client
 ''' </summary>
 Public Class clsGetKBM
 
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As _
-    String, ByVal lpWindowName As String) As IntPtr
-
     ''' <summary>
     ''' The player path comes from the KbMedia key. The KbMIDI key is used only when the first is
     ''' missing or empty.

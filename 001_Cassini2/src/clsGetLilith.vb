@@ -7,9 +7,6 @@ Imports NDde.Client
 ''' </summary>
 Public Class clsGetLilith
 
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As _
-    String, ByVal lpWindowName As String) As IntPtr
-
     ''' <summary>
     ''' Side effect: sets bULilith, which selects the DDE service name and the reply encoding. It
     ''' must run before a client is created or a reply is decoded. Lilith is checked first.

@@ -14,12 +14,6 @@ Imports System.Text.RegularExpressions
 ''' </summary>
 Public Class clsGetMediaMonkey
 
-    ' API calls to read Winamp window
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
-    <DllImport("user32", CharSet:=CharSet.Auto)>
-    Private Shared Function GetWindowText(ByVal hWnd As IntPtr, ByVal lpString As StringBuilder, ByVal nMaxCount As Integer) As Integer
-    End Function
-
 #Region "Private Functions"
     Public Function IsMediaMonkey() As Boolean
         Dim ProcessAry() As Process = Process.GetProcessesByName("MediaMonkey")

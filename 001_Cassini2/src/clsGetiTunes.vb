@@ -5,9 +5,6 @@
 ''' </summary>
 Public Class clsGetiTunes
 
-    Private Declare Auto Function FindWindow Lib "user32" (ByVal lpClassName As _
-    String, ByVal lpWindowName As String) As IntPtr
-
     ''' <summary>
     ''' Setting itnSec to -1 makes the next position read restart its millisecond timer, instead of
     ''' adding time that elapsed on an older second.

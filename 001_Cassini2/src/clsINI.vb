@@ -13,16 +13,6 @@ Public Class clsINI
 #End Region
 
 #Region "API Declarations"
-    Private Declare Auto Function GetPrivateProfileString Lib _
-  "KERNEL32.DLL" (ByVal lpAppName As String, ByVal lpKeyName As String, _
-  ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, _
-  ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    ''' <summary>
-    ''' Declared without Auto, so strings are marshalled as ANSI, while the two readers use Auto.
-    ''' </summary>
-    Private Declare Function WritePrivateProfileString Lib _
-  "KERNEL32.DLL" (ByVal lpAppName As String, ByVal lpKeyName As String, _
-  ByVal lpString As String, ByVal lpFileName As String) As Integer
     Private Declare Auto Function GetPrivateProfileInt Lib "KERNEL32.DLL" (ByVal lpAppName As String, ByVal lpKeyName As String, _
    ByVal nDefault As Integer, ByVal lpFileName As String) As Integer
 #End Region

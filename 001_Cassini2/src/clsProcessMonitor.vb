@@ -6,26 +6,6 @@ Imports System.Runtime.InteropServices
 ''' </summary>
 Public Class clsProcessMonitor
     Private Delegate Function EnumerateWindowsCallback(ByVal hWnd As IntPtr, ByVal lParam As Integer) As Integer
-    <DllImport("user32", EntryPoint:="EnumWindows")> _
-    Private Shared Function EnumWindows(ByVal lpEnumFunc As EnumerateWindowsCallback, ByVal lParam As Integer) As Integer
-    End Function
-
-    Private Declare Function xGetClassName Lib "User32.DLL" Alias "GetClassNameA" _
-                                          (ByVal hwnd As IntPtr, _
-                                           ByVal lpClassName As System.Text.StringBuilder, _
-                                           ByVal nMaxCount As Integer) As Integer
-    ''' <summary>
-    ''' Returns the thread ID. The process ID comes back through the ByRef argument.
-    ''' </summary>
-    Public Declare Function GetWindowThreadProcessId Lib "user32.dll" _
-                            (ByVal hWnd As IntPtr, _
-                             ByRef lpdwProcessID As Integer) As Integer
-
-    <DllImport("user32", EntryPoint:="GetWindowText", CharSet:=CharSet.Auto)> _
-    Private Shared Function GetWindowText(ByVal hWnd As IntPtr, _
-       ByVal lpString As System.Text.StringBuilder, _
-       ByVal nMaxCount As Integer) As Integer
-    End Function
 
 
     ''' <summary>

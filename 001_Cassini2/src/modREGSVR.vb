@@ -6,8 +6,6 @@ Imports VB = Microsoft.VisualBasic
 ''' entry point, executables through a command-line switch.
 ''' </summary>
 Module modREGSVR
-      Private Declare Function GetProcAddress Lib "kernel32" (ByVal hModule As IntPtr, ByVal lpProcName As String) As IntPtr
-      Private Declare Function LoadLibrary Lib "kernel32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As IntPtr
       Private Declare Function CreateThread Lib "kernel32" (ByVal lpThreadAttributes As IntPtr, ByVal dwStackSize As IntPtr, ByVal lpStartAddress As IntPtr, ByVal lpParameter As IntPtr, ByVal dwCreationFlags As IntPtr, ByVal lpThreadId As IntPtr) As IntPtr
       Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As IntPtr) As IntPtr
       Private Declare Function GetExitCodeThread Lib "kernel32" (ByVal hThread As IntPtr, ByVal lpExitCode As IntPtr) As IntPtr

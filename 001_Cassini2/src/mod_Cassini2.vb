@@ -496,3 +496,176 @@ Public Class clsMediaMonkey
         Return bReturn
     End Function
 End Class
+
+''' <summary>
+''' Program-wide state shared by the forms and classes: the options (Opt), the command line,
+''' the running flags and versions, and a few helpers.
+''' </summary>
+Public Module mod_Cassini2
+
+    '歌詞ファイル名 (Opt.lLyricsFileName, cmbLyricsFileName の順)
+    Public Enum eLyricsFileName
+        same = 0            'オーディオファイル名に準拠
+        titleOnly = 1       'タイトル
+        artistAndTitle = 2  '「アーティスト - タイトル」
+        custom = 3          'オプション設定 (sLyricsFileNameFormat)
+    End Enum
+
+    '英数字の全角半角変換 (Opt.lReplaceAlphabet, rdoReplaceAlphabet0..2)
+    Public Enum ReplaceAlphabetMode
+        ramNone = 0         '変換しない
+        ramNarrow = 1       '全角 -> 半角
+        ramWide = 2         '半角 -> 全角
+    End Enum
+
+    '上書き確認 (Opt.lOverWriteAnnounce, cmbOverWriteAnnounce の順)
+    Public Enum OverWriteAnnounceMode
+        owaAlways = 0       '毎回確認する
+        owaOnce = 1         '起動中に一度だけ確認する
+        owaNone = 2         '確認しない
+    End Enum
+
+    'アルバムアートプレビュー (Opt.lAlbumArtPreviewViewMode)
+    Public Enum PreviewMode
+        Expand = 0          '画像がなくても常に表示 (rdoPicPreviewAlways)
+        Hide = 1            '画像がなければ隠す (rdoPicPreviewHide)
+    End Enum
+
+    Public Opt As New clsOpt
+    Public CmdLine As New clsCmdLine
+    Public cNavi As New clsNavi
+    Public cSesUS As New clsUtasukiSession
+    Public cLyricz As New clsLyricz
+    Public cADTest As clsAlbumData
+
+    Public bSearching As Boolean = False
+    Public bAddList As Boolean = False
+    Public bMultiSelectMode As Boolean = False
+    Public bSpecialSearchMode As Boolean = False
+    Public bShoutCast As Boolean = False
+    Public bEditedTimeTag As Boolean = False
+    Public bShowWizard As Boolean = False
+    Public bShowCheckNewVersion As Boolean = False
+    Public bFirstViewMode As Boolean = False
+    ''' <summary>
+    ''' Default of Opt.bCompliance when the settings hold no Compliance value. No save code
+    ''' writes that value back, so this default is what the program runs with: saving lyrics is
+    ''' refused ("法令遵守のため、保存機能はなくなりました。").
+    ''' </summary>
+    Public bBasicCompliance As Boolean = True
+    Public bDEBUGMODE As Boolean = False
+    Public bDEBUGRESULT As Boolean = False
+    Public bDEBUGRESULTLyrics As Boolean = False
+    Public bWheeled As Boolean = False
+    Public modbPetitGet As Boolean = False
+
+    Public iWheeledTime As Integer = 0
+    Public iWheeledTop As Integer = 0
+    Public itnMS As Integer = 0
+    Public itnSec As Integer = -1
+    Public itnNow As Integer = 0
+    Public lSiteMax As Integer
+
+    ''' <summary>
+    ''' Versions are "major.minorbuildrevision" of the file version, e.g. 2.9.7.0 gives "2.970";
+    ''' ver.txt holds the same digits without the dot ("2970"). "0" in sOldCasVer means no
+    ''' earlier run.
+    ''' </summary>
+    Public sOldCasVer As String = "0"
+    Public sNewCasVer As String = "0"
+    Public sCheckedCasVer As String = ""
+    Public sCassiniVer As String = "2.970"
+    Public smp3infpVer As String = ""
+    Public sWMPVer As String = ""
+    Public sEditedLyrics As String = ""
+    Public sAssociatedSong As String = ""
+    Public modsPetitHTML As String = ""
+    Public modsPetitURL As String = ""
+    Public modsUtasukiID As String = ""
+    Public modsUtasukiPass As String = ""
+
+    '置換文字列 (置換前, 置換後)
+    Public dStrReplace As New Dictionary(Of String, String)
+
+    ''' <summary>
+    ''' Strips tags, decodes HTML entities, deletes CR, LF and tabs and trims the ends, as the
+    ''' private TrimF of clsSearchLyrics does.
+    ''' </summary>
+    Public Function TrimF(ByVal S As String) As String
+        S = System.Text.RegularExpressions.Regex.Replace(S, "<[^<]*>", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        S = HttpUtility.HtmlDecode(S)
+
+        S = Replace(S, vbCr, "")
+        S = Replace(S, vbLf, "")
+        S = Replace(S, vbTab, "")
+        Return Trim(S)
+    End Function
+
+    ''' <summary>
+    ''' Reads the stored replacement table: records of URL-encoded (UTF-8) old text, %09, new
+    ''' text, each ended by %0d. Records without %09 or with empty old text are skipped; for a
+    ''' repeated old text the first record wins.
+    ''' </summary>
+    Public Function ReplaceStringOpt2Dic(ByVal S As String) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For Each sRecord As String In Split(S, "%0d")
+            Dim sPair() As String = Split(sRecord, "%09", 2)
+            If sPair.Length = 2 Then
+                Dim sOld As String = HttpUtility.UrlDecode(sPair(0))
+                If sOld <> "" AndAlso Not d.ContainsKey(sOld) Then d.Add(sOld, HttpUtility.UrlDecode(sPair(1)))
+            End If
+        Next
+        Return d
+    End Function
+
+    ''' <summary>
+    ''' Writes the replacement table in the form ReplaceStringOpt2Dic reads.
+    ''' </summary>
+    Public Function ReplaceStringDic2Opt(ByVal d As Dictionary(Of String, String)) As String
+        Dim sb As New System.Text.StringBuilder
+        For Each sOld As String In d.Keys
+            sb.Append(HttpUtility.UrlEncode(sOld)).Append("%09").Append(HttpUtility.UrlEncode(d(sOld))).Append("%0d")
+        Next
+        Return sb.ToString
+    End Function
+
+    ''' <summary>
+    ''' Shows the file's properties (name, folder, size, times, attributes) in a message box
+    ''' owned by the window hWnd. Nothing is shown for a file that does not exist.
+    ''' </summary>
+    Public Sub FileProperty(ByVal hWnd As IntPtr, ByVal sFile As String)
+        If File.Exists(sFile) = False Then Exit Sub
+        Dim fi As New FileInfo(sFile)
+        Dim S As String = "名前: " & fi.Name & vbCrLf & _
+            "場所: " & fi.DirectoryName & vbCrLf & _
+            "サイズ: " & Format(fi.Length, "#,0") & " バイト" & vbCrLf & _
+            "作成日時: " & fi.CreationTime.ToString & vbCrLf & _
+            "更新日時: " & fi.LastWriteTime.ToString & vbCrLf & _
+            "アクセス日時: " & fi.LastAccessTime.ToString & vbCrLf & _
+            "属性: " & fi.Attributes.ToString
+        MessageBox.Show(Control.FromHandle(hWnd), S, fi.Name & " のプロパティ", MessageBoxButtons.OK, MessageBoxIcon.Information)
+    End Sub
+
+End Module
+
+Namespace AlbumArt
+    Public Class AllAuto
+        '全自動検索で次のサイトへ進む条件 (clsAlbumArtOption.iNextMode, rdoNextAt*)
+        Public Enum NextMode
+            amAlways = 0        '常に次へ
+            amUnperfect = 1     '完全一致がなければ次へ
+            amNone = 2          '見つからなければ次へ
+        End Enum
+    End Class
+End Namespace
+
+Public Class FormAlbumArtDownload
+    'LVWeb の列番号 (Opt.lAlbumArtSortColumn, SetLVWebSubItems の順)
+    Public Enum ColumnHeaderNo
+        Album = 1
+        Artist = 2
+        Priority = 3
+        ReleaseDate = 4
+        Size = 5
+    End Enum
+End Class

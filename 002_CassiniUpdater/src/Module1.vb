@@ -2,16 +2,6 @@ Imports System.IO
 
 Module Module1
 
-    ''' <summary>
-    ''' ShellExcute関数をシンプルに定義
-    ''' </summary>
-    Private Declare Ansi Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" _
-            (ByVal hwnd As IntPtr, _
-            ByVal lpOperation As String, _
-            ByVal lpFile As String, _
-            ByVal lpParameters As String, _
-            ByVal lpDirectory As String, _
-            ByVal nShowCmd As Integer) As Integer
 
 
     ''' <summary>

@@ -1,0 +1,39 @@
+' Starts the stand-in web server (stubs/WebServer) for the tests and points the web classes at it.
+Public Class StubServer
+    Implements IDisposable
+
+    Public Shared ReadOnly Root As String = FindRoot()
+    Public ReadOnly Port As Integer
+    Private ReadOnly proc As Process
+
+    Private Shared Function FindRoot() As String
+        Dim d As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(d, "stubs"))
+            d = Path.GetDirectoryName(d.TrimEnd("/"c))
+        Loop
+        Return d
+    End Function
+
+    Public Sub New()
+        Dim l As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
+        l.Start()
+        Port = CType(l.LocalEndpoint, System.Net.IPEndPoint).Port
+        l.Stop()
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Root, "stubs/WebServer/bin/Debug/net48/WebServer.exe") & """ " & Port)
+        psi.UseShellExecute = False
+        psi.RedirectStandardOutput = True
+        proc = Process.Start(psi)
+        proc.StandardOutput.ReadLine()
+        System.Net.WebRequest.DefaultWebProxy = New System.Net.WebProxy("127.0.0.1", Port)
+    End Sub
+
+    Public ReadOnly Property ProxyUrl As String
+        Get
+            Return "http://127.0.0.1:" & Port & "/"
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not proc.HasExited Then proc.Kill()
+    End Sub
+End Class
