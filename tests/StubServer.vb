@@ -14,7 +14,7 @@ Public Class StubServer
         Return d
     End Function
 
-    Public Sub New()
+    Public Sub New(Optional ByVal sData As String = Nothing)
         Dim l As New System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0)
         l.Start()
         Port = CType(l.LocalEndpoint, System.Net.IPEndPoint).Port
@@ -22,6 +22,7 @@ Public Class StubServer
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(Root, "stubs/WebServer/bin/Debug/net48/WebServer.exe") & """ " & Port)
         psi.UseShellExecute = False
         psi.RedirectStandardOutput = True
+        If sData IsNot Nothing Then psi.EnvironmentVariables("WEBSERVER_DATA") = sData
         proc = Process.Start(psi)
         proc.StandardOutput.ReadLine()
         System.Net.WebRequest.DefaultWebProxy = New System.Net.WebProxy("127.0.0.1", Port)

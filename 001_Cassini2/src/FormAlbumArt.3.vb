@@ -670,4 +670,218 @@ Partial Public Class FormAlbumArt
         downloadClient.DownloadStringAsync(Url)
     End Sub
 
+    '--- Analize AlbumArt.org -------------------------------------------------------------------------
+    ' Reads the result page in sDCResult: one <li class="result"> per album with the detail link
+    ' (index_detail.php?asin=...), the thumbnail, title, "by artist" and the "large" image link.
+    Private Sub AnalizeAAOrg(ByRef cAD As clsAlbumData)
+        Dim sRe As String = "<li class=""result"">(.*?)</li>"
+        For Each m As RegularExpressions.Match In RegularExpressions.Regex.Matches(sDCResult, sRe, RegularExpressions.RegexOptions.Singleline)
+            If bCancelSearch = True Then Exit For
+            Dim s As String = m.Groups(1).Value
+            Dim C As New clsAlbumSearchResult
+            C.Site = "AlbumArt.org"
+            C.DetailPageURL = HtmlDecode(GetMatch(s, "<a href=""([^""]*index_detail\.php[^""]*)"""))
+            C.ASIN = GetMatch(C.DetailPageURL, "asin=([^&]+)")
+            C.SmallImageUrl = HtmlDecode(GetMatch(s, "<img src=""([^""]+)"""))
+            C.MinImageUrl = C.SmallImageUrl
+            C.Title = HtmlDecode(GetMatch(s, "<span class=""title"">(.*?)</span>"))
+            C.Artist = HtmlDecode(GetMatch(s, "<span class=""artist"">by (.*?)</span>"))
+            C.LargeImageUrl = HtmlDecode(GetMatch(s, "<a class=""large"" href=""([^""]+)"""))
+            C.MaxImageUrl = C.LargeImageUrl
+            AddAlbumResult(cAD, C)
+        Next
+        EndAddAlbumResult()
+    End Sub
+    '--- Analize Google -------------------------------------------------------------------------------
+    ' Reads the image result page: each image is a link to /imgres?imgurl=...&imgrefurl=...&h=...&w=...
+    ' around its thumbnail, followed by the page title ("album / artist"). The imgres address is the
+    ' result's page (one per image), imgurl the image.
+    Private Sub AnalizeGoogle(ByRef cAD As clsAlbumData)
+        Dim sRe As String = "<a href=""(/imgres\?[^""]+)""><img src=""([^""]+)""[^>]*></a><br><span class=""t"">(.*?)</span>"
+        For Each m As RegularExpressions.Match In RegularExpressions.Regex.Matches(sDCResult, sRe, RegularExpressions.RegexOptions.Singleline)
+            If bCancelSearch = True Then Exit For
+            Dim sHref As String = HtmlDecode(m.Groups(1).Value)
+            Dim nv As Collections.Specialized.NameValueCollection = ParseQueryString(sHref.Substring(sHref.IndexOf("?") + 1))
+            Dim C As New clsAlbumSearchResult
+            C.Site = "google"
+            C.DetailPageURL = "http://images.google.co.jp" & sHref
+            C.SmallImageUrl = HtmlDecode(m.Groups(2).Value)
+            C.MinImageUrl = C.SmallImageUrl
+            C.MaxImageUrl = nv("imgurl")
+            C.LargeImageUrl = C.MaxImageUrl
+            ' The page title is "album / artist"; without the separator it is all album.
+            Dim sT As String = RegularExpressions.Regex.Replace(HtmlDecode(m.Groups(3).Value), "<[^>]*>", "")
+            Dim i As Integer = sT.IndexOf(" / ")
+            If i >= 0 Then
+                C.Title = sT.Substring(0, i)
+                C.Artist = sT.Substring(i + 3)
+            Else
+                C.Title = sT
+                C.Artist = ""
+            End If
+            AddAlbumResult(cAD, C)
+        Next
+        EndAddAlbumResult()
+    End Sub
+    '--- Analize Tower --------------------------------------------------------------------------------
+    ' Reads the result page: one <div class="item"> per item with the item link, thumbnail, title,
+    ' artist, format, release date (yyyy/MM/dd), label, price, JAN and the "large" image link.
+    Private Sub AnalizeTower(ByRef cAD As clsAlbumData)
+        Dim sRe As String = "<div class=""item"">(.*?)<!-- /item -->"
+        For Each m As RegularExpressions.Match In RegularExpressions.Regex.Matches(sDCResult, sRe, RegularExpressions.RegexOptions.Singleline)
+            If bCancelSearch = True Then Exit For
+            Dim s As String = m.Groups(1).Value
+            Dim C As New clsAlbumSearchResult
+            C.Site = "タワレコ"
+            C.DetailPageURL = HtmlDecode(GetMatch(s, "<p class=""title""><a href=""([^""]+)"""))
+            C.Title = HtmlDecode(GetMatch(s, "<p class=""title""><a [^>]*>(.*?)</a>"))
+            C.Artist = HtmlDecode(GetMatch(s, "<p class=""artist""><a [^>]*>(.*?)</a>"))
+            C.Format = HtmlDecode(GetMatch(s, "<p class=""format"">(.*?)</p>"))
+            C.Binding = C.Format
+            C.ReleaseDate = RegularExpressions.Regex.Replace(GetMatch(s, "<p class=""date"">発売日：(.*?)</p>"), "^([0-9]{4})/([0-9]{2})/([0-9]{2})$", "$1-$2-$3")
+            C.Label = HtmlDecode(GetMatch(s, "<p class=""label"">(.*?)</p>"))
+            C.FormattedPrice = HtmlDecode(GetMatch(s, "<p class=""price"">(.*?)</p>"))
+            C.EAN = GetMatch(s, "<p class=""jan"">JAN：(.*?)</p>")
+            C.SmallImageUrl = HtmlDecode(GetMatch(s, "<img src=""([^""]+)"""))
+            C.MinImageUrl = C.SmallImageUrl
+            C.LargeImageUrl = HtmlDecode(GetMatch(s, "<a class=""large"" href=""([^""]+)"""))
+            C.MaxImageUrl = C.LargeImageUrl
+            AddAlbumResult(cAD, C)
+        Next
+        EndAddAlbumResult()
+    End Sub
+    '--- Analize HMV ----------------------------------------------------------------------------------
+    ' Reads the result page (decoded from Shift_JIS): one <table class="item"> per item with the
+    ' product link, thumbnail, title, artist, "format / label / 発売日 yyyy年MM月dd日", price and the
+    ' "zoom" image link.
+    Private Sub AnalizeHMV(ByRef cAD As clsAlbumData)
+        Dim sRe As String = "<table class=""item"">(.*?)</table>"
+        For Each m As RegularExpressions.Match In RegularExpressions.Regex.Matches(sDCResult, sRe, RegularExpressions.RegexOptions.Singleline)
+            If bCancelSearch = True Then Exit For
+            Dim s As String = m.Groups(1).Value
+            Dim C As New clsAlbumSearchResult
+            C.Site = "HMV"
+            C.DetailPageURL = HtmlDecode(GetMatch(s, "<a class=""title"" href=""([^""]+)"""))
+            C.Title = HtmlDecode(GetMatch(s, "<a class=""title"" [^>]*>(.*?)</a>"))
+            C.Artist = HtmlDecode(GetMatch(s, "<a class=""artist"" [^>]*>(.*?)</a>"))
+            Dim sSpec() As String = Split(HtmlDecode(GetMatch(s, "<span class=""spec"">(.*?)</span>")), " / ")
+            If sSpec.Length = 3 Then
+                C.Format = sSpec(0)
+                C.Binding = C.Format
+                C.Label = sSpec(1)
+                C.ReleaseDate = RegularExpressions.Regex.Replace(sSpec(2), "^発売日 ([0-9]{4})年([0-9]{2})月([0-9]{2})日$", "$1-$2-$3")
+            End If
+            C.FormattedPrice = HtmlDecode(GetMatch(s, "<span class=""price"">(.*?)</span>"))
+            C.SmallImageUrl = HtmlDecode(GetMatch(s, "<img src=""([^""]+)"""))
+            C.MinImageUrl = C.SmallImageUrl
+            C.LargeImageUrl = HtmlDecode(GetMatch(s, "<a class=""zoom"" href=""([^""]+)"""))
+            C.MaxImageUrl = C.LargeImageUrl
+            AddAlbumResult(cAD, C)
+        Next
+        EndAddAlbumResult()
+    End Sub
+    '--- Analize XML (Amazon) -------------------------------------------------------------------------
+    ' Reads one page of the Amazon ItemSearch answer (ResponseGroup Medium). Returns True while
+    ' items came and further pages remain.
+    Private Function AnalizeXML(ByRef cAD As clsAlbumData, ByVal iPage As Integer, ByVal sSufix As String) As Boolean
+        Dim xd As New Xml.XmlDocument
+        Try
+            xd.LoadXml(sDCResult)
+        Catch ex As Exception
+            Return False
+        End Try
+        cAD.iTotalResults = Val(XmlText(xd.DocumentElement, "Items/TotalResults"))
+        cAD.iTotalPages = Val(XmlText(xd.DocumentElement, "Items/TotalPages"))
+        Dim iItems As Integer = 0
+        For Each xItem As Xml.XmlNode In xd.SelectNodes("//*[local-name()='Item']")
+            If bCancelSearch = True Then Exit For
+            iItems += 1
+            Dim C As New clsAlbumSearchResult
+            C.Site = "amazon." & sSufix
+            C.ASIN = XmlText(xItem, "ASIN")
+            C.DetailPageURL = XmlText(xItem, "DetailPageURL")
+            C.SwatchImageUrl = XmlText(xItem, "ImageSets/ImageSet/SwatchImage/URL")
+            C.SwatchImageSize = XmlSize(xItem, "ImageSets/ImageSet/SwatchImage")
+            C.SmallImageUrl = XmlText(xItem, "SmallImage/URL")
+            C.SmallImageSize = XmlSize(xItem, "SmallImage")
+            C.MediumImageUrl = XmlText(xItem, "MediumImage/URL")
+            C.MediumImageSize = XmlSize(xItem, "MediumImage")
+            C.LargeImageUrl = XmlText(xItem, "LargeImage/URL")
+            C.LargeImageSize = XmlSize(xItem, "LargeImage")
+            C.Artist = XmlText(xItem, "ItemAttributes/Artist")
+            C.Binding = XmlText(xItem, "ItemAttributes/Binding")
+            C.EAN = XmlText(xItem, "ItemAttributes/EAN")
+            C.Label = XmlText(xItem, "ItemAttributes/Label")
+            C.FormattedPrice = XmlText(xItem, "ItemAttributes/ListPrice/FormattedPrice")
+            C.NumberOfDiscs = XmlText(xItem, "ItemAttributes/NumberOfDiscs")
+            C.ReleaseDate = XmlText(xItem, "ItemAttributes/ReleaseDate")
+            C.RunningTime = XmlText(xItem, "ItemAttributes/RunningTime")
+            C.Title = XmlText(xItem, "ItemAttributes/Title")
+            C.Format = XmlText(xItem, "ItemAttributes/Format")
+            ' The smallest and the largest image the item has.
+            For Each u As String In New String() {C.SwatchImageUrl, C.SmallImageUrl, C.MediumImageUrl, C.LargeImageUrl}
+                If u > "" Then
+                    If C.MinImageUrl = "" Then C.MinImageUrl = u
+                    C.MaxImageUrl = u
+                End If
+            Next
+            AddAlbumResult(cAD, C)
+        Next
+        EndAddAlbumResult()
+        Return iItems > 0 AndAlso iPage < cAD.iTotalPages
+    End Function
+    ' Inner text of the first node on the path (element names without namespace), or "".
+    Private Function XmlText(ByVal xn As Xml.XmlNode, ByVal sPath As String) As String
+        Dim sX As String = "./*[local-name()='" & Replace(sPath, "/", "']/*[local-name()='") & "']"
+        Dim x As Xml.XmlNode = xn.SelectSingleNode(sX)
+        If x Is Nothing Then Return ""
+        Return x.InnerText
+    End Function
+    Private Function XmlSize(ByVal xn As Xml.XmlNode, ByVal sPath As String) As Size
+        Return New Size(Val(XmlText(xn, sPath & "/Width")), Val(XmlText(xn, sPath & "/Height")))
+    End Function
+    ' First group of the first match, or "".
+    Private Function GetMatch(ByVal s As String, ByVal sRe As String) As String
+        Return RegularExpressions.Regex.Match(s, sRe, RegularExpressions.RegexOptions.Singleline).Groups(1).Value
+    End Function
+    '--- Add a result ---------------------------------------------------------------------------------
+    ' Fetches the largest image (through http_proxy, as the other image downloads), takes its size
+    ' and thumbnail, scores the result and adds it to cAD.dResult and to LVWeb as ViewLVWeb does.
+    ' A result whose page is already listed is skipped. The first perfect match becomes sFoundPerfect.
+    Private Sub AddAlbumResult(ByRef cAD As clsAlbumData, ByVal C As clsAlbumSearchResult)
+        If C.DetailPageURL = "" OrElse cAD.dResult.ContainsKey(C.DetailPageURL) Then Return
+        If C.MaxImageUrl > "" Then
+            Dim img As Image = downloadImage(C.MaxImageUrl)
+            If img IsNot Nothing Then
+                C.bImageFound = True
+                C.MaxImageSize = img.Size
+                C.thumbImage = createThumbnail(img, thumbWidth, thumbHeight)
+                img.Dispose()
+            End If
+        End If
+        C.iPoint = CalcPoint(C, cAD)
+        If C.iPoint = 999999 AndAlso (cAD.sFoundPerfect = "" OrElse Not cAD.dResult.ContainsKey(cAD.sFoundPerfect)) Then
+            cAD.sFoundPerfect = C.DetailPageURL
+        End If
+        cAD.dResult.Add(C.DetailPageURL, C)
+
+        listViewItemSorter.Cancel = True
+        Dim Itm As ListViewItem = LVWeb.Items.Add(C.Title & " / " & C.Artist)
+        If C.iPoint = 999999 Then
+            Itm.Font = New System.Drawing.Font(Itm.Font.FontFamily, Itm.Font.Size, System.Drawing.FontStyle.Bold)
+        End If
+        SetLVWebSubItems(Itm, C)
+        If C.bImageFound Then
+            imgList.Images.Add(C.thumbImage)
+            Itm.ImageIndex = imgList.Images.Count - 1
+        Else
+            Itm.ImageIndex = 0
+        End If
+        Application.DoEvents()
+    End Sub
+    Private Sub EndAddAlbumResult()
+        listViewItemSorter.Cancel = False
+        LVWeb.Sort()
+    End Sub
+
 End Class

@@ -11,7 +11,7 @@ Partial Public Class FormOpt
         Me.Close()
     End Sub
 
-    Private Sub FormOpt_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub FormOpt_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Me.Dispose()
     End Sub
 #End Region

@@ -54,7 +54,7 @@ Partial Class FormOpt
         End If
     End Sub
 
-    Private Sub FormOpt_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FormOpt_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.LoadFromOpt()
         With Me

@@ -7,7 +7,6 @@ Imports System.Runtime.InteropServices
 Public Class clsProcessMonitor
     Private Delegate Function EnumerateWindowsCallback(ByVal hWnd As IntPtr, ByVal lParam As Integer) As Integer
 
-
     ''' <summary>
     ''' Zero means the player has not yet been found by this instance. These fields are never reset,
     ''' so each player is recorded at most once per instance.

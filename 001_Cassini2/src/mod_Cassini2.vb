@@ -565,6 +565,8 @@ Public Module mod_Cassini2
     Public itnSec As Integer = -1
     Public itnNow As Integer = 0
     Public lSiteMax As Integer
+    '演奏中の Winamp 系ウィンドウ (clsGetWinamp.EnumerateWindows が見つける)
+    Public ipWinamp As IntPtr = IntPtr.Zero
 
     ''' <summary>
     ''' Versions are "major.minorbuildrevision" of the file version, e.g. 2.9.7.0 gives "2.970";

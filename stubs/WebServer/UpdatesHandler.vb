@@ -3,8 +3,8 @@
 ' cardcode2.txt are static files under data/updates.example/. This handler answers
 ' /dl/downc.cgi?<ver>a with a zip built on request that holds the installer stand-in
 ' (stubs/Installer) as cassini<ver>a.EXE, as the updater unzips and starts it.
-'   WEBSERVER_INSTALLER  the installer stand-in's exe
-'                        (default: <this exe>/../../../../Installer/bin/Debug/net48/Installer.exe)
+'   WEBSERVER_INSTALLER  the installer stand-in's exe (default: Installer.exe beside this exe,
+'                        which the build copies there through the project reference)
 Imports System.Text.RegularExpressions
 Imports ICSharpCode.SharpZipLib.Zip
 
@@ -22,7 +22,7 @@ Public Class UpdatesHandler
         If Not Regex.IsMatch(req.Query, "^[0-9]+a?$") Then Return Response.NotFound(req)
 
         Dim sExe As String = Environment.GetEnvironmentVariable("WEBSERVER_INSTALLER")
-        If String.IsNullOrEmpty(sExe) Then sExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "Installer", "bin", "Debug", "net48", "Installer.exe")
+        If String.IsNullOrEmpty(sExe) Then sExe = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Installer.exe")
         sExe = Path.GetFullPath(sExe)
         If Not File.Exists(sExe) Then Return Response.Text(500, "installer stand-in not built: " & sExe & vbLf)
 

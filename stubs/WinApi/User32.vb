@@ -47,6 +47,11 @@ Public Module modUser32
         Return SendMessage(hwnd, wMsg, wParam, lParam.ToInt32())
     End Function
 
+    ' A window handle as wParam (FormJetAudio passes its own).
+    Public Function SendMessage(ByVal hwnd As IntPtr, ByVal wMsg As Integer, ByVal wParam As IntPtr, ByVal lParam As Integer) As IntPtr
+        Return SendMessage(hwnd, wMsg, wParam.ToInt32(), lParam)
+    End Function
+
     ' Copies at most nMaxCount - 1 characters and returns how many were copied.
     Private Function CopyText(ByVal s As String, ByVal sb As StringBuilder, ByVal nMaxCount As Integer) As Integer
         sb.Length = 0
