@@ -1,0 +1,96 @@
+' Stand-in for the Windows shell's automation library (Shell32: Shell.Application, Folder,
+' FolderItem), which Cassini2 uses to read song details the way Explorer's columns show them.
+' Windows only, so here the details are read from the song file with TagLibSharp. The columns
+' are numbered as in Windows XP's Explorer and named as in its Japanese edition, so that the
+' program finds them by header name (GetDetailsOf with no item):
+'   9 作成者 (album artist), 10 タイトル, 16 アーティスト, 17 アルバムのタイトル, 19 トラック番号
+Imports System.Runtime.InteropServices
+
+Namespace Shell32
+
+    Public Interface Shell
+        Function [NameSpace](ByVal vDir As Object) As Folder
+    End Interface
+
+    <ProgId("Shell.Application")>
+    Public Class ShellClass
+        Implements Shell
+
+        ' Nothing for a folder that does not exist, as the shell answers. A drive root such as
+        ' C:\ stands for this machine's root folder.
+        Public Function [NameSpace](ByVal vDir As Object) As Folder Implements Shell.NameSpace
+            Dim sDir As String = CStr(vDir)
+            If sDir Like "[A-Za-z]:" OrElse sDir Like "[A-Za-z]:\" Then sDir = Path.GetPathRoot(Environment.CurrentDirectory)
+            If Not Directory.Exists(sDir) Then Return Nothing
+            Return New Folder(sDir)
+        End Function
+    End Class
+
+    Public Class Folder
+
+        Private ReadOnly sDir As String
+
+        Friend Sub New(ByVal sDir As String)
+            Me.sDir = sDir
+        End Sub
+
+        ' Nothing when the folder holds no such file.
+        Public Function ParseName(ByVal bName As String) As FolderItem
+            Dim sPath As String = Path.Combine(sDir, bName)
+            If Not File.Exists(sPath) AndAlso Not Directory.Exists(sPath) Then Return Nothing
+            Return New FolderItem(sPath)
+        End Function
+
+        ' With no item: the column's header name. With an item: the column's value for it, ""
+        ' when the file has none or is not a song TagLib reads.
+        Public Function GetDetailsOf(ByVal vItem As Object, ByVal iColumn As Integer) As String
+            If vItem Is Nothing Then
+                Select Case iColumn
+                    Case 9 : Return "作成者"
+                    Case 10 : Return "タイトル"
+                    Case 16 : Return "アーティスト"
+                    Case 17 : Return "アルバムのタイトル"
+                    Case 19 : Return "トラック番号"
+                End Select
+                Return ""
+            End If
+            Select Case iColumn
+                Case 9, 10, 16, 17, 19
+                Case Else
+                    Return ""
+            End Select
+            Dim t As TagLib.Tag
+            Try
+                Using f As TagLib.File = TagLib.File.Create(CType(vItem, FolderItem).Path)
+                    t = f.Tag
+                End Using
+            Catch ex As Exception
+                Return ""
+            End Try
+            Select Case iColumn
+                Case 9 : Return If(t.JoinedAlbumArtists, "")
+                Case 10 : Return If(t.Title, "")
+                Case 16 : Return If(t.JoinedPerformers, "")
+                Case 17 : Return If(t.Album, "")
+                Case 19 : Return If(t.Track > 0, t.Track.ToString, "")
+            End Select
+            Return ""
+        End Function
+    End Class
+
+    Public Class FolderItem
+
+        Private ReadOnly sPath As String
+
+        Friend Sub New(ByVal sPath As String)
+            Me.sPath = sPath
+        End Sub
+
+        Public ReadOnly Property Path As String
+            Get
+                Return sPath
+            End Get
+        End Property
+    End Class
+
+End Namespace
