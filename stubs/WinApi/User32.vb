@@ -1,7 +1,7 @@
 ' Stand-in for user32.dll (Windows only): the window functions the programs declare to find and
 ' query the windows of running players. No Windows program runs on this machine, so the only
-' top-level window there can be is the stand-in Winamp (WinampWindow.vb), which exists while the
-' file named by WINAMP_STANDIN_FILE exists. Every other window is absent, and each function
+' top-level windows there can be are the stand-in Winamp (WinampWindow.vb), which exists while the
+' file named by WINAMP_STANDIN_FILE exists, and the stand-in players' windows that FindWindow finds. Every other window is absent, and each function
 ' answers as Windows does for a missing window: FindWindow gives NULL, EnumWindows calls back for
 ' none of them, and the queries on an invalid handle give 0 and empty text.
 
@@ -24,11 +24,29 @@ Public Module modUser32
     ' Nothing as a name matches any window; names are compared as Windows does (class without
     ' regard to case, title exactly).
     Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+        Dim hp As IntPtr = PlayerWindow(lpClassName, lpWindowName)
+        If hp <> IntPtr.Zero Then Return hp
         For Each h As IntPtr In TopWindows()
             If (lpClassName Is Nothing OrElse String.Equals(WinampWindow.ClassName, lpClassName, StringComparison.OrdinalIgnoreCase)) _
                 AndAlso (lpWindowName Is Nothing OrElse WinampWindow.Title() = lpWindowName) Then Return h
         Next
         Return IntPtr.Zero
+    End Function
+
+    ' A stand-in player of stubs/DdePlayer announces its window in <TEMP>/stub-windows/<class>:
+    ' line 1 its process id (the handle), line 2 its title. It exists while that process runs.
+    Private Function PlayerWindow(ByVal sClass As String, ByVal sTitle As String) As IntPtr
+        If sClass Is Nothing Then Return IntPtr.Zero
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), "stub-windows", sClass)
+        If Not File.Exists(sFile) Then Return IntPtr.Zero
+        Dim a() As String = File.ReadAllLines(sFile)
+        Try
+            If Process.GetProcessById(CInt(a(0))).HasExited Then Return IntPtr.Zero
+        Catch ex As ArgumentException
+            Return IntPtr.Zero
+        End Try
+        If sTitle IsNot Nothing AndAlso a(1) <> sTitle Then Return IntPtr.Zero
+        Return New IntPtr(CInt(a(0)))
     End Function
 
     Public Function EnumWindows(ByVal lpEnumFunc As EnumWindowsProc, ByVal lParam As Integer) As Integer
