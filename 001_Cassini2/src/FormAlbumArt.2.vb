@@ -678,7 +678,6 @@ Partial Public Class FormAlbumArt
         ' results without a thumbnail.
         Dim bI As Image = createThumbnail(My.Resources.noimage, thumbWidth, thumbHeight)
         imgList.Images.Add(bI)
-        bI.Dispose()
 
         InitLVInfo()
     End Sub
