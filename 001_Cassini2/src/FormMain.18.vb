@@ -522,7 +522,7 @@ Partial Public Class FormMain
         Dim ext2 As Integer = sPos * (exe - exn) + exn
         ' Snaps the offset to a multiple of lAutoScrollPitch; "\" truncates toward zero, so -137
         ' with pitch 10 gives -130. A pitch of 0 throws DivideByZeroException.
-        ext2 = ext2 \ Opt.lAutoScrollPitch * Opt.lAutoScrollPitch
+        ext2 = (ext2 \ Opt.lAutoScrollPitch) * Opt.lAutoScrollPitch
 
         ' Clamps between exb, where the panel bottom meets the base bottom, and iWheeledTop. When
         ' nothing has been wheeled, that upper bound is 0.

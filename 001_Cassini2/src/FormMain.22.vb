@@ -838,7 +838,7 @@ Exit1:
         If dTagLines.Count > 0 Then Exit Sub
 
         'lyricsview1.Containsがtrueだったら、マウス位置はlyricsview1の上。
-        If pnlLyricsViewBase.RectangleToScreen(pnlLyricsViewBase.ClientRectangle).Contains(Me.PointToScreen(e.Location)) Then
+        If pnlLyricsViewBase.RectangleToScreen(pnlLyricsViewBase.ClientRectangle).Contains(MousePosition) Then
             If e.Delta < 0 Then
                 MoveLyricsViewLine(True)
             Else

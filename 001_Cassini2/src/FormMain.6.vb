@@ -40,7 +40,7 @@ Partial Public Class FormMain
 
         ' Returns False and changes nothing when the file is missing, so every Opt value keeps
         ' what it had.
-        If Not System.IO.File.Exists(sIniFile) Then
+        If Not System.IO.File.Exists(CIniFile) Then
             Return False
         End If
 
@@ -494,7 +494,7 @@ Partial Public Class FormMain
         Opt.bFPrevNoCutArtist = Ini.GetIniSettingB(CIniFile, SecName, "FPrevNoCutArtist", True)
 
         Opt.bFPrevSimpleTitle = Ini.GetIniSettingB(CIniFile, SecName, "FPrevSimpleTitle", False)
-        Opt.bFPrevSimpleTitle = Ini.GetIniSettingB(CIniFile, SecName, "FPrevSimpleArtist", False)
+        Opt.bFPrevSimpleArtist = Ini.GetIniSettingB(CIniFile, SecName, "FPrevSimpleArtist", False)
 
         Opt.bFAfterNoneTitle = Ini.GetIniSettingB(CIniFile, SecName, "FAfterNoneTitle", True)
         Opt.bFAfterNoneArtist = Ini.GetIniSettingB(CIniFile, SecName, "FAfterNoneArtist", True)
@@ -2775,7 +2775,7 @@ Partial Public Class FormMain
                 aa.iSaveFormatQuality = 80
             End If
             '-5.03.11-----------------------------------------------
-            aa.iSaveFormatQuality = aa.iSaveFormatQuality \ 5 * 5
+            aa.iSaveFormatQuality = (aa.iSaveFormatQuality \ 5) * 5
             aa.iSaveFormatSize = Ini.GetIniSettingI(CIniFile, SecName, "SaveFormatSize" & i.ToString, 500)
             ' Size is at least 1 pixel. A value of 0 or less becomes 1.
             If aa.iSaveFormatSize < 1 Then

@@ -1127,7 +1127,7 @@ Public Class FormTimeTagEditor
         Dim iMM As Integer = Format(mSec \ 60000, "00")
         Dim iSS As Integer = Format((mSec - ((mSec \ 60000) * 60000)) \ 1000, "00")
 
-        Dim decSS As Decimal = CDec(mSec - (mSec \ 1000 * 1000)) / 10
+        Dim decSS As Decimal = CDec(mSec - ((mSec \ 1000) * 1000)) / 10
 
         ' Assigning the Decimal to Integer rounds half to even, so 99.5 hundredths becomes 100 and
         ' must carry into the seconds. 62995 ms gives 99.5, rounds to 100, and becomes [01:03:00].
