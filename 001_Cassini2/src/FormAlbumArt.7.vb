@@ -116,7 +116,7 @@ Partial Public Class FormAlbumArt
                 ' files.
                 Try
                     For Each sn As String In dFile.Keys
-                        My.Computer.FileSystem.DeleteFile(sn, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                        Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(sn, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                         If sn.ToLower = stmp.ToLower Then
                             bChanged = True
                         End If

@@ -545,7 +545,7 @@ Partial Public Class FormMain
         Try
             ' The file goes to the recycle bin. bConfirm adds the confirmation dialogs, otherwise
             ' only errors are shown.
-            My.Computer.FileSystem.DeleteFile(sFilename, CType(IIf(bConfirm, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs), Microsoft.VisualBasic.FileIO.UIOption), Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+            Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(sFilename, CType(IIf(bConfirm, Microsoft.VisualBasic.FileIO.UIOption.AllDialogs, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs), Microsoft.VisualBasic.FileIO.UIOption), Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
             DeleteTextLyricsFile = True
             GetInfo4(Itm)
         Catch ex As Exception
@@ -681,8 +681,9 @@ Partial Public Class FormMain
         If mnCopyLyrics.Visible Then mnCopyLyrics.Enabled = txtLyrics.ReadOnly = False And Opt.bCompliance = False
         If mnPasteLyrics.Visible Then
             Dim da As System.Windows.Forms.IDataObject = Clipboard.GetDataObject
-            ' Paste is enabled only when the clipboard holds text.
-            mnPasteLyrics.Enabled = da.GetDataPresent(DataFormats.Text)
+            ' Paste is enabled only when the clipboard holds text. Mono gives no data object for
+            ' an empty clipboard.
+            mnPasteLyrics.Enabled = da IsNot Nothing AndAlso da.GetDataPresent(DataFormats.Text)
         End If
     End Sub
 
