@@ -5,6 +5,8 @@ Public Class StubServer
     Public Shared ReadOnly Root As String = FindRoot()
     Public ReadOnly Port As Integer
     Private ReadOnly proc As Process
+    ''' <summary>The server's request log (one line a request), read as it comes so the pipe never fills.</summary>
+    Public ReadOnly Log As New System.Collections.Concurrent.ConcurrentQueue(Of String)
 
     Private Shared Function FindRoot() As String
         Dim d As String = AppDomain.CurrentDomain.BaseDirectory
@@ -25,6 +27,15 @@ Public Class StubServer
         If sData IsNot Nothing Then psi.EnvironmentVariables("WEBSERVER_DATA") = sData
         proc = Process.Start(psi)
         proc.StandardOutput.ReadLine()
+        Dim reader As New Threading.Thread(Sub()
+                                               Dim sLine As String = proc.StandardOutput.ReadLine()
+                                               Do While sLine IsNot Nothing
+                                                   Log.Enqueue(sLine)
+                                                   sLine = proc.StandardOutput.ReadLine()
+                                               Loop
+                                           End Sub)
+        reader.IsBackground = True
+        reader.Start()
         System.Net.WebRequest.DefaultWebProxy = New System.Net.WebProxy("127.0.0.1", Port)
     End Sub
 

@@ -133,9 +133,12 @@ Partial Public Class FormAlbumArt
             If PPP > "" Then
                 ' bPicSync is set before LoadAsync so the refresh timer does not start a second
                 ' load of the same image.
-                bPicSync = True
                 PicPreviewPath = PPP
-                PicPreview.LoadAsync(PPP)
+                ' As in ClearPicPreview: while the cleared preview still loads, PicRefresh loads PPP.
+                If bPicSync = False Then
+                    bPicSync = True
+                    PicPreview.LoadAsync(PPP)
+                End If
             End If
             LV.AutoResizeColumns(ColumnHeaderAutoResizeStyle.ColumnContent)
         End If
@@ -343,10 +346,13 @@ Partial Public Class FormAlbumArt
 
 
     Private Sub ClearPicPreview()
-        bPicSync = True
         ' "A" marks "no image". PicPreview_LoadCompleted skips the size, format and name labels
         ' for it.
         PicPreviewPath = "A"
+        ' While a load still runs (Mono's PictureBox refuses a second one), PicRefresh loads "A"
+        ' after it.
+        If bPicSync Then Exit Sub
+        bPicSync = True
         PicPreview.LoadAsync(PicPreviewPath)
     End Sub
 

@@ -195,7 +195,8 @@ Partial Public Class FormAlbumArt
                         Dim bRet2 As Boolean = SaveFile(sTmp, Byt, imgRet, False)
                         If bRet2 = True Then
                             Dim iT As New GetiTunes
-                            If iT.IsiTunes() = True Then
+                            ' IsiTunes is the window handle: = True compared it with -1, never a window.
+                            If iT.IsiTunes() <> 0 Then
                                 If iT.SetArtWork(sFil, sTmp, bTemp) Then
                                     bTemp = False
                                     DeleteAllTmpFile()
@@ -470,22 +471,25 @@ Partial Public Class FormAlbumArt
             Dim sA As String = ici.FilenameExtension.Split(";"c)(0)
             Dim sNewFil As String = Path.ChangeExtension(sFil, IO.Path.GetExtension(sA).ToLower)
 
+            ' Written through a FileStream: Mono's GDI+ would take the path literally (no MONO_IOMAP).
+            Using fs As New FileStream(sNewFil, FileMode.Create)
             If sExt = "jpg" Then
                 Dim q As Integer = 1
                 eps = New EncoderParameters(q)
                 ' EncoderParameter needs a Long for the quality value.
                 Dim ep As New EncoderParameter(Encoder.Quality, CType(cAAO.iSaveFormatQuality, Long))
                 eps.Param(0) = ep
-                img.Save(sNewFil, ici, eps)
+                img.Save(fs, ici, eps)
             ElseIf sExt = "gif" Or sExt = "png" Or sExt = "tif" Then
                 Dim q As Integer = 1
                 eps = New EncoderParameters(q)
                 Dim ep As New EncoderParameter(Encoder.ColorDepth, CType(24, Long))
                 eps.Param(0) = ep
-                img.Save(sNewFil, ici, eps)
+                img.Save(fs, ici, eps)
             Else
-                img.Save(sNewFil, Drawing.Imaging.ImageFormat.Bmp)
+                img.Save(fs, Drawing.Imaging.ImageFormat.Bmp)
             End If
+            End Using
             Return True
         Catch ex As Exception
         End Try

@@ -354,6 +354,9 @@ Public Class FormAlbumArtSetting
             If AO.sName = cmbSettingIndex.Text Then
                 AO.sName = sName
                 cmbSettingIndex.Items(cmbSettingIndex.SelectedIndex) = sName
+                ' Tag follows the new name (Mono raises no SelectedIndexChanged here), so the
+                ' controls are still written back to this profile.
+                cmbSettingIndex.Tag = sName
                 Exit For
             End If
         Next

@@ -554,8 +554,8 @@ Partial Public Class FormMain
                 Return True
             End If
         End If
-        ' Any other name without a backslash is not a local path and is rejected.
-        If sFileName.Contains("\") = False Then
+        ' Any other name without a directory separator is not a local path and is rejected.
+        If sFileName.Contains(Path.DirectorySeparatorChar) = False Then
             Return False
         End If
 

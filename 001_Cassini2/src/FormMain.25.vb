@@ -257,7 +257,8 @@ Partial Public Class FormMain
         If B = True Then
             mnOutputPlayList.DropDown = conMenu_2
         Else
-            mnOutputPlayList.DropDown = Nothing
+            ' An empty drop-down, as the item had at first: Mono's DropDown takes no Nothing.
+            mnOutputPlayList.DropDown = New ToolStripDropDownMenu
         End If
 
         ' Items gated on Opt.bCompliance stay disabled and hidden in both modes while that option

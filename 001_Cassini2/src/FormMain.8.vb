@@ -16,7 +16,7 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' Loads every setting from the XML file sIniFile into Opt and the form's controls. Returns
-    ''' False only when sIniFile does not exist as given. If the file exists but cannot be
+    ''' False only when sIniFile (a bare name taken in the program folder) does not exist. If the file exists but cannot be
     ''' deserialized, InitXML defaults are used and the method still returns True.
     ''' </summary>
     Public Function GetSetXml(ByVal sIniFile As String) As Boolean
@@ -26,14 +26,14 @@ Partial Public Class FormMain
         Dim sFileName As String = sIniFile
         If GetDirectoryName(sFileName) = "" Then sFileName = Combine(Application.StartupPath, sFileName)
 
-        If System.IO.File.Exists(sIniFile) = False Then
+        If System.IO.File.Exists(sFileName) = False Then
             Return False
         End If
         Try
             'シリアル化するオブジェクトをシリアライズするモジュールの作成
             Dim xmlfile As String
 
-            xmlfile = sIniFile
+            xmlfile = sFileName
             'XMLファイルを開く
             Dim cls1 As New System.Xml.Serialization.XmlSerializer(GetType(clsXml))
             fs = New System.IO.FileStream(xmlfile, System.IO.FileMode.Open)

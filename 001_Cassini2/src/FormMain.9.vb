@@ -416,7 +416,7 @@ Partial Public Class FormMain
         Opt.bFPrevNoCutTitle = CBool(GetSetting(sKeys, Section, "FPrevNoCutTitle", CStr(True)))
         Opt.bFPrevNoCutArtist = CBool(GetSetting(sKeys, Section, "FPrevNoCutArtist", CStr(True)))
         Opt.bFPrevSimpleTitle = CBool(GetSetting(sKeys, Section, "FPrevSimpleTitle", CStr(False)))
-        Opt.bFPrevSimpleTitle = CBool(GetSetting(sKeys, Section, "FPrevSimpleArtist", CStr(False)))
+        Opt.bFPrevSimpleArtist = CBool(GetSetting(sKeys, Section, "FPrevSimpleArtist", CStr(False)))
         Opt.bFAfterNoneTitle = CBool(GetSetting(sKeys, Section, "FAfterNoneTitle", CStr(True)))
         Opt.bFAfterNoneArtist = CBool(GetSetting(sKeys, Section, "FAfterNoneArtist", CStr(True)))
         Opt.bFAfterSimpleTitle = CBool(GetSetting(sKeys, Section, "FAfterSimpleTitle", CStr(False)))

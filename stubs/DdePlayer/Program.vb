@@ -8,7 +8,8 @@
 ' Its window (what FindWindow finds) is a file <TEMP>/stub-windows/<window class> holding the
 ' process id and the window title, there while it runs: TFrmMIDI (KbMedia Player), Lilith,
 ' uLilith, iTunes. As KbMedia Player it writes its path where the player's setup does
-' (HKCU\Software\Kobarin's Soft\KbMedia Player\Path, Kbmplay), which clsGetKBM starts to seek.
+' (HKCU\Software\Kobarin's Soft\KbMedia Player\Path, Kbmplay), which clsGetKBM starts to seek;
+' as iTunes it writes the key iTunes' setup leaves (HKLM\SOFTWARE\Apple Computer, Inc.\iTunes).
 ' As MediaMonkey it runs itself again through a copy of the Mono runtime named MediaMonkey
 ' (<TEMP>/stub-players/MediaMonkey), so that a process of that name is there as with the real one;
 ' the copy ends when the first process ends.
@@ -65,8 +66,12 @@ Module Program
             File.WriteAllText(sWindowFile, Process.GetCurrentProcess.Id.ToString & vbLf & sTitle & vbLf)
         End If
         If sKind = "kbm" Then
-            Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Kobarin's Soft\KbMedia Player\Path").SetValue("Kbmplay", sExe)
+            Using k As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Kobarin's Soft\KbMedia Player\Path")
+                k.SetValue("Kbmplay", sExe)
+            End Using
         End If
+        ' As iTunes it leaves the key its setup writes, by which Cassini2 sees iTunes installed.
+        If sKind = "itunes" Then Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Apple Computer, Inc.\iTunes").Close()
         AddHandler Console.CancelKeyPress, Sub(o, e) Quit()
         Say(sService & " stand-in running, process " & Process.GetCurrentProcess.Id.ToString)
 
