@@ -275,7 +275,7 @@ Partial Public Class FormAlbumArt
             System.Diagnostics.Process.Start(Opt.sBrowserExePath, sURL)
         Else
             '関連づけられたブラウザーでオープン
-            System.Diagnostics.Process.Start(sURL)
+            ShellX(Me.Handle, sURL)
         End If
 
     End Sub

@@ -392,9 +392,9 @@ Partial Public Class FormMain
         If LV.SelectedItems.Count = 0 Then Exit Sub
 
         Dim LvwOne As ListViewItem = LV.SelectedItems.Item(0)
-        ' The item Name holds the path. Process.Start opens it in the program associated with its
-        ' file type.
-        System.Diagnostics.Process.Start(RemoveCueTrack(LvwOne.Name))
+        ' The item Name holds the path. The shell (ShellX) opens it in the program associated with
+        ' its file type.
+        ShellX(Me.Handle, RemoveCueTrack(LvwOne.Name))
     End Sub
 
     Private Sub mnPlay2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnPlay2.Click

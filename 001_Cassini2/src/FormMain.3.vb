@@ -551,11 +551,11 @@ Partial Public Class FormMain
 
     Private Sub OpenBrowser(ByVal sURL As String)
         ' A custom browser is used only when it is set, not overridden, exists and ends in .exe in
-        ' any case. Otherwise the shell opens the URL with its default handler.
+        ' any case. Otherwise the shell (ShellX) opens the URL with its default handler.
         If Opt.sBrowserExePath > "" And Not Opt.bUseAssociatedBrowser AndAlso System.IO.File.Exists(Opt.sBrowserExePath) AndAlso Strings.Right(Opt.sBrowserExePath, 4).ToLower() = ".exe" Then
             Process.Start(Opt.sBrowserExePath, sURL)
         Else
-            Process.Start(sURL)
+            ShellX(Me.Handle, sURL)
         End If
     End Sub
 

@@ -365,7 +365,7 @@ Partial Public Class FormOpt
 
         End If
 
-        Process.Start(sURL)
+        ShellX(Me.Handle, sURL)
 	End Sub
 
     Private Sub chkAutoScroll_CheckedChanged(sender As Object, e As System.EventArgs) Handles chkAutoScroll.CheckedChanged

@@ -1,5 +1,6 @@
 ' Stand-in for shell32.dll's ShellExecute (Windows only): starts the file for real on this
-' machine. A .exe runs under Mono; another file or an address goes to the desktop's opener.
+' machine. A .exe runs under Mono; another file or an address goes to the desktop's opener
+' (xdg-open, from Debian's xdg-utils).
 ' Answers as Windows does: above 32 when started, 2 when the file is missing, 31 when nothing
 ' opens it.
 Public Module modShell32
@@ -14,9 +15,9 @@ Public Module modShell32
             psi.Arguments = """" & lpFile & """ " & lpParameters
             psi.UseShellExecute = False
         Else
-            psi.FileName = lpFile
-            psi.Arguments = lpParameters
-            psi.UseShellExecute = True
+            psi.FileName = "xdg-open"
+            psi.Arguments = """" & lpFile & """"
+            psi.UseShellExecute = False
         End If
         If lpDirectory > "" AndAlso Directory.Exists(lpDirectory) Then psi.WorkingDirectory = lpDirectory
         Try
