@@ -45,8 +45,8 @@ Public Class AlbumArtTests
             f.Tag.Album = sAlbum
             If cover IsNot Nothing Then
                 Using ms As New MemoryStream
-                    cover.Save(ms, Imaging.ImageFormat.Png)
-                    f.Tag.Pictures = New TagLib.IPicture() {New TagLib.Picture(New TagLib.ByteVector(ms.ToArray())) With {.MimeType = "image/png", .Type = TagLib.PictureType.FrontCover}}
+                    cover.Save(ms, Imaging.ImageFormat.Jpeg)
+                    f.Tag.Pictures = New TagLib.IPicture() {New TagLib.Picture(New TagLib.ByteVector(ms.ToArray())) With {.MimeType = "image/jpeg", .Type = TagLib.PictureType.FrontCover}}
                 End Using
             End If
             f.Save()
@@ -191,10 +191,6 @@ Public Class AlbumArtTests
         Dim fa As FormAlbumArt = OpenAlbumArt()
         Try
             Click(fa, "tbAllSearch_Click")
-            Console.WriteLine("DBG keys " & String.Join("|", CType(AppHost.GetField(fa, "dAlbums"), Dictionary(Of String, clsAlbumData)).Keys))
-            For Each k In {"夏の終わりのメロディ", "Night Harbor"}
-                Console.WriteLine("DBG " & k & " " & Results(AlbumOf(fa, k)).Count & " [" & CStr(Fld(AlbumOf(fa, k), "sFoundPerfect")) & "] " & String.Join(",", Directory.GetFiles(d, "*", SearchOption.AllDirectories)))
-            Next
             For Each sFolder As String In {"aozora", "lanterns"}
                 Dim sCover As String = Path.Combine(d, sFolder, "cover.jpg")
                 Assert.True(File.Exists(sCover), sCover)
@@ -348,7 +344,10 @@ Public Class AlbumArtTests
         AppHost.Opt.dAlbumArtPreviewPath.Clear()
         AppHost.Opt.dAlbumArtPreviewPath.Add(1, "%folder%\cover")
         AppHost.Opt.dAlbumArtPreviewPath.Add(2, "%songfile%")
+        ' The song is selected again (Start selected it before the preview was set up).
         Dim lv As ListView = AppHost.Ctl(Of ListView)(f, "LV")
+        lv.Items(0).Selected = False
+        Application.DoEvents()
         lv.Items(0).Selected = True
         Application.DoEvents()
         Dim pic As PictureBox = AppHost.Ctl(Of PictureBox)(f, "picPreview")
@@ -359,7 +358,6 @@ Public Class AlbumArtTests
                                         Return pic.Image.Size
                                     End Function
 
-        Console.WriteLine("DBG " & String.Join(",", AppHost.Opt.dAlbumArtPreviewNowPicturePath.Values))
         Assert.Equal(2, AppHost.Opt.dAlbumArtPreviewNowPicturePath.Count)
         Assert.False(sc4.Panel2Collapsed)
         Assert.Equal(New Size(40, 40), show())
@@ -369,6 +367,7 @@ Public Class AlbumArtTests
         Assert.Equal(New Size(40, 40), show())
         AppHost.CallPrivate(f, "mnPicPreviewHide_Click", f, EventArgs.Empty)
         Assert.True(sc4.Panel2Collapsed)
+        AppHost.DropForm()
     End Sub
 
 #End Region
