@@ -79,7 +79,10 @@ Public Class AppHost
         End Get
     End Property
 
-    ''' <summary>Sets what My.Application.CommandLineArgs returns (the switches of this start).</summary>
+    ''' <summary>
+    ''' Sets what My.Application.CommandLineArgs returns (the switches of this start); otherwise
+    ''' FormMain_Load would take the runner's own arguments (Tests.dll, the result file) as files.
+    ''' </summary>
     Public Shared Sub SetCommandLine(ParamArray args As String())
         Dim app As Object = MyApplication
         app.GetType().GetProperty("InternalCommandLine", AnyMember).SetValue(app, New ObjectModel.ReadOnlyCollection(Of String)(args))

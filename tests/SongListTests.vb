@@ -69,16 +69,21 @@ Public Class SongListTests
         Return AppHost.Ctl(Of ListView)(f, "LV")
     End Function
 
-    ' Presses the OK/Open/Save button of the next modal dialog once it shows, on what it proposes;
-    ' type runs first (it may type file names into a file dialog).
+    ' Presses the OK/Open/Save button of the next modal dialog once it shows, on what it proposes
+    ' (a message box without one is closed); type runs first (it may type file names into a file
+    ' dialog, or read the dialog).
+    Private Shared tmAccept As Timer
+
     Private Shared Sub AcceptNextDialog(Optional ByVal type As Action = Nothing)
+        If tmAccept IsNot Nothing Then tmAccept.Stop()
         Dim t As New Timer With {.Interval = 100}
+        tmAccept = t
         AddHandler t.Tick, Sub()
                                For Each fm As Form In Application.OpenForms
-                                   If fm.Modal AndAlso fm.AcceptButton IsNot Nothing Then
+                                   If fm.Modal Then
                                        t.Stop()
                                        If type IsNot Nothing Then type()
-                                       CType(fm.AcceptButton, Button).PerformClick()
+                                       If fm.AcceptButton IsNot Nothing Then CType(fm.AcceptButton, Button).PerformClick() Else fm.Close()
                                        Exit For
                                    End If
                                Next
@@ -247,7 +252,7 @@ Public Class SongListTests
     <InlineData("mp3infp", "a.mp3")>
     <InlineData("Shell32", "a.mp3")>
     <InlineData("mp3infp", "b.flac")>
-    Public Sub Job10_EachTagReaderInTheSettingsOrderReadsTheTags(ByVal sReader As String, ByVal sFile As String)
+    Public Sub Job10_EachTagReaderReadsTheTags(ByVal sReader As String, ByVal sFile As String)
         Dim d As String = Library()
         Dim f As FormMain = AppHost.Start()
         AppHost.Opt.bReadInfoMediaInfo = (sReader = "MediaInfo")
@@ -280,9 +285,9 @@ Public Class SongListTests
     End Sub
 
     <Theory>
-    <InlineData(False, "a.mp3", "さくら さくら", "text16")>
-    <InlineData(True, "b.flac", "Blue sky above", "uslt16")>
-    Public Sub Job11_SelectingASongShowsItsTitleArtistAndLyrics(ByVal bUSLT As Boolean, ByVal sFile As String, ByVal sLyrics As String, ByVal sIcon As String)
+    <InlineData(False, "a.mp3", "さくら", "歌手A", "さくら さくら", "text16")>
+    <InlineData(True, "b.flac", "Blue Sky", "Band B", "Blue sky above", "uslt16")>
+    Public Sub Job11_SelectingASongShowsItsTitleArtistAndLyrics(ByVal bUSLT As Boolean, ByVal sFile As String, ByVal sTitle As String, ByVal sArtist As String, ByVal sLyrics As String, ByVal sIcon As String)
         Dim d As String = Library()
         Dim f As FormMain = AppHost.Start()
         AppHost.Opt.bGetUSLT = bUSLT
@@ -291,10 +296,8 @@ Public Class SongListTests
             i.Selected = (i.Name = Path.Combine(d, sFile))
         Next
         Application.DoEvents()
-        Dim C As New clsInfo With {.sFilePath = Path.Combine(d, sFile)}
-        f.GetInfoTotal(C.sFilePath, C)
-        Assert.Equal(C.sTitle, AppHost.Ctl(Of TextBox)(f, "txtTitle").Text)
-        Assert.Equal(C.sArtist, AppHost.Ctl(Of TextBox)(f, "txtArtist").Text)
+        Assert.Equal(sTitle, AppHost.Ctl(Of TextBox)(f, "txtTitle").Text)
+        Assert.Equal(sArtist, AppHost.Ctl(Of TextBox)(f, "txtArtist").Text)
         Assert.StartsWith(sLyrics, AppHost.Ctl(Of TextBox)(f, "txtLyrics").Text)
         Assert.Equal(sIcon, LV(f).Items(Path.Combine(d, sFile)).ImageKey)
     End Sub
@@ -308,6 +311,19 @@ Public Class SongListTests
         AppHost.CallPrivate(f, "mnPlay_Click", f, EventArgs.Empty)
         Assert.Equal(WMPLib.WMPPlayState.wmppsPlaying, wmp.playState)
         Assert.Equal(Path.Combine(d, "a.mp3"), wmp.URL)
+    End Sub
+
+    <Fact>
+    Public Sub Job12_FilePropertiesShowsTheSongFile()
+        Dim d As String = Library()
+        Dim f As FormMain = AppHost.Start(Path.Combine(d, "a.mp3"))
+        Dim sShown As String = Nothing
+        AcceptNextDialog(Sub()
+                             Dim fm As Form = Application.OpenForms.Cast(Of Form)().First(Function(x) x.Modal)
+                             sShown = fm.Text & vbLf & String.Join(vbLf, fm.Controls.Cast(Of Control)().Select(Function(c) c.Text))
+                         End Sub)
+        AppHost.CallPrivate(f, "mnFileProperty_Click", f, EventArgs.Empty)
+        Assert.StartsWith("a.mp3 のプロパティ", sShown)
     End Sub
 
     <Fact>
@@ -388,19 +404,19 @@ Public Class SongListTests
         AppHost.Opt.sOutputPlayList = sOut
         AcceptNextDialog()
         AppHost.CallPrivate(f, "mnOutputPlayList_Click", f, EventArgs.Empty)
-        Dim expected As String = String.Join("", LV(f).Items.Cast(Of ListViewItem)().Select(Function(i) i.Name).
-                                             Select(Function(s) If(s.EndsWith("/001") OrElse s.EndsWith("/002"), s.Substring(0, s.Length - 4), s)).Distinct().Select(Function(s) s & vbCrLf))
-        Assert.Equal(expected, File.ReadAllText(sOut, SJIS))
-        Assert.Contains(Path.Combine(d, "album.cue") & vbCrLf, expected)
+        ' the two tracks of the sheet are one file in the list
+        Dim sText As String = File.ReadAllText(sOut, SJIS)
+        Assert.EndsWith(vbCrLf, sText)
+        Assert.Equal({"a.mp3", "album.cue", "b.flac"}.Select(Function(s) Path.Combine(d, s)), Split(sText.TrimEnd(), vbCrLf).OrderBy(Function(s) s))
     End Sub
 
     ' ---- the playlist readers' rules ----
 
     <Theory>
-    <InlineData(False, False, "", "")>
-    <InlineData(True, True, "Song", "Artist")>
-    <InlineData(True, False, "Artist", "Song")>
-    Public Sub M3UExtinfNamesApplyToTheNextPathOnly(ByVal bNames As Boolean, ByVal bArtistTitle As Boolean, ByVal sTitle As String, ByVal sArtist As String)
+    <InlineData(False, False)>
+    <InlineData(True, True)>
+    <InlineData(True, False)>
+    Public Sub M3UExtinfNamesApplyToTheNextPathOnly(ByVal bNames As Boolean, ByVal bArtistTitle As Boolean)
         Dim d As String = Library()
         AppHost.Start()
         AppHost.Opt.bNDPLFm3u = bNames
@@ -521,6 +537,7 @@ Public Class SongListTests
     <InlineData(0, "shift_jis")>
     <InlineData(0, "utf-8")>
     <InlineData(0, "utf-16")>
+    <InlineData(0, "iso-2022-jp")>
     <InlineData(1, "shift_jis")>
     <InlineData(3, "utf-8")>
     Public Sub CueFilesAreReadInTheGuessedOrSetEncodingAndExpandToTracks(ByVal lCode As Integer, ByVal sEnc As String)

@@ -567,14 +567,6 @@ Partial Public Class FormOpt
         Me.cmdDown.Size = New System.Drawing.Size(110, 24)
         Me.cmdDown.Text = "cmdDown"
         Me.tbpgSite.Controls.Add(Me.cmdDown)
-        Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(8, 370)
-        Me.Label1.Text = "Label1"
-        Me.tbpgSite.Controls.Add(Me.Label1)
-        Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(8, 394)
-        Me.Label3.Text = "Label3"
-        Me.tbpgSite.Controls.Add(Me.Label3)
         Me.tabCont.TabPages.Add(Me.tbpgSite)
         Me.tbpgSearch.Name = "tbpgSearch"
         Me.tbpgSearch.Text = "Search"
@@ -1418,23 +1410,19 @@ Partial Public Class FormOpt
         Me.GroupBox10.Size = New System.Drawing.Size(600, 354)
         Me.GroupBox10.Text = "GroupBox10"
         Me.tbpgGetInformation.Controls.Add(Me.GroupBox10)
-        Me.Label71.AutoSize = True
-        Me.Label71.Location = New System.Drawing.Point(8, 20)
-        Me.Label71.Text = "Label71"
-        Me.GroupBox11.Controls.Add(Me.Label71)
-        Me.LVReadInfo.Location = New System.Drawing.Point(8, 44)
+        Me.LVReadInfo.Location = New System.Drawing.Point(8, 20)
         Me.LVReadInfo.Size = New System.Drawing.Size(200, 70)
         Me.GroupBox11.Controls.Add(Me.LVReadInfo)
-        Me.btnReadInfoUp.Location = New System.Drawing.Point(214, 44)
+        Me.btnReadInfoUp.Location = New System.Drawing.Point(214, 20)
         Me.btnReadInfoUp.Size = New System.Drawing.Size(110, 24)
         Me.btnReadInfoUp.Text = "btnReadInfoUp"
         Me.GroupBox11.Controls.Add(Me.btnReadInfoUp)
-        Me.btnReadInfoDown.Location = New System.Drawing.Point(330, 44)
+        Me.btnReadInfoDown.Location = New System.Drawing.Point(330, 20)
         Me.btnReadInfoDown.Size = New System.Drawing.Size(110, 24)
         Me.btnReadInfoDown.Text = "btnReadInfoDown"
         Me.GroupBox11.Controls.Add(Me.btnReadInfoDown)
         Me.GroupBox11.Location = New System.Drawing.Point(8, 366)
-        Me.GroupBox11.Size = New System.Drawing.Size(600, 122)
+        Me.GroupBox11.Size = New System.Drawing.Size(600, 98)
         Me.GroupBox11.Text = "GroupBox11"
         Me.tbpgGetInformation.Controls.Add(Me.GroupBox11)
         Me.tabCont.TabPages.Add(Me.tbpgGetInformation)
@@ -1566,6 +1554,10 @@ Partial Public Class FormOpt
         Me.cmbAutoScrollPitch.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cmbAutoScrollPitch.Items.AddRange(New Object() {"1", "2", "5", "10", "20"})
         Me.GroupBox17.Controls.Add(Me.cmbAutoScrollPitch)
+        Me.Label48.AutoSize = True
+        Me.Label48.Location = New System.Drawing.Point(456, 20)
+        Me.Label48.Text = "Label48"
+        Me.GroupBox17.Controls.Add(Me.Label48)
         Me.Label51.AutoSize = True
         Me.Label51.Location = New System.Drawing.Point(8, 48)
         Me.Label51.Text = "Label51"
@@ -1910,12 +1902,8 @@ Partial Public Class FormOpt
         Me.chkTitleForNoAlbum.Location = New System.Drawing.Point(8, 414)
         Me.chkTitleForNoAlbum.Text = "chkTitleForNoAlbum"
         Me.grpAlbumArtPreview.Controls.Add(Me.chkTitleForNoAlbum)
-        Me.Label70.AutoSize = True
-        Me.Label70.Location = New System.Drawing.Point(8, 440)
-        Me.Label70.Text = "Label70"
-        Me.grpAlbumArtPreview.Controls.Add(Me.Label70)
         Me.grpAlbumArtPreview.Location = New System.Drawing.Point(8, 62)
-        Me.grpAlbumArtPreview.Size = New System.Drawing.Size(600, 468)
+        Me.grpAlbumArtPreview.Size = New System.Drawing.Size(600, 444)
         Me.grpAlbumArtPreview.Text = "grpAlbumArtPreview"
         Me.tbpgAlbumArt.Controls.Add(Me.grpAlbumArtPreview)
         Me.tabCont.TabPages.Add(Me.tbpgAlbumArt)
@@ -2028,10 +2016,6 @@ Partial Public Class FormOpt
         Me.lnkCassiniHP.Location = New System.Drawing.Point(124, 46)
         Me.lnkCassiniHP.Text = "lnkCassiniHP"
         Me.GroupBox21.Controls.Add(Me.lnkCassiniHP)
-        Me.Label46.AutoSize = True
-        Me.Label46.Location = New System.Drawing.Point(278, 46)
-        Me.Label46.Text = "Label46"
-        Me.GroupBox21.Controls.Add(Me.Label46)
         Me.GroupBox21.Location = New System.Drawing.Point(8, 332)
         Me.GroupBox21.Size = New System.Drawing.Size(600, 78)
         Me.GroupBox21.Text = "GroupBox21"
@@ -2060,26 +2044,6 @@ Partial Public Class FormOpt
         Me.btnfb2k.Size = New System.Drawing.Size(110, 24)
         Me.btnfb2k.Text = "btnfb2k"
         Me.tbpgGeneral.Controls.Add(Me.btnfb2k)
-        Me.Label74.AutoSize = True
-        Me.Label74.Location = New System.Drawing.Point(8, 524)
-        Me.Label74.Text = "Label74"
-        Me.tbpgGeneral.Controls.Add(Me.Label74)
-        Me.Label48.AutoSize = True
-        Me.Label48.Location = New System.Drawing.Point(8, 548)
-        Me.Label48.Text = "Label48"
-        Me.tbpgGeneral.Controls.Add(Me.Label48)
-        Me.Label55.AutoSize = True
-        Me.Label55.Location = New System.Drawing.Point(8, 572)
-        Me.Label55.Text = "Label55"
-        Me.tbpgGeneral.Controls.Add(Me.Label55)
-        Me.Label56.AutoSize = True
-        Me.Label56.Location = New System.Drawing.Point(8, 596)
-        Me.Label56.Text = "Label56"
-        Me.tbpgGeneral.Controls.Add(Me.Label56)
-        Me.Label75.AutoSize = True
-        Me.Label75.Location = New System.Drawing.Point(8, 620)
-        Me.Label75.Text = "Label75"
-        Me.tbpgGeneral.Controls.Add(Me.Label75)
         Me.tabCont.TabPages.Add(Me.tbpgGeneral)
         Me.LVSite.View = System.Windows.Forms.View.Details
         Me.LVSite.CheckBoxes = True

@@ -113,7 +113,7 @@ Public Class clsJudge
         Dim iJIS As Integer = JudgeJIS(bytCode, True)
 
         If iJIS >= JUDGEFIX Then
-            strRet = "JIS"
+            strRet = "iso-2022-jp"
             Return strRet
         End If
         'Unicode
