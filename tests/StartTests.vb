@@ -74,6 +74,28 @@ Public Class StartTests
         If sFile <> "" Then File.Delete(Path.Combine(Application.StartupPath, sFile))
     End Sub
 
+    ' Settings from before 2.519 get "cda" in the extension filter once, wherever the saved list
+    ' holds it (INI and XML as the registry does).
+    <Theory>
+    <InlineData(".ini")>
+    <InlineData(".xml")>
+    Public Sub OldSettingsGetCdaOnce(ByVal sExt As String)
+        Dim f As FormMain = AppHost.Start()
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), "cas" & Guid.NewGuid().ToString("N") & sExt)
+        AppHost.Opt.dExt = New Dictionary(Of String, Integer) From {{"mp3", 1}, {"cda", 1}}
+        Assert.True(f.SaveSetIni(sFile))
+        Dim sOld As String = mod_Cassini2.sOldCasVer
+        mod_Cassini2.sOldCasVer = "2.5"
+        Try
+            If sExt = ".ini" Then Assert.True(f.GetSetIni(sFile)) Else Assert.True(f.GetSetXml(sFile))
+        Finally
+            mod_Cassini2.sOldCasVer = sOld
+        End Try
+        Assert.Equal({"mp3", "cda"}, AppHost.Opt.dExt.Keys.ToArray())
+        AppHost.DropForm()
+        File.Delete(sFile)
+    End Sub
+
     ' Job 5: the tray menu's quit saves the settings and removes the preview's temp file.
     <Fact>
     Public Sub TrayQuitSavesTheSettingsAndCleansTempFiles()

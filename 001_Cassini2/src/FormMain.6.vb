@@ -339,14 +339,14 @@ Partial Public Class FormMain
                 If Code > "" Then
                     Opt.dExt.Add(Code, 1)
                 End If
-                ' For settings whose sOldCasVer is below 2.519, cda is added once even if the
-                ' saved list lacks it. ContainsKey stops it being added again on later passes.
-                If sOldCasVer < 2.519D Then
-                    If Not Opt.dExt.ContainsKey("cda") Then
-                        Opt.dExt.Add("cda", 1)
-                    End If
-                End If
             Next
+            ' For settings whose sOldCasVer is below 2.519, cda is added once if the saved list
+            ' lacks it.
+            If sOldCasVer < 2.519D Then
+                If Not Opt.dExt.ContainsKey("cda") Then
+                    Opt.dExt.Add("cda", 1)
+                End If
+            End If
         End If
 
         '-4.05.00------------------------------------------------------------------

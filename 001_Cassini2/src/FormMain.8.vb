@@ -333,15 +333,13 @@ Partial Public Class FormMain
                     If lKey <> "" Then
                         Opt.dExt.Add(lKey, 1)
                     End If
-                    ' When sOldCasVer reads below 2.519 as a decimal, "cda" is added. The check
-                    ' sits inside the loop, but the ContainsKey guard means it is added at most
-                    ' once.
-                    If CDec(sOldCasVer) < 2.519D Then
-                        If Opt.dExt.ContainsKey("cda") = False Then
-                            Opt.dExt.Add("cda", 1)
-                        End If
-                    End If
                 Next lC
+                ' When sOldCasVer reads below 2.519 as a decimal, "cda" is added if absent.
+                If CDec(sOldCasVer) < 2.519D Then
+                    If Opt.dExt.ContainsKey("cda") = False Then
+                        Opt.dExt.Add("cda", 1)
+                    End If
+                End If
             End If
             Opt.sMkvextract = .Mkvextract
             ' With no saved path, the mkvmergeGUI registry value is tried. Registry.GetValue
