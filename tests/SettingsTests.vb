@@ -137,7 +137,7 @@ Public Class SettingsTests
         txt.Text = sTyped
         AppHost.CallPrivate(d, "txtTimeOut_Leave", txt, EventArgs.Empty)
         Assert.Equal(sShown, txt.Text)
-        d.Close()
+        d.Dispose()
         AppHost.DropForm()
     End Sub
 
@@ -164,7 +164,7 @@ Public Class SettingsTests
                 Assert.Equal(lvi.SubItems(3).Text, AppHost.Opt.dSite(CStr(lvi.Tag)).sTime)
             Next
             Assert.True(d.Enabled)
-            d.Close()
+            d.Dispose()
             AppHost.DropForm()
         End Using
     End Sub
