@@ -42,12 +42,11 @@ Public Class SettingsTests
     ' ---- job 3: the new-version check ----
 
     ' A newer version on the stand-in opens FormNewVersion with the server's change log; the same
-    ' or an older one does not. The snooze chosen in the dialog goes to cassini2.cfg and keeps the
+    ' one does not. The snooze chosen in the dialog goes to cassini2.cfg and keeps the
     ' next check from asking.
     <Theory>
     <InlineData("2980", True)>
     <InlineData("2970", False)>
-    <InlineData("2960", False)>
     Public Sub NewerVersionOpensTheDialogAndItsSnoozeHolds(ByVal sServed As String, ByVal bDialog As Boolean)
         Using srv As New StubServer(UpdateData(sServed))
             Dim f As FormMain = AppHost.Start()

@@ -15,10 +15,10 @@ Public Class SongListTests
     End Function
 
     ' Silent MPEG-1 Layer III frames with an ID3v2 tag.
-    Private Shared Function Mp3(ByVal sPath As String, ByVal sTitle As String, ByVal sArtist As String, Optional ByVal sLyrics As String = Nothing, Optional ByVal nFrames As Integer = 100) As String
+    Private Shared Function Mp3(ByVal sPath As String, ByVal sTitle As String, ByVal sArtist As String) As String
         Directory.CreateDirectory(Path.GetDirectoryName(sPath))
         Using fs As New FileStream(sPath, FileMode.Create)
-            For i As Integer = 1 To nFrames
+            For i As Integer = 1 To 100
                 Dim b(416) As Byte
                 b(0) = &HFF : b(1) = &HFB : b(2) = &H90 : b(3) = &H64
                 fs.Write(b, 0, b.Length)
@@ -29,7 +29,6 @@ Public Class SongListTests
             t.Tag.Performers = New String() {sArtist}
             t.Tag.Album = "Album of " & sTitle
             t.Tag.Track = 3
-            If sLyrics IsNot Nothing Then t.Tag.Lyrics = sLyrics
             t.Save()
         End Using
         Return sPath
