@@ -3,27 +3,16 @@ Imports System.Text
 Imports System.Threading
 Imports Cassini2
 
-' The stand-in web server for the album-art tests, started once for the class and stopped after it.
-Public Class AlbumArtServerFixture
-    Implements IDisposable
-
-    Public ReadOnly Server As New StubServer()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Server.Dispose()
-    End Sub
-End Class
-
 ' Jobs 36-38: the album-art search window (FormAlbumArt), its setting presets
 ' (FormAlbumArtSetting) and the cover preview pane of FormMain, through the forms' own handlers
 ' and methods, against the stand-in sites albumart.org, images.google.co.jp, tower.jp and
 ' hmv.co.jp of stubs/WebServer (albums in data/albums.txt); the rules of the result-page readers.
 Public Class AlbumArtTests
-    Implements IClassFixture(Of AlbumArtServerFixture)
+    Implements IClassFixture(Of StubServerFixture)
 
     Private ReadOnly web As StubServer
 
-    Public Sub New(ByVal fx As AlbumArtServerFixture)
+    Public Sub New(ByVal fx As StubServerFixture)
         web = fx.Server
     End Sub
 

@@ -1,17 +1,6 @@
 Imports System.Threading
 Imports Cassini2
 
-' The stand-in web server for the connect tests, started once for the class and stopped after it.
-Public Class ConnectServerFixture
-    Implements IDisposable
-
-    Public ReadOnly Server As New StubServer()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Server.Dispose()
-    End Sub
-End Class
-
 ' Jobs 30-33: connect mode follows the song of a running player (FormMain.22 Timer1_Tick ->
 ' ConnectSearch), seeks it from a lyric line (lbl_DoubleClick), picks and starts players
 ' (conPlayers) and takes iTunes' current track (/ikara), through the program's own classes and
@@ -19,7 +8,7 @@ End Class
 ' started as child processes and ended by their process id, the WMP state file (WMP_STUB) and
 ' the stand-in Winamp window (WINAMP_STANDIN_FILE).
 Public Class ConnectTests
-    Implements IClassFixture(Of ConnectServerFixture)
+    Implements IClassFixture(Of StubServerFixture)
     Implements IDisposable
 
     Private Shared ReadOnly SJIS As Text.Encoding = Text.Encoding.GetEncoding(932)
@@ -30,7 +19,7 @@ Public Class ConnectTests
     Private kbm As clsGetKBM
     Private form As FormMain
 
-    Public Sub New(ByVal fx As ConnectServerFixture)
+    Public Sub New(ByVal fx As StubServerFixture)
         web = fx.Server
         sDir = Path.Combine(Path.GetTempPath(), "cas-connect-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sDir)

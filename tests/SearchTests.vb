@@ -3,28 +3,17 @@ Imports System.Threading
 Imports System.Web
 Imports Cassini2
 
-' The stand-in web server for the search tests, started once for the class and stopped after it.
-Public Class SearchServerFixture
-    Implements IDisposable
-
-    Public ReadOnly Server As New StubServer()
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Server.Dispose()
-    End Sub
-End Class
-
 ' Jobs 15-24: searching the lyrics sites, fetching, showing and saving the results, through
 ' FormMain's own handlers and clsSearchLyrics/clsGetLyrics, against the stand-in sites うたまっぷ
 ' (map), LyricsMania (mania) and A-Z Lyrics (az) of stubs/WebServer (songs in data/lyrics.txt).
 Public Class SearchTests
-    Implements IClassFixture(Of SearchServerFixture)
+    Implements IClassFixture(Of StubServerFixture)
 
     Private ReadOnly web As StubServer
     Private Shared ReadOnly SJIS As Text.Encoding = Text.Encoding.GetEncoding(932)
     Private Shared ReadOnly Latin1 As Text.Encoding = Text.Encoding.GetEncoding(28591)
 
-    Public Sub New(ByVal fx As SearchServerFixture)
+    Public Sub New(ByVal fx As StubServerFixture)
         web = fx.Server
     End Sub
 

@@ -49,3 +49,14 @@ Public Class StubServer
         If Not proc.HasExited Then proc.Kill()
     End Sub
 End Class
+
+' The stand-in web server for a test class, started once for the class and stopped after it.
+Public Class StubServerFixture
+    Implements IDisposable
+
+    Public ReadOnly Server As New StubServer()
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Dispose()
+    End Sub
+End Class
