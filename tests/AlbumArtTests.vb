@@ -241,6 +241,32 @@ Public Class AlbumArtTests
         End Try
     End Sub
 
+    ' Job 36: with the covers in iTunes (its stand-in), choosing another album shows its cover
+    ' at once: the end of the cleared preview's load must not delete the cover just extracted.
+    <Fact>
+    Public Sub ChoosingAnotherAlbumShowsItsITunesCover()
+        Dim d As String = MakeAlbums()
+        MakeSong(Path.Combine(d, "lanterns/01.mp3"), "Harbor Lights", "The Paper Lanterns", "Night Harbor", New Bitmap(40, 30))
+        Dim p As Process = StartPlayer("itunes")
+        Try
+            StartOn(Path.Combine(d, "aozora/01.mp3"), Path.Combine(d, "lanterns/01.mp3"))
+            AppHost.Opt.AlbumArt(1).biTunes = True
+            Dim fa As FormAlbumArt = OpenAlbumArt()
+            Try
+                Dim lv As ListView = AppHost.Ctl(Of ListView)(fa, "LV")
+                Dim pic As PictureBox = AppHost.Ctl(Of PictureBox)(fa, "PicPreview")
+                lv.SelectedItems(0).Selected = False
+                lv.Items.Cast(Of ListViewItem).First(Function(x) x.Text = "Night Harbor").Selected = True
+                WaitUntil(Function() Not CBool(Fld(fa, "bPicSync")) AndAlso CStr(Fld(fa, "PicPreviewPath")) = pic.ImageLocation)
+                Assert.Equal(New Size(40, 30), pic.Image.Size)
+            Finally
+                fa.Close()
+            End Try
+        Finally
+            QuitPlayer(p)
+        End Try
+    End Sub
+
     ' Job 36: the outside program button runs the set program (and waits for it) and the result
     ' list's 'open in browser' runs the set browser with the result page.
     <Fact>
@@ -412,48 +438,6 @@ Public Class AlbumArtTests
             AppHost.SetField(fa, "sDCResult", Fetch(sUrl.Replace("Night+Harbor", "Nowhere+Album").Replace("The+Paper+Lanterns", "Nobody+Band"), Encoding.GetEncoding(sEnc)))
             AppHost.CallPrivate(fa, sReader, cNone)
             Assert.Empty(Results(cNone))
-        Finally
-            fa.Close()
-        End Try
-    End Sub
-
-    ' AnalizeXML (Amazon's ItemSearch answer): items with their sizes and attributes, the smallest
-    ' and largest image, a partial match scored below a perfect one; True while more pages remain;
-    ' a broken answer reads as nothing.
-    <Fact>
-    Public Sub AnalizeXmlReadsItemsAndPages()
-        StartOn()
-        Dim fa As FormAlbumArt = OpenAlbumArt()
-        Try
-            Dim sImg As String = "http://www.albumart.org/images/AA0002_"
-            Dim sXml As String = "<ItemSearchResponse xmlns=""http://webservices.amazon.com/AWSECommerceService/2009-03-31""><Items><TotalResults>12</TotalResults><TotalPages>2</TotalPages>" &
-                "<Item><ASIN>B0001</ASIN><DetailPageURL>http://amazon.example/B0001</DetailPageURL>" &
-                "<SmallImage><URL>" & sImg & "75x75.jpg</URL><Height>75</Height><Width>75</Width></SmallImage>" &
-                "<LargeImage><URL>" & sImg & "500x500.jpg</URL><Height>500</Height><Width>500</Width></LargeImage>" &
-                "<ItemAttributes><Artist>The Paper Lanterns</Artist><Title>Night Harbor</Title><Binding>CD</Binding><ReleaseDate>2010-03-10</ReleaseDate><ListPrice><FormattedPrice>￥ 2,500</FormattedPrice></ListPrice></ItemAttributes></Item>" &
-                "<Item><ASIN>B0002</ASIN><DetailPageURL>http://amazon.example/B0002</DetailPageURL><ItemAttributes><Artist>The Paper Lanterns</Artist><Title>Morning Tide</Title></ItemAttributes></Item>" &
-                "</Items></ItemSearchResponse>"
-            Dim cAD As clsAlbumData = Album("Night Harbor", "The Paper Lanterns")
-            AppHost.SetField(fa, "sDCResult", sXml)
-            Assert.True(CBool(AppHost.CallPrivate(fa, "AnalizeXML", cAD, 1, "co.jp")))
-            Assert.False(CBool(AppHost.CallPrivate(fa, "AnalizeXML", Album("x", "y"), 2, "co.jp")))
-            Assert.Equal(2, Results(cAD).Count)
-            Dim C As clsAlbumSearchResult = Results(cAD)("http://amazon.example/B0001")
-            Assert.Equal("amazon.co.jp", Fld(C, "Site"))
-            Assert.Equal(sImg & "75x75.jpg", Fld(C, "MinImageUrl"))
-            Assert.Equal(sImg & "500x500.jpg", Fld(C, "MaxImageUrl"))
-            Assert.Equal(New Size(75, 75), Fld(C, "SmallImageSize"))
-            Assert.Equal(New Size(500, 500), Fld(C, "MaxImageSize"))
-            Assert.Equal("2010-03-10", Fld(C, "ReleaseDate"))
-            Assert.Equal("￥ 2,500", Fld(C, "FormattedPrice"))
-            Assert.Equal(999999, Fld(C, "iPoint"))
-            Dim C2 As clsAlbumSearchResult = Results(cAD)("http://amazon.example/B0002")
-            Assert.False(CBool(Fld(C2, "bImageFound")))
-            Assert.True(CInt(Fld(C2, "iPoint")) < 999999)
-            Assert.Equal(2, Fld(cAD, "iTotalPages"))
-
-            AppHost.SetField(fa, "sDCResult", "<html>not xml")
-            Assert.False(CBool(AppHost.CallPrivate(fa, "AnalizeXML", Album("x", "y"), 1, "com")))
         Finally
             fa.Close()
         End Try

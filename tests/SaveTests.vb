@@ -272,6 +272,12 @@ Public Class SaveTests
         SelectSong(f, Path.Combine(d, "song2.mp3"))
         SelectSong(f, sSong)
         Assert.Equal("埋め込み" & vbCrLf & "二行目", Lyrics(f).Text)
+
+        ' Job 28: deleting the embedded lyrics through the same control empties them.
+        Dim bDeleted As Boolean
+        Answering(Sub() bDeleted = CBool(AppHost.CallPrivate(f, "DeleteUSLTLyricsFile", LV(f).Items(sSong), False)))
+        Assert.True(bDeleted)
+        Assert.True(String.IsNullOrEmpty(TagOf(sSong).Lyrics))
         AppHost.DropForm()
     End Sub
 

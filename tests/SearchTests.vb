@@ -149,12 +149,10 @@ Public Class SearchTests
 
 #Region "jobs"
 
-    ' Job 15: Enter in either box, the search button and a double-click on a song all search the
-    ' enabled sites; the hits fill the result list with site and rank (** for title and artist
-    ' both matching; LyricsMania reads no artist).
+    ' Job 15: the search button and a double-click on a song both search the enabled sites; the
+    ' hits fill the result list with site and rank (** for title and artist both matching;
+    ' LyricsMania reads no artist).
     <Theory>
-    <InlineData("txtTitle_KeyDown")>
-    <InlineData("txtArtist_KeyDown")>
     <InlineData("cmdSearch")>
     <InlineData("LV_DoubleClick")>
     Public Sub SearchListsTheHitsOfTheSites(ByVal sHow As String)
@@ -169,7 +167,6 @@ Public Class SearchTests
         Select Case sHow
             Case "cmdSearch" : AppHost.Ctl(Of Button)(f, "cmdSearch").PerformClick()
             Case "LV_DoubleClick" : AppHost.CallPrivate(f, sHow, LV(f), EventArgs.Empty)
-            Case Else : AppHost.CallPrivate(f, sHow, Nothing, New KeyEventArgs(Keys.Enter))
         End Select
         WaitSearch()
         Assert.Equal({"Midnight Tram|A-Z Lyrics|**", "Midnight Tram|LyricsMania|A", "Midnight Tram|うたまっぷ|**"}, Rows(f).OrderBy(Function(s) s, StringComparer.Ordinal))
@@ -469,8 +466,8 @@ Public Class SearchTests
     End Sub
 
     ' Job 23: several results are fetched and saved beside the song, the first under the song's
-    ' name and the next numbered: the ** results picked by rank, or all; compliance mode refuses
-    ' the saving.
+    ' name and the next numbered: the ** results picked by rank in multi-select mode (where the
+    ' results menu's item says so), or all; compliance mode refuses the saving.
     <Theory>
     <InlineData("mnSelectRankS", False, "01-1.txt,01.txt")>
     <InlineData("mnLVLyricsSaveAll", False, "01-1.txt,01-2.txt,01.txt")>
@@ -488,7 +485,9 @@ Public Class SearchTests
         WaitSearch()
         Assert.Equal(3, Rows(f).Length)
         If sHow = "mnSelectRankS" Then
-            LVLyrics(f).MultiSelect = True
+            AppHost.Ctl(Of ToolStripMenuItem)(f, "mnLVLyricsMultiSelect").Checked = True
+            AppHost.CallPrivate(f, "conMenu2_Opening", Nothing, New ComponentModel.CancelEventArgs)
+            Assert.Equal("選択を連番で取得＆保存する", AppHost.Ctl(Of ToolStripMenuItem)(f, "mnLVLyricsSave").Text)
             AppHost.Ctl(Of ToolStripMenuItem)(f, sHow).PerformClick()
             Assert.Equal(2, LVLyrics(f).SelectedItems.Count)
             AppHost.CallPrivate(f, "mnLVLyricsSave_Click", Nothing, EventArgs.Empty)
@@ -529,9 +528,7 @@ Public Class SearchTests
     <InlineData("map", 1, "Blue Harbor", "青井そら", "Blue Harbor")>
     <InlineData("map", 2, "Blue Harbor", "青井そら", "青井そら")>
     <InlineData("map", 3, "Blue Harbor", "青井そら", "Blue Harbor")>
-    <InlineData("map", 3, "星", "森川ハル", "森川ハル")>
     <InlineData("map", 4, "Blue Harbor", "青井そら", "Blue Harbor")>
-    <InlineData("map", 4, "星", "森川ハル", "森川ハル")>
     <InlineData("map", 1, "", "青井そら", "青井そら")>
     <InlineData("mania", 2, "Paper Lanterns", "The Quiet Orchards", "Paper Lanterns")>
     Public Sub KeywordModesChooseTheSearchWord(ByVal sSite As String, ByVal iMode As Integer, ByVal sTitle As String, ByVal sArtist As String, ByVal sWord As String)

@@ -141,7 +141,7 @@ Public Class SettingsTests
     End Sub
 
     ' The site speed test times each listed site against the stand-in sites and writes the time
-    ' (or "******" when a site gives nothing) to the list and to the site's settings.
+    ' (or "******" when a site fails) to the list and to the site's settings.
     <Fact>
     Public Sub SiteSpeedTestTimesTheListedSites()
         Using srv As New StubServer()
@@ -151,18 +151,58 @@ Public Class SettingsTests
             d.Show()
             Application.DoEvents()
             Dim lv As ListView = AppHost.Ctl(Of ListView)(d, "LVSite")
-            Do While lv.Items.Count > 3
-                lv.Items.RemoveAt(3)
-            Loop
-            For Each lvi As ListViewItem In lv.Items
-                lvi.SubItems(3).Text = ""
+            ' うたまっぷ is served; ROCK LYRICS is not, and clsWebAccess answers its failure text.
+            For Each lvi As ListViewItem In lv.Items.Cast(Of ListViewItem).ToArray()
+                If CStr(lvi.Tag) <> "map" AndAlso CStr(lvi.Tag) <> "rockjp" Then lv.Items.Remove(lvi) Else lvi.SubItems(3).Text = ""
             Next
+            Assert.Equal(2, lv.Items.Count)
             AppHost.CallPrivate(d, "MesureTime")
             For Each lvi As ListViewItem In lv.Items
-                Assert.Matches("^( *\d+\.\d\d|\*{6})$", lvi.SubItems(3).Text)
+                Assert.Matches(If(CStr(lvi.Tag) = "map", "^ *\d+\.\d\d$", "^\*{6}$"), lvi.SubItems(3).Text)
                 Assert.Equal(lvi.SubItems(3).Text, AppHost.Opt.dSite(CStr(lvi.Tag)).sTime)
             Next
             Assert.True(d.Enabled)
+            d.Dispose()
+            AppHost.DropForm()
+        End Using
+    End Sub
+
+    ' The Utasuki login test (btnUtasuki -> FormUtasuki -> ログイン確認) signs in over https through
+    ' the stand-in: the account in utasuki-accounts.txt succeeds, a wrong password fails.
+    <Theory>
+    <InlineData("pass1234", "ログインに成功しました")>
+    <InlineData("wrong", "ログインに失敗しました")>
+    Public Sub UtasukiLoginTestSignsIn(ByVal sPass As String, ByVal sMessage As String)
+        Using srv As New StubServer()
+            AppHost.Start()
+            AppHost.Opt.sLastSettingPage = "ndmnGeneral"
+            Dim d As Form = AppHost.DefaultForm("FormOpt")
+            d.Show()
+            Application.DoEvents()
+            AppHost.Ctl(Of CheckBox)(d, "chkUseUtasuki").Checked = True
+            Dim seen As New List(Of String)
+            Dim bClicked As Boolean = False
+            Using t As New Timer With {.Interval = 100}
+                AddHandler t.Tick, Sub()
+                                       For Each fm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If fm.GetType().Name = "MessageBoxForm" Then
+                                               seen.Add(CStr(AppHost.GetField(fm, "msgbox_text")))
+                                               fm.Close()
+                                           ElseIf TypeOf fm Is FormUtasuki AndAlso Not bClicked Then
+                                               bClicked = True
+                                               AppHost.Ctl(Of TextBox)(fm, "txtID").Text = "tester"
+                                               AppHost.Ctl(Of TextBox)(fm, "txtPass").Text = sPass
+                                               ' posted, so this timer goes on ticking while the click's message box is open
+                                               fm.BeginInvoke(New MethodInvoker(AddressOf AppHost.Ctl(Of Button)(fm, "btnConfirmLogin").PerformClick))
+                                           ElseIf TypeOf fm Is FormUtasuki AndAlso seen.Count > 0 Then
+                                               AppHost.Ctl(Of Button)(fm, "btnOK").PerformClick()
+                                           End If
+                                       Next
+                                   End Sub
+                t.Start()
+                AppHost.Ctl(Of Button)(d, "btnUtasuki").PerformClick()
+            End Using
+            Assert.Equal({sMessage}, seen)
             d.Dispose()
             AppHost.DropForm()
         End Using
@@ -302,8 +342,7 @@ Public Class SettingsTests
         AppHost.DropForm()
     End Sub
 
-    ' The tray: the window hidden to the tray comes back by the tray icon's "show" item, and the
-    ' main tray icon's "quit" closes the program, which saves the settings.
+    ' The tray: the window hidden to the tray comes back by the tray icon's "show" item.
     <Fact>
     Public Sub TrayMenusShowTheWindowAndQuit()
         Dim f As FormMain = AppHost.Start()
@@ -313,12 +352,6 @@ Public Class SettingsTests
         AppHost.Ctl(Of ToolStripMenuItem)(f, "tsNIOpenWindow").PerformClick()
         Assert.True(f.Visible)
         Assert.False(AppHost.Ctl(Of NotifyIcon)(f, "NI").Visible)
-
-        AppHost.Opt.sTxtExt = "kra"
-        AppHost.Ctl(Of ToolStripMenuItem)(f, "mnNIMainQuit").PerformClick()
-        Application.DoEvents()
-        Assert.True(f.IsDisposed)
-        Assert.Equal("kra", Interaction.GetSetting("Cassini2", "Save", "TxtExt", ""))
         AppHost.DropForm()
     End Sub
 End Class

@@ -247,27 +247,44 @@ Public Class SongListTests
     End Sub
 
     <Theory>
-    <InlineData("MediaInfo", "a.mp3")>
-    <InlineData("mp3infp", "a.mp3")>
-    <InlineData("Shell32", "a.mp3")>
-    <InlineData("mp3infp", "b.flac")>
-    Public Sub Job10_EachTagReaderReadsTheTags(ByVal sReader As String, ByVal sFile As String)
+    <InlineData("MediaInfo")>
+    <InlineData("mp3infp")>
+    <InlineData("Shell32")>
+    Public Sub Job10_EachTagReaderReadsTheTags(ByVal sReader As String)
         Dim d As String = Library()
         Dim f As FormMain = AppHost.Start()
         AppHost.Opt.bReadInfoMediaInfo = (sReader = "MediaInfo")
         AppHost.Opt.bReadInfomp3infp = (sReader = "mp3infp")
         AppHost.Opt.bReadInfoShell32 = (sReader = "Shell32")
         ' the callers give the song's path in C too (the Shell32 reader takes it from there)
-        Dim C As New clsInfo With {.sFilePath = Path.Combine(d, sFile)}
+        Dim C As New clsInfo With {.sFilePath = Path.Combine(d, "a.mp3")}
         f.GetInfoTotal(C.sFilePath, C)
-        If sFile = "a.mp3" Then
-            Assert.Equal({"さくら", "歌手A", "Album of さくら", "3"}, {C.sTitle, C.sArtist, C.sAlbum, CInt(C.sTrack).ToString})
-        ElseIf sReader = "mp3infp" Then
-            ' mp3infp reads no FLAC
-            Assert.Equal({"", "", "", ""}, {C.sTitle, C.sArtist, C.sAlbum, C.sTrack})
-        Else
-            Assert.Equal({"Blue Sky", "Band B", "Album B", "5"}, {C.sTitle, C.sArtist, C.sAlbum, C.sTrack})
-        End If
+        Assert.Equal({"さくら", "歌手A", "Album of さくら", "3"}, {C.sTitle, C.sArtist, C.sAlbum, CInt(C.sTrack).ToString})
+    End Sub
+
+    ' Job 10: with both readers on, the longer value wins, so each must give the tag's text: an
+    ' ID3v1 title in Shift-JIS, an ID3v2 artist with a "/" in it.
+    <Fact>
+    Public Sub Job10_ReadersTogetherKeepTheTagsText()
+        Dim sPath As String = Path.Combine(NewDir(), "v1.mp3")
+        Mp3(sPath, "", "AC/DC")
+        Using t As TagLib.File = TagLib.File.Create(sPath)
+            t.RemoveTags(TagLib.TagTypes.Id3v1)
+            t.Save()
+        End Using
+        Dim v1(127) As Byte
+        Encoding.ASCII.GetBytes("TAG").CopyTo(v1, 0)
+        SJIS.GetBytes("さくら").CopyTo(v1, 3)
+        Using fs As New FileStream(sPath, FileMode.Append)
+            fs.Write(v1, 0, v1.Length)
+        End Using
+        Dim f As FormMain = AppHost.Start()
+        AppHost.Opt.bReadInfoMediaInfo = False
+        AppHost.Opt.bReadInfomp3infp = True
+        AppHost.Opt.bReadInfoShell32 = True
+        Dim C As New clsInfo With {.sFilePath = sPath}
+        f.GetInfoTotal(C.sFilePath, C)
+        Assert.Equal({"さくら", "AC/DC"}, {C.sTitle, C.sArtist})
     End Sub
 
     <Fact>
@@ -281,6 +298,22 @@ Public Class SongListTests
         AppHost.Ctl(Of ContextMenuStrip)(f, "conMenu_2").Tag = "reload"
         AppHost.CallPrivate(f, "mnMenu2_All_Click", f, EventArgs.Empty)
         Assert.Contains("a.mp3|桜|歌手A", Rows(f))
+    End Sub
+
+    <Fact>
+    Public Sub Job10_SharedSubmenuOpensOnEnteringEachOfItsItems()
+        Dim f As FormMain = AppHost.Start(Library())
+        Dim con As ContextMenuStrip = AppHost.Ctl(Of ContextMenuStrip)(f, "conMenu")
+        Dim con2 As ContextMenuStrip = AppHost.Ctl(Of ContextMenuStrip)(f, "conMenu_2")
+        con.Show(LV(f), 0, 0)
+        For Each s As String In {"mnEditor", "mnReload"}
+            ' the mouse moving onto the item, as the menu sees it
+            Dim r As Drawing.Rectangle = AppHost.Ctl(Of ToolStripMenuItem)(f, s).Bounds
+            AppHost.CallPrivate(con, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, r.X + 5, r.Y + 5, 0))
+            Assert.True(con2.Visible)
+            Assert.Equal(If(s = "mnEditor", "editor", "reload"), con2.Tag)
+        Next
+        con.Close()
     End Sub
 
     <Theory>

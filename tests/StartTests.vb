@@ -51,6 +51,7 @@ Public Class StartTests
         AppHost.Opt.bUseProxy = True
         AppHost.Opt.sProxyAddress = "127.0.0.1"
         AppHost.Opt.sProxyPort = "8181"
+        AppHost.Opt.sTagEditorPath = "/usr/bin/tagger"
         mod_Cassini2.dStrReplace = New Dictionary(Of String, String)(Replacements)
         If sFile = "" Then f.SaveSet() Else Assert.True(f.SaveSetIni(sFile))
 
@@ -61,6 +62,7 @@ Public Class StartTests
         Assert.True(AppHost.Opt.bUseProxy)
         Assert.Equal("127.0.0.1", AppHost.Opt.sProxyAddress)
         Assert.Equal("8181", AppHost.Opt.sProxyPort)
+        Assert.Equal("/usr/bin/tagger", AppHost.Opt.sTagEditorPath)
         Assert.Equal(Replacements, mod_Cassini2.dStrReplace)
 
         AppHost.Opt.sProxyPort = "8282"
@@ -246,6 +248,15 @@ Public Class StartTests
         Assert.False(AppHost.Opt.bReg)
         Assert.Equal(sIni, AppHost.Opt.sNowIniFile)
         Assert.Equal("8383", AppHost.Opt.sProxyPort)
+
+        ' Job 5: closing after a search and that load still saves, to the loaded file.
+        AppHost.SetField(f, "bAccessed", True)
+        f.WindowToTaskTray()
+        AppHost.Opt.sProxyPort = "8484"
+        AppHost.Ctl(Of ToolStripMenuItem)(f, "mnNIMainQuit").PerformClick()
+        Application.DoEvents()
+        Assert.True(f.IsDisposed)
+        Assert.Contains("ProxyPort=8484", File.ReadAllText(sIni))
         AppHost.DropForm()
         File.Delete(sIni)
     End Sub

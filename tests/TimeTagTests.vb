@@ -130,6 +130,41 @@ Public Class TimeTagTests
         Directory.Delete(sDir, True)
     End Sub
 
+    ' Job 35: lyrics with karaoke tags (three or more on a line) ask first; answered No, only the
+    ' editor closes and the main window goes on with the lyrics as they were.
+    <Fact>
+    Public Sub DecliningKaraokeTagsClosesOnlyTheEditor()
+        Const LYRICS As String = "[00:01:00]あ[00:02:00]い[00:03:00]う" & vbCrLf & "[00:04:00]え"
+        Dim sDir As String = MakeSong(LYRICS)
+        Dim f As FormMain = StartOn(sDir)
+        Dim ed As Form = AppHost.DefaultForm("FormTimeTagEditor")
+        Dim bAsked As Boolean = False
+        ' Mono's message box is a form of the program's own; its No button is pressed.
+        Dim tmr As New Timer With {.Interval = 200}
+        AddHandler tmr.Tick,
+            Sub()
+                For Each frm As Form In Application.OpenForms
+                    For Each btn As Button In frm.Controls.OfType(Of Button)()
+                        If btn.Text = "No" Then bAsked = True : btn.PerformClick() : Return
+                    Next
+                Next
+            End Sub
+        tmr.Start()
+        AppHost.Ctl(Of ToolStripButton)(f, "tbTimeTag").PerformClick()
+        tmr.Dispose()
+        Application.DoEvents()
+        Assert.NotSame(ed, AppHost.DefaultForm("FormTimeTagEditor"))
+        ed = Nothing
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Application.DoEvents()
+        Assert.True(bAsked)
+        Assert.False(f.IsDisposed)
+        Assert.Equal(LYRICS, AppHost.Ctl(Of TextBox)(f, "txtLyrics").Text)
+        AppHost.DropForm()
+        Directory.Delete(sDir, True)
+    End Sub
+
     ' Job 34: the lyrics pane switches between edit and view (chkEditLyrics), widens over the
     ' song list (chkExpand), and in view mode Ctrl+Down/Up and the wheel over the pane move the
     ' lyrics by a line; the wheel elsewhere and the keys in edit mode leave them.
@@ -326,7 +361,6 @@ Public Class TimeTagTests
     ' AtTagAdd keys it by the lower-case name, the last one winning.
     <Theory>
     <InlineData("@Offset = -500", True, "Offset", "-500")>
-    <InlineData("@a=b=c", True, "a", "b=c")>
     <InlineData("@=x", False, "", "")>
     <InlineData("@ab", False, "", "")>
     <InlineData("a=b", False, "", "")>

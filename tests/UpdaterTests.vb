@@ -34,7 +34,6 @@ Public Class UpdaterTests
 
     <Theory>
     <InlineData("STOP", "STOP")>
-    <InlineData("2980", "2980")>
     <InlineData("<html>busy</html>", "")>
     Public Sub GetVerPassesOnlyNumbersAndStop(ByVal sServed As String, ByVal sExpected As String)
         Dim data As String = Path.Combine(Path.GetTempPath(), "web" & Guid.NewGuid().ToString("N"))

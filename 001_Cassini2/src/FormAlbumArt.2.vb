@@ -598,8 +598,8 @@ Partial Public Class FormAlbumArt
             Catch ex As Exception
             End Try
         End If
-        ' Temp files are removed only here, after the PictureBox has finished reading them.
-        DeleteAllTmpFile()
+        ' Temp files are removed only here, once no newer path (just extracted) waits to load.
+        If PicPreviewPath = tmp Then DeleteAllTmpFile()
         ' The toolbar stays disabled while any search is running.
         tsPicPreview.Enabled = Not bAllAutoSearching And Not bSearching
     End Sub

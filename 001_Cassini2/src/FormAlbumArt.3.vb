@@ -690,7 +690,7 @@ Partial Public Class FormAlbumArt
             C.MaxImageUrl = C.LargeImageUrl
             AddAlbumResult(cAD, C)
         Next
-        EndAddAlbumResult()
+        ViewLVWeb(cAD)
     End Sub
     '--- Analize Google -------------------------------------------------------------------------------
     ' Reads the image result page: each image is a link to /imgres?imgurl=...&imgrefurl=...&h=...&w=...
@@ -721,7 +721,7 @@ Partial Public Class FormAlbumArt
             End If
             AddAlbumResult(cAD, C)
         Next
-        EndAddAlbumResult()
+        ViewLVWeb(cAD)
     End Sub
     '--- Analize Tower --------------------------------------------------------------------------------
     ' Reads the result page: one <div class="item"> per item with the item link, thumbnail, title,
@@ -748,7 +748,7 @@ Partial Public Class FormAlbumArt
             C.MaxImageUrl = C.LargeImageUrl
             AddAlbumResult(cAD, C)
         Next
-        EndAddAlbumResult()
+        ViewLVWeb(cAD)
     End Sub
     '--- Analize HMV ----------------------------------------------------------------------------------
     ' Reads the result page (decoded from Shift_JIS): one <table class="item"> per item with the
@@ -778,7 +778,7 @@ Partial Public Class FormAlbumArt
             C.MaxImageUrl = C.LargeImageUrl
             AddAlbumResult(cAD, C)
         Next
-        EndAddAlbumResult()
+        ViewLVWeb(cAD)
     End Sub
     '--- Analize XML (Amazon) -------------------------------------------------------------------------
     ' Reads one page of the Amazon ItemSearch answer (ResponseGroup Medium). Returns True while
@@ -827,7 +827,7 @@ Partial Public Class FormAlbumArt
             Next
             AddAlbumResult(cAD, C)
         Next
-        EndAddAlbumResult()
+        ViewLVWeb(cAD)
         Return iItems > 0 AndAlso iPage < cAD.iTotalPages
     End Function
     ' Inner text of the first node on the path (element names without namespace), or "".
@@ -846,7 +846,7 @@ Partial Public Class FormAlbumArt
     End Function
     '--- Add a result ---------------------------------------------------------------------------------
     ' Fetches the largest image (through http_proxy, as the other image downloads), takes its size
-    ' and thumbnail, scores the result and adds it to cAD.dResult and to LVWeb as ViewLVWeb does.
+    ' and thumbnail, scores the result and adds it to cAD.dResult; the reader then shows them by ViewLVWeb.
     ' A result whose page is already listed is skipped. The first perfect match becomes sFoundPerfect.
     Private Sub AddAlbumResult(ByRef cAD As clsAlbumData, ByVal C As clsAlbumSearchResult)
         If C.DetailPageURL = "" OrElse cAD.dResult.ContainsKey(C.DetailPageURL) Then Return
@@ -864,24 +864,7 @@ Partial Public Class FormAlbumArt
             cAD.sFoundPerfect = C.DetailPageURL
         End If
         cAD.dResult.Add(C.DetailPageURL, C)
-
-        listViewItemSorter.Cancel = True
-        Dim Itm As ListViewItem = LVWeb.Items.Add(C.Title & " / " & C.Artist)
-        If C.iPoint = 999999 Then
-            Itm.Font = New System.Drawing.Font(Itm.Font.FontFamily, Itm.Font.Size, System.Drawing.FontStyle.Bold)
-        End If
-        SetLVWebSubItems(Itm, C)
-        If C.bImageFound Then
-            imgList.Images.Add(C.thumbImage)
-            Itm.ImageIndex = imgList.Images.Count - 1
-        Else
-            Itm.ImageIndex = 0
-        End If
         Application.DoEvents()
-    End Sub
-    Private Sub EndAddAlbumResult()
-        listViewItemSorter.Cancel = False
-        LVWeb.Sort()
     End Sub
 
 End Class

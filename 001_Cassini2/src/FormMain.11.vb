@@ -210,7 +210,7 @@ Partial Public Class FormMain
         Ini.SaveIniSetting(sIniPath, sSec, "bDblClkPlay", Opt.bDblClkPlay)
         Ini.SaveIniSetting(sIniPath, sSec, "bDblClkSearch", Opt.bDblClkSearch)
         Ini.SaveIniSetting(sIniPath, sSec, "bDblClkMediaPlayer", Opt.bDblCklMediaPlayer)
-        Ini.SaveIniSetting(sIniPath, sSec, "bTagEditorPath", Opt.sTagEditorPath)
+        Ini.SaveIniSetting(sIniPath, sSec, "sTagEditorPath", Opt.sTagEditorPath)
         Ini.SaveIniSetting(sIniPath, sSec, "sOutputPlayList", Opt.sOutputPlayList)
 
         sSec = "Search"

@@ -733,6 +733,12 @@ Partial Public Class FormMain
         mnMenu2_Sep.Visible = False
         mnMenu2_TagEditorPath.Visible = False
     End Sub
+    Private Sub mnEditor_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnEditor.MouseEnter, mnReload.MouseEnter, mnOutputPlayList.MouseEnter
+        ' Mono opens an item's drop-down on entering it, then selects the item, which closes the
+        ' other items' drop-downs: conMenu_2 among them. It is opened again once the item is selected.
+        Dim myMenu As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
+        If myMenu.HasDropDownItems Then myMenu.ShowDropDown()
+    End Sub
 
 #End Region
 

@@ -791,7 +791,7 @@ EndProc:
         mnLVLyricsSelectRank.Visible = bMultiSelectMode
         mnLVLyricsSaveAll.Enabled = LVLyrics.Items.Count > 1
 
-        mnSaveLyrics.Text = "選択を" + If(bMultiSelectMode, "連番で", "") + "取得＆保存する"
+        mnLVLyricsSave.Text = "選択を" + If(bMultiSelectMode, "連番で", "") + "取得＆保存する"
 
         If bMultiSelectMode = False Then
             mnGetCassiniCharType.Enabled = False

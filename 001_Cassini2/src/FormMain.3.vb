@@ -530,7 +530,8 @@ Partial Public Class FormMain
             ' Rnd is in [0, 1), so iIndex runs from 1 to iCount, matching the keys added above.
             ' Example: iCount = 3 and Rnd = 0.7 give Int(3.1) = 3.
             iIndex = CInt(Int(iCount * Rnd() + 1))
-            OpenBrowser(Opt.dSite(dAccessSites(iIndex)).sURL)
+            ' Settings loaded since the search renew the sites, so none may be left accessed.
+            If iCount > 0 Then OpenBrowser(Opt.dSite(dAccessSites(iIndex)).sURL)
         End If
         Me.Visible = False
         bSaved = False

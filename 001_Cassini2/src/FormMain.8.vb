@@ -8,6 +8,11 @@ Imports Microsoft.Win32
 Imports System.Runtime.InteropServices.Marshal
 Imports iTunes = WMPLib
 
+Imports mod_Cassini2.Declarations
+Imports mod_Cassini2.Opt
+Imports mod_Cassini2.InstantDialog
+Imports mod_Cassini2.RunApp
+Imports mod_Cassini2.Common
 Imports CASClass
 Imports Cassini2.CustomClass
 
@@ -15,9 +20,10 @@ Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Loads every setting from the XML file sIniFile into Opt and the form's controls. Returns
-    ''' False only when sIniFile (a bare name taken in the program folder) does not exist. If the file exists but cannot be
-    ''' deserialized, InitXML defaults are used and the method still returns True.
+    ''' Loads every setting from the XML file sIniFile into the module-level option variables and
+    ''' the form's controls. Returns False only when sIniFile does not exist. If the file
+    ''' exists but cannot be deserialized, InitXML defaults are used and the method still returns
+    ''' True.
     ''' </summary>
     Public Function GetSetXml(ByVal sIniFile As String) As Boolean
         Dim fs As System.IO.FileStream

@@ -1913,7 +1913,7 @@ Partial Public Class FormMain
             .lSiteNo = 59
             .bAccessed = False
             .sURL = "http://rocklyric.jp/"
-            .sSearchURL = "http://http://rocklyric.jp/searchlyric.php?title=[TITLE]&x=0&y=0"
+            .sSearchURL = "http://rocklyric.jp/searchlyric.php?title=[TITLE]&x=0&y=0"
             .lScore = CInt(GetSetting(sKeys, Section, "Scorerockjp", CStr(0)))
             .bFirstofLyrics = False
             .bAPartofLyrics = False

@@ -623,7 +623,7 @@ Partial Public Class FormOpt
         Me.cmbKeyword2.Location = New System.Drawing.Point(117, 32)
         Me.cmbKeyword2.Size = New System.Drawing.Size(170, 24)
         Me.cmbKeyword2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbKeyword2.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbKeyword2.Items.AddRange(New Object() {"1文字", "2文字", "3文字", "4文字"})
         Me.pnlKeyword.Controls.Add(Me.cmbKeyword2)
         Me.Label61.AutoSize = True
         Me.Label61.Location = New System.Drawing.Point(8, 60)
@@ -733,7 +733,7 @@ Partial Public Class FormOpt
         Me.cmbEngine.Location = New System.Drawing.Point(117, 640)
         Me.cmbEngine.Size = New System.Drawing.Size(170, 24)
         Me.cmbEngine.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbEngine.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbEngine.Items.AddRange(New Object() {"Doubleエンジン", "Singleエンジン"})
         Me.tbpgSearch.Controls.Add(Me.cmbEngine)
         Me.chkTaskTrayinAllAutoMode.AutoSize = True
         Me.chkTaskTrayinAllAutoMode.Location = New System.Drawing.Point(8, 20)
@@ -750,7 +750,7 @@ Partial Public Class FormOpt
         Me.cmbAutoMultiSave.Location = New System.Drawing.Point(198, 72)
         Me.cmbAutoMultiSave.Size = New System.Drawing.Size(170, 24)
         Me.cmbAutoMultiSave.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbAutoMultiSave.Items.AddRange(New Object() {"0", "1", "2", "3", "4"})
+        Me.cmbAutoMultiSave.Items.AddRange(New Object() {"**のみ", "A以上", "B以上", "C以上", "すべて"})
         Me.grpAllAutoMode.Controls.Add(Me.cmbAutoMultiSave)
         Me.chkAutoMultiSaveAll.AutoSize = True
         Me.chkAutoMultiSaveAll.Location = New System.Drawing.Point(8, 100)
@@ -759,7 +759,7 @@ Partial Public Class FormOpt
         Me.cmbAutoMultiSaveAll.Location = New System.Drawing.Point(225, 100)
         Me.cmbAutoMultiSaveAll.Size = New System.Drawing.Size(170, 24)
         Me.cmbAutoMultiSaveAll.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbAutoMultiSaveAll.Items.AddRange(New Object() {"0", "1", "2", "3", "4"})
+        Me.cmbAutoMultiSaveAll.Items.AddRange(New Object() {"**のみ", "A以上", "B以上", "C以上", "すべて"})
         Me.grpAllAutoMode.Controls.Add(Me.cmbAutoMultiSaveAll)
         Me.grpAllAutoMode.Location = New System.Drawing.Point(8, 668)
         Me.grpAllAutoMode.Size = New System.Drawing.Size(600, 132)
@@ -899,7 +899,7 @@ Partial Public Class FormOpt
         Me.rdoReplaceAlphabet1.Text = "rdoReplaceAlphabet1"
         Me.GroupBox1.Controls.Add(Me.rdoReplaceAlphabet1)
         Me.rdoReplaceAlphabet2.AutoSize = True
-        Me.rdoReplaceAlphabet2.Location = New System.Drawing.Point(442, 20)
+        Me.rdoReplaceAlphabet2.Location = New System.Drawing.Point(436, 20)
         Me.rdoReplaceAlphabet2.Text = "rdoReplaceAlphabet2"
         Me.GroupBox1.Controls.Add(Me.rdoReplaceAlphabet2)
         Me.GroupBox1.Location = New System.Drawing.Point(8, 226)
@@ -966,7 +966,7 @@ Partial Public Class FormOpt
         Me.cmbCueCode.Location = New System.Drawing.Point(117, 194)
         Me.cmbCueCode.Size = New System.Drawing.Size(170, 24)
         Me.cmbCueCode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbCueCode.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbCueCode.Items.AddRange(New Object() {"自動判別", "Shift_JIS", "UTF-16", "UTF-8"})
         Me.tbpgLyricsFile.Controls.Add(Me.cmbCueCode)
         Me.Label49.AutoSize = True
         Me.Label49.Location = New System.Drawing.Point(8, 222)
@@ -1016,7 +1016,7 @@ Partial Public Class FormOpt
         Me.cmbSaveCharType.Location = New System.Drawing.Point(117, 86)
         Me.cmbSaveCharType.Size = New System.Drawing.Size(170, 24)
         Me.cmbSaveCharType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbSaveCharType.Items.AddRange(New Object() {"0", "1", "2", "3", "4"})
+        Me.cmbSaveCharType.Items.AddRange(New Object() {"Shift_JIS", "UTF-16", "UTF-8", "UTF-16 (BOMなし)", "UTF-8 (BOMなし)"})
         Me.pnlSaveLyricsFile.Controls.Add(Me.cmbSaveCharType)
         Me.pnlSaveLyricsFile.Location = New System.Drawing.Point(8, 250)
         Me.pnlSaveLyricsFile.Size = New System.Drawing.Size(600, 118)
@@ -1106,12 +1106,12 @@ Partial Public Class FormOpt
         Me.cmbTiming1OnSaved.Location = New System.Drawing.Point(8, 56)
         Me.cmbTiming1OnSaved.Size = New System.Drawing.Size(170, 24)
         Me.cmbTiming1OnSaved.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbTiming1OnSaved.Items.AddRange(New Object() {"0", "1", "2"})
+        Me.cmbTiming1OnSaved.Items.AddRange(New Object() {"保存時・埋め込み時", "歌詞ファイル保存時", "歌詞埋め込み時"})
         Me.pnlExecuteOnSaved.Controls.Add(Me.cmbTiming1OnSaved)
         Me.cmbTiming2OnSaved.Location = New System.Drawing.Point(184, 56)
         Me.cmbTiming2OnSaved.Size = New System.Drawing.Size(170, 24)
         Me.cmbTiming2OnSaved.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbTiming2OnSaved.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbTiming2OnSaved.Items.AddRange(New Object() {"常に", "連携モード時のみ"})
         Me.pnlExecuteOnSaved.Controls.Add(Me.cmbTiming2OnSaved)
         Me.pnlExecuteOnSaved.Location = New System.Drawing.Point(8, 46)
         Me.pnlExecuteOnSaved.Size = New System.Drawing.Size(584, 88)
@@ -1210,7 +1210,7 @@ Partial Public Class FormOpt
         Me.cmbm3uArtistTitle.Location = New System.Drawing.Point(117, 372)
         Me.cmbm3uArtistTitle.Size = New System.Drawing.Size(170, 24)
         Me.cmbm3uArtistTitle.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbm3uArtistTitle.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbm3uArtistTitle.Items.AddRange(New Object() {"アーティスト - タイトル", "タイトル - アーティスト"})
         Me.tbpgSongFile.Controls.Add(Me.cmbm3uArtistTitle)
         Me.tabCont.TabPages.Add(Me.tbpgSongFile)
         Me.tbpgFutai.Name = "tbpgFutai"
@@ -1239,13 +1239,13 @@ Partial Public Class FormOpt
         Me.Label18.Text = "Label18"
         Me.tbpgFutai.Controls.Add(Me.Label18)
         Me.txtFutaiCharacterArtist.Location = New System.Drawing.Point(423, 102)
-        Me.txtFutaiCharacterArtist.Size = New System.Drawing.Size(200, 22)
+        Me.txtFutaiCharacterArtist.Size = New System.Drawing.Size(190, 22)
         Me.tbpgFutai.Controls.Add(Me.txtFutaiCharacterArtist)
         Me.Label19.AutoSize = True
-        Me.Label19.Location = New System.Drawing.Point(629, 102)
+        Me.Label19.Location = New System.Drawing.Point(314, 130)
         Me.Label19.Text = "Label19"
         Me.tbpgFutai.Controls.Add(Me.Label19)
-        Me.cmdFutaiCharacterNormal.Location = New System.Drawing.Point(738, 102)
+        Me.cmdFutaiCharacterNormal.Location = New System.Drawing.Point(423, 128)
         Me.cmdFutaiCharacterNormal.Size = New System.Drawing.Size(110, 24)
         Me.cmdFutaiCharacterNormal.Text = "cmdFutaiCharacterNormal"
         Me.tbpgFutai.Controls.Add(Me.cmdFutaiCharacterNormal)
@@ -1272,12 +1272,12 @@ Partial Public Class FormOpt
         Me.cmbFButtonMethod.Location = New System.Drawing.Point(117, 178)
         Me.cmbFButtonMethod.Size = New System.Drawing.Size(170, 24)
         Me.cmbFButtonMethod.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFButtonMethod.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbFButtonMethod.Items.AddRange(New Object() {"簡易処理", "本格処理"})
         Me.tbpgFutai.Controls.Add(Me.cmbFButtonMethod)
         Me.cmbFButtonMethodArtist.Location = New System.Drawing.Point(293, 178)
         Me.cmbFButtonMethodArtist.Size = New System.Drawing.Size(170, 24)
         Me.cmbFButtonMethodArtist.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFButtonMethodArtist.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbFButtonMethodArtist.Items.AddRange(New Object() {"簡易処理", "本格処理"})
         Me.tbpgFutai.Controls.Add(Me.cmbFButtonMethodArtist)
         Me.Label12.AutoSize = True
         Me.Label12.Location = New System.Drawing.Point(8, 206)
@@ -1286,12 +1286,12 @@ Partial Public Class FormOpt
         Me.cmbFPrevMethod.Location = New System.Drawing.Point(117, 206)
         Me.cmbFPrevMethod.Size = New System.Drawing.Size(170, 24)
         Me.cmbFPrevMethod.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFPrevMethod.Items.AddRange(New Object() {"0", "1", "2"})
+        Me.cmbFPrevMethod.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理"})
         Me.tbpgFutai.Controls.Add(Me.cmbFPrevMethod)
         Me.cmbFPrevMethodArtist.Location = New System.Drawing.Point(293, 206)
         Me.cmbFPrevMethodArtist.Size = New System.Drawing.Size(170, 24)
         Me.cmbFPrevMethodArtist.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFPrevMethodArtist.Items.AddRange(New Object() {"0", "1", "2"})
+        Me.cmbFPrevMethodArtist.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理"})
         Me.tbpgFutai.Controls.Add(Me.cmbFPrevMethodArtist)
         Me.Label13.AutoSize = True
         Me.Label13.Location = New System.Drawing.Point(8, 234)
@@ -1300,12 +1300,12 @@ Partial Public Class FormOpt
         Me.cmbFAfterMethod.Location = New System.Drawing.Point(117, 234)
         Me.cmbFAfterMethod.Size = New System.Drawing.Size(170, 24)
         Me.cmbFAfterMethod.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFAfterMethod.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbFAfterMethod.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理", "すべてカット"})
         Me.tbpgFutai.Controls.Add(Me.cmbFAfterMethod)
         Me.cmbFAfterMethodArtist.Location = New System.Drawing.Point(293, 234)
         Me.cmbFAfterMethodArtist.Size = New System.Drawing.Size(170, 24)
         Me.cmbFAfterMethodArtist.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFAfterMethodArtist.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbFAfterMethodArtist.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理", "すべてカット"})
         Me.tbpgFutai.Controls.Add(Me.cmbFAfterMethodArtist)
         Me.Label14.AutoSize = True
         Me.Label14.Location = New System.Drawing.Point(8, 262)
@@ -1314,12 +1314,12 @@ Partial Public Class FormOpt
         Me.cmbFAllPrevMethod.Location = New System.Drawing.Point(117, 262)
         Me.cmbFAllPrevMethod.Size = New System.Drawing.Size(170, 24)
         Me.cmbFAllPrevMethod.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFAllPrevMethod.Items.AddRange(New Object() {"0", "1", "2"})
+        Me.cmbFAllPrevMethod.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理"})
         Me.tbpgFutai.Controls.Add(Me.cmbFAllPrevMethod)
         Me.cmbFAllPrevMethodArtist.Location = New System.Drawing.Point(293, 262)
         Me.cmbFAllPrevMethodArtist.Size = New System.Drawing.Size(170, 24)
         Me.cmbFAllPrevMethodArtist.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFAllPrevMethodArtist.Items.AddRange(New Object() {"0", "1", "2"})
+        Me.cmbFAllPrevMethodArtist.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理"})
         Me.tbpgFutai.Controls.Add(Me.cmbFAllPrevMethodArtist)
         Me.Label15.AutoSize = True
         Me.Label15.Location = New System.Drawing.Point(8, 290)
@@ -1328,12 +1328,12 @@ Partial Public Class FormOpt
         Me.cmbFAllAfterMethod.Location = New System.Drawing.Point(117, 290)
         Me.cmbFAllAfterMethod.Size = New System.Drawing.Size(170, 24)
         Me.cmbFAllAfterMethod.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFAllAfterMethod.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbFAllAfterMethod.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理", "すべてカット"})
         Me.tbpgFutai.Controls.Add(Me.cmbFAllAfterMethod)
         Me.cmbFAllAfterMethodArtist.Location = New System.Drawing.Point(293, 290)
         Me.cmbFAllAfterMethodArtist.Size = New System.Drawing.Size(170, 24)
         Me.cmbFAllAfterMethodArtist.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbFAllAfterMethodArtist.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbFAllAfterMethodArtist.Items.AddRange(New Object() {"カットしない", "簡易処理", "本格処理", "すべてカット"})
         Me.tbpgFutai.Controls.Add(Me.cmbFAllAfterMethodArtist)
         Me.cmdFutaiCut.Location = New System.Drawing.Point(8, 318)
         Me.cmdFutaiCut.Size = New System.Drawing.Size(110, 24)
@@ -1350,7 +1350,7 @@ Partial Public Class FormOpt
         Me.cmbTitleTopCutTiming.Location = New System.Drawing.Point(8, 20)
         Me.cmbTitleTopCutTiming.Size = New System.Drawing.Size(170, 24)
         Me.cmbTitleTopCutTiming.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbTitleTopCutTiming.Items.AddRange(New Object() {"0", "1", "2"})
+        Me.cmbTitleTopCutTiming.Items.AddRange(New Object() {"しない", "簡易処理時", "本格処理時"})
         Me.GroupBox13.Controls.Add(Me.cmbTitleTopCutTiming)
         Me.rdoTitleTopCutA.AutoSize = True
         Me.rdoTitleTopCutA.Location = New System.Drawing.Point(8, 48)
@@ -1386,7 +1386,7 @@ Partial Public Class FormOpt
         Me.Label73.Text = "Label73"
         Me.pnlTitleTopCutB.Controls.Add(Me.Label73)
         Me.txtTitleTopCutEndChar.Location = New System.Drawing.Point(432, 4)
-        Me.txtTitleTopCutEndChar.Size = New System.Drawing.Size(200, 22)
+        Me.txtTitleTopCutEndChar.Size = New System.Drawing.Size(140, 22)
         Me.pnlTitleTopCutB.Controls.Add(Me.txtTitleTopCutEndChar)
         Me.pnlTitleTopCutB.Location = New System.Drawing.Point(8, 138)
         Me.pnlTitleTopCutB.Size = New System.Drawing.Size(584, 34)
@@ -1450,19 +1450,19 @@ Partial Public Class FormOpt
         Me.chkConnectWMP.Text = "chkConnectWMP"
         Me.GroupBox5.Controls.Add(Me.chkConnectWMP)
         Me.chkConnectAMP.AutoSize = True
-        Me.chkConnectAMP.Location = New System.Drawing.Point(171, 20)
+        Me.chkConnectAMP.Location = New System.Drawing.Point(126, 20)
         Me.chkConnectAMP.Text = "chkConnectAMP"
         Me.GroupBox5.Controls.Add(Me.chkConnectAMP)
         Me.chkConnectITN.AutoSize = True
-        Me.chkConnectITN.Location = New System.Drawing.Point(334, 20)
+        Me.chkConnectITN.Location = New System.Drawing.Point(244, 20)
         Me.chkConnectITN.Text = "chkConnectITN"
         Me.GroupBox5.Controls.Add(Me.chkConnectITN)
         Me.chkConnectKBM.AutoSize = True
-        Me.chkConnectKBM.Location = New System.Drawing.Point(497, 20)
+        Me.chkConnectKBM.Location = New System.Drawing.Point(362, 20)
         Me.chkConnectKBM.Text = "chkConnectKBM"
         Me.GroupBox5.Controls.Add(Me.chkConnectKBM)
         Me.chkConnectMM.AutoSize = True
-        Me.chkConnectMM.Location = New System.Drawing.Point(660, 20)
+        Me.chkConnectMM.Location = New System.Drawing.Point(480, 20)
         Me.chkConnectMM.Text = "chkConnectMM"
         Me.GroupBox5.Controls.Add(Me.chkConnectMM)
         Me.chkConnectFTL.AutoSize = True
@@ -1470,15 +1470,15 @@ Partial Public Class FormOpt
         Me.chkConnectFTL.Text = "chkConnectFTL"
         Me.GroupBox5.Controls.Add(Me.chkConnectFTL)
         Me.chkConnectJet.AutoSize = True
-        Me.chkConnectJet.Location = New System.Drawing.Point(171, 46)
+        Me.chkConnectJet.Location = New System.Drawing.Point(126, 46)
         Me.chkConnectJet.Text = "chkConnectJet"
         Me.GroupBox5.Controls.Add(Me.chkConnectJet)
         Me.chkConnectLlt.AutoSize = True
-        Me.chkConnectLlt.Location = New System.Drawing.Point(334, 46)
+        Me.chkConnectLlt.Location = New System.Drawing.Point(244, 46)
         Me.chkConnectLlt.Text = "chkConnectLlt"
         Me.GroupBox5.Controls.Add(Me.chkConnectLlt)
         Me.chkConnectFhy.AutoSize = True
-        Me.chkConnectFhy.Location = New System.Drawing.Point(497, 46)
+        Me.chkConnectFhy.Location = New System.Drawing.Point(362, 46)
         Me.chkConnectFhy.Text = "chkConnectFhy"
         Me.GroupBox5.Controls.Add(Me.chkConnectFhy)
         Me.GroupBox5.Location = New System.Drawing.Point(8, 114)
@@ -1508,7 +1508,7 @@ Partial Public Class FormOpt
         Me.cmbCNTDisplayStart.Location = New System.Drawing.Point(117, 20)
         Me.cmbCNTDisplayStart.Size = New System.Drawing.Size(170, 24)
         Me.cmbCNTDisplayStart.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbCNTDisplayStart.Items.AddRange(New Object() {"0", "1", "2", "3"})
+        Me.cmbCNTDisplayStart.Items.AddRange(New Object() {"そのまま", "タスクトレイへ格納", "拡大表示", "縮小表示"})
         Me.GroupBox4.Controls.Add(Me.cmbCNTDisplayStart)
         Me.Label34.AutoSize = True
         Me.Label34.Location = New System.Drawing.Point(8, 48)
@@ -1517,7 +1517,7 @@ Partial Public Class FormOpt
         Me.cmbCNTDisplayUndecided.Location = New System.Drawing.Point(117, 48)
         Me.cmbCNTDisplayUndecided.Size = New System.Drawing.Size(170, 24)
         Me.cmbCNTDisplayUndecided.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbCNTDisplayUndecided.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbCNTDisplayUndecided.Items.AddRange(New Object() {"そのまま", "ウィンドウを表示"})
         Me.GroupBox4.Controls.Add(Me.cmbCNTDisplayUndecided)
         Me.Label35.AutoSize = True
         Me.Label35.Location = New System.Drawing.Point(8, 76)
@@ -1526,7 +1526,7 @@ Partial Public Class FormOpt
         Me.cmbCNTDisplayNotFound.Location = New System.Drawing.Point(117, 76)
         Me.cmbCNTDisplayNotFound.Size = New System.Drawing.Size(170, 24)
         Me.cmbCNTDisplayNotFound.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbCNTDisplayNotFound.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbCNTDisplayNotFound.Items.AddRange(New Object() {"そのまま", "ウィンドウを表示"})
         Me.GroupBox4.Controls.Add(Me.cmbCNTDisplayNotFound)
         Me.Label36.AutoSize = True
         Me.Label36.Location = New System.Drawing.Point(8, 104)
@@ -1535,7 +1535,7 @@ Partial Public Class FormOpt
         Me.cmbCNTDisplayConnectEnd.Location = New System.Drawing.Point(117, 104)
         Me.cmbCNTDisplayConnectEnd.Size = New System.Drawing.Size(170, 24)
         Me.cmbCNTDisplayConnectEnd.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbCNTDisplayConnectEnd.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbCNTDisplayConnectEnd.Items.AddRange(New Object() {"そのまま", "ウィンドウを表示"})
         Me.GroupBox4.Controls.Add(Me.cmbCNTDisplayConnectEnd)
         Me.GroupBox4.Location = New System.Drawing.Point(8, 250)
         Me.GroupBox4.Size = New System.Drawing.Size(600, 136)
@@ -1630,7 +1630,7 @@ Partial Public Class FormOpt
         Me.cmbSHOUTSites.Location = New System.Drawing.Point(271, 60)
         Me.cmbSHOUTSites.Size = New System.Drawing.Size(170, 24)
         Me.cmbSHOUTSites.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbSHOUTSites.Items.AddRange(New Object() {"0", "1", "2", "3", "4", "5"})
+        Me.cmbSHOUTSites.Items.AddRange(New Object() {"変更しない", "マイセレクト1", "マイセレクト2", "マイセレクト3", "読み変換が必要なサイト", "洋楽サイトすべて"})
         Me.tbpgSHOUTcast.Controls.Add(Me.cmbSHOUTSites)
         Me.chkSHOUTInverseFamilyName.AutoSize = True
         Me.chkSHOUTInverseFamilyName.Location = New System.Drawing.Point(8, 88)
@@ -1676,7 +1676,7 @@ Partial Public Class FormOpt
         Me.chkLyricsWordWrap.Text = "chkLyricsWordWrap"
         Me.GroupBox14.Controls.Add(Me.chkLyricsWordWrap)
         Me.lblTest.AutoSize = True
-        Me.lblTest.Location = New System.Drawing.Point(8, 98)
+        Me.lblTest.Location = New System.Drawing.Point(8, 90)
         Me.lblTest.Text = "lblTest"
         Me.GroupBox14.Controls.Add(Me.lblTest)
         Me.GroupBox14.Location = New System.Drawing.Point(8, 8)
@@ -1690,30 +1690,30 @@ Partial Public Class FormOpt
         Me.cmbViewMode.Location = New System.Drawing.Point(117, 20)
         Me.cmbViewMode.Size = New System.Drawing.Size(170, 24)
         Me.cmbViewMode.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
-        Me.cmbViewMode.Items.AddRange(New Object() {"0", "1"})
+        Me.cmbViewMode.Items.AddRange(New Object() {"連携中・タイムタグ付き", "表示しない"})
         Me.GroupBox15.Controls.Add(Me.cmbViewMode)
         Me.lblViewMode1.AutoSize = True
         Me.lblViewMode1.Location = New System.Drawing.Point(8, 4)
         Me.lblViewMode1.Text = "lblViewMode1"
         Me.Panel21.Controls.Add(Me.lblViewMode1)
-        Me.btnViewFont.Location = New System.Drawing.Point(162, 4)
+        Me.btnViewFont.Location = New System.Drawing.Point(8, 39)
         Me.btnViewFont.Size = New System.Drawing.Size(110, 24)
         Me.btnViewFont.Text = "btnViewFont"
         Me.Panel21.Controls.Add(Me.btnViewFont)
-        Me.btnViewForeColor.Location = New System.Drawing.Point(278, 4)
+        Me.btnViewForeColor.Location = New System.Drawing.Point(124, 39)
         Me.btnViewForeColor.Size = New System.Drawing.Size(110, 24)
         Me.btnViewForeColor.Text = "btnViewForeColor"
         Me.Panel21.Controls.Add(Me.btnViewForeColor)
-        Me.btnViewBackColor.Location = New System.Drawing.Point(394, 4)
+        Me.btnViewBackColor.Location = New System.Drawing.Point(240, 39)
         Me.btnViewBackColor.Size = New System.Drawing.Size(110, 24)
         Me.btnViewBackColor.Text = "btnViewBackColor"
         Me.Panel21.Controls.Add(Me.btnViewBackColor)
-        Me.btnViewVerticalPosition.Location = New System.Drawing.Point(510, 4)
+        Me.btnViewVerticalPosition.Location = New System.Drawing.Point(356, 39)
         Me.btnViewVerticalPosition.Size = New System.Drawing.Size(110, 24)
         Me.btnViewVerticalPosition.Text = "btnViewVerticalPosition"
         Me.Panel21.Controls.Add(Me.btnViewVerticalPosition)
         Me.Panel21.Location = New System.Drawing.Point(8, 48)
-        Me.Panel21.Size = New System.Drawing.Size(584, 36)
+        Me.Panel21.Size = New System.Drawing.Size(584, 67)
         Me.GroupBox15.Controls.Add(Me.Panel21)
         Me.lblViewMode2.AutoSize = True
         Me.lblViewMode2.Location = New System.Drawing.Point(8, 4)
@@ -1731,54 +1731,54 @@ Partial Public Class FormOpt
         Me.lblViewMode3.Location = New System.Drawing.Point(394, 4)
         Me.lblViewMode3.Text = "lblViewMode3"
         Me.Panel20.Controls.Add(Me.lblViewMode3)
-        Me.Panel20.Location = New System.Drawing.Point(8, 88)
-        Me.Panel20.Size = New System.Drawing.Size(584, 36)
+        Me.Panel20.Location = New System.Drawing.Point(8, 119)
+        Me.Panel20.Size = New System.Drawing.Size(584, 97)
         Me.GroupBox15.Controls.Add(Me.Panel20)
         Me.Label45.AutoSize = True
-        Me.Label45.Location = New System.Drawing.Point(8, 128)
+        Me.Label45.Location = New System.Drawing.Point(8, 220)
         Me.Label45.Text = "Label45"
         Me.GroupBox15.Controls.Add(Me.Label45)
         Me.rdoLyricsViewAutoNone.AutoSize = True
-        Me.rdoLyricsViewAutoNone.Location = New System.Drawing.Point(117, 128)
+        Me.rdoLyricsViewAutoNone.Location = New System.Drawing.Point(117, 220)
         Me.rdoLyricsViewAutoNone.Text = "rdoLyricsViewAutoNone"
         Me.GroupBox15.Controls.Add(Me.rdoLyricsViewAutoNone)
         Me.rdoLyricsViewAutoWordWrap.AutoSize = True
-        Me.rdoLyricsViewAutoWordWrap.Location = New System.Drawing.Point(352, 128)
+        Me.rdoLyricsViewAutoWordWrap.Location = New System.Drawing.Point(352, 220)
         Me.rdoLyricsViewAutoWordWrap.Text = "rdoLyricsViewAutoWordWrap"
         Me.GroupBox15.Controls.Add(Me.rdoLyricsViewAutoWordWrap)
         Me.rdoLyricsViewAutoShrink.AutoSize = True
-        Me.rdoLyricsViewAutoShrink.Location = New System.Drawing.Point(623, 128)
+        Me.rdoLyricsViewAutoShrink.Location = New System.Drawing.Point(117, 246)
         Me.rdoLyricsViewAutoShrink.Text = "rdoLyricsViewAutoShrink"
         Me.GroupBox15.Controls.Add(Me.rdoLyricsViewAutoShrink)
         Me.GroupBox15.Location = New System.Drawing.Point(8, 138)
-        Me.GroupBox15.Size = New System.Drawing.Size(600, 158)
+        Me.GroupBox15.Size = New System.Drawing.Size(600, 278)
         Me.GroupBox15.Text = "GroupBox15"
         Me.tbpgViewLyrics.Controls.Add(Me.GroupBox15)
         Me.chkNotExpandWidth.AutoSize = True
-        Me.chkNotExpandWidth.Location = New System.Drawing.Point(8, 300)
+        Me.chkNotExpandWidth.Location = New System.Drawing.Point(8, 420)
         Me.chkNotExpandWidth.Text = "chkNotExpandWidth"
         Me.tbpgViewLyrics.Controls.Add(Me.chkNotExpandWidth)
         Me.chkEraseToolBar.AutoSize = True
-        Me.chkEraseToolBar.Location = New System.Drawing.Point(8, 326)
+        Me.chkEraseToolBar.Location = New System.Drawing.Point(8, 446)
         Me.chkEraseToolBar.Text = "chkEraseToolBar"
         Me.tbpgViewLyrics.Controls.Add(Me.chkEraseToolBar)
         Me.chkToolBarText.AutoSize = True
-        Me.chkToolBarText.Location = New System.Drawing.Point(8, 352)
+        Me.chkToolBarText.Location = New System.Drawing.Point(8, 472)
         Me.chkToolBarText.Text = "chkToolBarText"
         Me.tbpgViewLyrics.Controls.Add(Me.chkToolBarText)
         Me.chkToolBarMiniIcon.AutoSize = True
-        Me.chkToolBarMiniIcon.Location = New System.Drawing.Point(8, 378)
+        Me.chkToolBarMiniIcon.Location = New System.Drawing.Point(8, 498)
         Me.chkToolBarMiniIcon.Text = "chkToolBarMiniIcon"
         Me.tbpgViewLyrics.Controls.Add(Me.chkToolBarMiniIcon)
         Me.chkTopMost.AutoSize = True
-        Me.chkTopMost.Location = New System.Drawing.Point(8, 404)
+        Me.chkTopMost.Location = New System.Drawing.Point(8, 524)
         Me.chkTopMost.Text = "chkTopMost"
         Me.tbpgViewLyrics.Controls.Add(Me.chkTopMost)
         Me.chkTransparent.AutoSize = True
-        Me.chkTransparent.Location = New System.Drawing.Point(8, 430)
+        Me.chkTransparent.Location = New System.Drawing.Point(8, 550)
         Me.chkTransparent.Text = "chkTransparent"
         Me.tbpgViewLyrics.Controls.Add(Me.chkTransparent)
-        Me.btnTransparent.Location = New System.Drawing.Point(180, 430)
+        Me.btnTransparent.Location = New System.Drawing.Point(180, 550)
         Me.btnTransparent.Size = New System.Drawing.Size(110, 24)
         Me.btnTransparent.Text = "btnTransparent"
         Me.tbpgViewLyrics.Controls.Add(Me.btnTransparent)
@@ -1794,7 +1794,7 @@ Partial Public Class FormOpt
         Me.chkInvisibleAtMinimized.Location = New System.Drawing.Point(8, 72)
         Me.chkInvisibleAtMinimized.Text = "chkInvisibleAtMinimized"
         Me.GroupBox18.Controls.Add(Me.chkInvisibleAtMinimized)
-        Me.GroupBox18.Location = New System.Drawing.Point(8, 458)
+        Me.GroupBox18.Location = New System.Drawing.Point(8, 578)
         Me.GroupBox18.Size = New System.Drawing.Size(600, 102)
         Me.GroupBox18.Text = "GroupBox18"
         Me.tbpgViewLyrics.Controls.Add(Me.GroupBox18)
@@ -1821,7 +1821,7 @@ Partial Public Class FormOpt
         Me.btnPicPathUp.Size = New System.Drawing.Size(110, 24)
         Me.btnPicPathUp.Text = "btnPicPathUp"
         Me.Panel22.Controls.Add(Me.btnPicPathUp)
-        Me.btnPicPathDown.Location = New System.Drawing.Point(490, 28)
+        Me.btnPicPathDown.Location = New System.Drawing.Point(374, 56)
         Me.btnPicPathDown.Size = New System.Drawing.Size(110, 24)
         Me.btnPicPathDown.Text = "btnPicPathDown"
         Me.Panel22.Controls.Add(Me.btnPicPathDown)
@@ -1877,7 +1877,7 @@ Partial Public Class FormOpt
         Me.rdoPicPreviewHide.Location = New System.Drawing.Point(334, 4)
         Me.rdoPicPreviewHide.Text = "rdoPicPreviewHide"
         Me.Panel23.Controls.Add(Me.rdoPicPreviewHide)
-        Me.btnPicPreviewBackGroundColor.Location = New System.Drawing.Point(533, 4)
+        Me.btnPicPreviewBackGroundColor.Location = New System.Drawing.Point(470, 4)
         Me.btnPicPreviewBackGroundColor.Size = New System.Drawing.Size(110, 24)
         Me.btnPicPreviewBackGroundColor.Text = "btnPicPreviewBackGroundColor"
         Me.Panel23.Controls.Add(Me.btnPicPreviewBackGroundColor)
@@ -1923,7 +1923,7 @@ Partial Public Class FormOpt
         Me.rdoIni.Text = "rdoIni"
         Me.GroupBox12.Controls.Add(Me.rdoIni)
         Me.rdoXml.AutoSize = True
-        Me.rdoXml.Location = New System.Drawing.Point(253, 44)
+        Me.rdoXml.Location = New System.Drawing.Point(263, 44)
         Me.rdoXml.Text = "rdoXml"
         Me.GroupBox12.Controls.Add(Me.rdoXml)
         Me.btnIniSave.Location = New System.Drawing.Point(8, 70)
@@ -1965,8 +1965,8 @@ Partial Public Class FormOpt
         Me.lblProxyPort.Location = New System.Drawing.Point(395, 46)
         Me.lblProxyPort.Text = "lblProxyPort"
         Me.GroupBox19.Controls.Add(Me.lblProxyPort)
-        Me.txtProxyPort.Location = New System.Drawing.Point(549, 46)
-        Me.txtProxyPort.Size = New System.Drawing.Size(200, 22)
+        Me.txtProxyPort.Location = New System.Drawing.Point(476, 46)
+        Me.txtProxyPort.Size = New System.Drawing.Size(60, 22)
         Me.GroupBox19.Controls.Add(Me.txtProxyPort)
         Me.GroupBox19.Location = New System.Drawing.Point(8, 170)
         Me.GroupBox19.Size = New System.Drawing.Size(600, 76)

@@ -398,7 +398,8 @@ TRYAGAIN:
                 ' An elapsed time of zero or less cannot be shown as a duration, so the site is
                 ' timed again with a new title.
                 If t1 <= 0 Then GoTo TRYAGAIN
-                If Len(sBody) = 0 Then
+                ' clsWebAccess answers "タイムアウト" on every failure.
+                If Len(sBody) = 0 Or sBody = "タイムアウト" Then
                     lvi1.SubItems(3).Text = "******"
                 Else
                     Dim s As Double = t1 / 1000

@@ -806,9 +806,9 @@ Public Class FormTimeTagEditor
                 If MsgBox(sMessage, MsgBoxStyle.YesNo Or MsgBoxStyle.Question) = MsgBoxResult.No Then
                     bClosing = True
                     bCancelTimer = True
-                    Me.Close()
-                    bClosing = False
-                    Me.Dispose()
+                    ' Closed once Load is over: a form closed and disposed inside its own Load takes
+                    ' Mono down. bClosing stays set for that close, whose FormClosed disposes the form.
+                    Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
                 End If
             End If
 

@@ -719,9 +719,9 @@ Public Class FormWizard
                 End If
             Loop
 
-            ' An empty or missing response is stored as "******", which both sort routines treat
-            ' as slowest.
-            If Len(sHTML) = 0 Then
+            ' An empty response or clsWebAccess's failure text "タイムアウト" is stored as "******",
+            ' which both sort routines treat as slowest.
+            If Len(sHTML) = 0 Or sHTML = "タイムアウト" Then
                 Opt.dSite(dSite(iSite)).sTime = "******"
             Else
                 ' Example: 1234 ms gives "1.23", padded to "  1.23". Every stored time is six

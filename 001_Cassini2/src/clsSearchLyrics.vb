@@ -379,7 +379,6 @@ Partial Public Class clsSearchLyrics
             Case "goo" : sPattern = "^http://music\.goo\.ne\.jp(/.+)$"
             Case "astra" : sPattern = "^http://lyrics\.astraweb\.com(/.+)$"
             Case "listen" : sPattern = "^http://listen\.jp/store/(.+)$"
-            Case "dark" : sPattern = "^(http://www\.darklyrics\.com/.+#.+)$"
             Case Else : sPattern = "^(http://" & System.Text.RegularExpressions.Regex.Escape(New Uri(site.sURL).Host) & "/.+)$"
         End Select
         m = System.Text.RegularExpressions.Regex.Match(sLink, sPattern, System.Text.RegularExpressions.RegexOptions.IgnoreCase)

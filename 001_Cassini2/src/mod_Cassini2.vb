@@ -508,27 +508,21 @@ Public Module mod_Cassini2
         same = 0            'オーディオファイル名に準拠
         titleOnly = 1       'タイトル
         artistAndTitle = 2  '「アーティスト - タイトル」
-        custom = 3          'オプション設定 (sLyricsFileNameFormat)
     End Enum
 
     '英数字の全角半角変換 (Opt.lReplaceAlphabet, rdoReplaceAlphabet0..2)
     Public Enum ReplaceAlphabetMode
         ramNone = 0         '変換しない
-        ramNarrow = 1       '全角 -> 半角
-        ramWide = 2         '半角 -> 全角
     End Enum
 
     '上書き確認 (Opt.lOverWriteAnnounce, cmbOverWriteAnnounce の順)
     Public Enum OverWriteAnnounceMode
-        owaAlways = 0       '毎回確認する
-        owaOnce = 1         '起動中に一度だけ確認する
         owaNone = 2         '確認しない
     End Enum
 
     'アルバムアートプレビュー (Opt.lAlbumArtPreviewViewMode)
     Public Enum PreviewMode
         Expand = 0          '画像がなくても常に表示 (rdoPicPreviewAlways)
-        Hide = 1            '画像がなければ隠す (rdoPicPreviewHide)
     End Enum
 
     Public Opt As New clsOpt
@@ -576,7 +570,7 @@ Public Module mod_Cassini2
     Public sOldCasVer As String = "0"
     Public sNewCasVer As String = "0"
     Public sCheckedCasVer As String = ""
-    Public sCassiniVer As String = "2.970"
+    Public sCassiniVer As String = ""
     Public smp3infpVer As String = ""
     Public sWMPVer As String = ""
     Public sEditedLyrics As String = ""
@@ -654,8 +648,6 @@ Namespace AlbumArt
     Public Class AllAuto
         '全自動検索で次のサイトへ進む条件 (clsAlbumArtOption.iNextMode, rdoNextAt*)
         Public Enum NextMode
-            amAlways = 0        '常に次へ
-            amUnperfect = 1     '完全一致がなければ次へ
             amNone = 2          '見つからなければ次へ
         End Enum
     End Class
@@ -664,10 +656,6 @@ End Namespace
 Public Class FormAlbumArtDownload
     'LVWeb の列番号 (Opt.lAlbumArtSortColumn, SetLVWebSubItems の順)
     Public Enum ColumnHeaderNo
-        Album = 1
-        Artist = 2
         Priority = 3
-        ReleaseDate = 4
-        Size = 5
     End Enum
 End Class

@@ -59,18 +59,30 @@ Namespace Shell32
                 Case Else
                     Return ""
             End Select
-            Dim t As TagLib.Tag
+            Dim t As TagLib.Tag, v1 As TagLib.Tag
             Try
                 Using f As TagLib.File = TagLib.File.Create(CType(vItem, FolderItem).Path)
                     t = f.Tag
+                    v1 = f.GetTag(TagLib.TagTypes.Id3v1)
                 End Using
             Catch ex As Exception
                 Return ""
             End Try
+            Dim s As String = Column(t, iColumn)
+            ' A value from the ID3v1 tag is read in the system code page, Shift-JIS on Japanese
+            ' Windows (TagLib reads it as Latin-1).
+            If v1 IsNot Nothing AndAlso iColumn <> 19 AndAlso s <> "" AndAlso s = Column(v1, iColumn) Then
+                s = Text.Encoding.GetEncoding(932).GetString(Text.Encoding.GetEncoding(28591).GetBytes(s))
+            End If
+            Return s
+        End Function
+
+        Private Shared Function Column(ByVal t As TagLib.Tag, ByVal iColumn As Integer) As String
             Select Case iColumn
                 Case 9 : Return If(t.JoinedAlbumArtists, "")
                 Case 10 : Return If(t.Title, "")
-                Case 16 : Return If(t.JoinedPerformers, "")
+                ' TagLib splits an ID3v2 artist on "/"; the shell shows it as the tag holds it.
+                Case 16 : Return String.Join("/", t.Performers)
                 Case 17 : Return If(t.Album, "")
                 Case 19 : Return If(t.Track > 0, t.Track.ToString, "")
             End Select

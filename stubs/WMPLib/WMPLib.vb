@@ -58,6 +58,9 @@ Namespace WMPLib
 
         Private ReadOnly sURL As String
         Private dDuration As Double = -1
+        ' Songs whose lyrics were set empty: the player keeps an empty entry for them, while the
+        ' file holds no lyrics.
+        Private Shared ReadOnly EmptiedLyrics As New HashSet(Of String)
 
         Friend Sub New(ByVal sURL As String)
             Me.sURL = sURL
@@ -111,7 +114,9 @@ Namespace WMPLib
             If isReadOnlyItem(bstrItemName) Then Throw New COMException("The attribute cannot be written.")
             Using f As TagLib.File = TagLib.File.Create(sURL)
                 Select Case bstrItemName
-                    Case "WM/Lyrics" : f.Tag.Lyrics = bstrVal
+                    Case "WM/Lyrics"
+                        f.Tag.Lyrics = bstrVal
+                        If bstrVal = "" Then EmptiedLyrics.Add(sURL) Else EmptiedLyrics.Remove(sURL)
                     Case "WM/Composer" : f.Tag.Composers = New String() {bstrVal}
                     Case "WM/Writer" : SetWriter(f, bstrVal)
                 End Select
@@ -137,9 +142,9 @@ Namespace WMPLib
             Return False
         End Function
 
-        ' 1 when the song has a value for the attribute, else 0.
+        ' 1 when the song has a value (or an emptied lyrics entry) for the attribute, else 0.
         Public Function getAttributeCountByType(ByVal bstrType As String, ByVal bstrLanguage As String) As Integer Implements IWMPMedia.getAttributeCountByType
-            If getItemInfo(bstrType) > "" Then Return 1
+            If getItemInfo(bstrType) > "" OrElse (bstrType = "WM/Lyrics" AndAlso EmptiedLyrics.Contains(sURL)) Then Return 1
             Return 0
         End Function
 

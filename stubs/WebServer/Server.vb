@@ -3,13 +3,17 @@
 ' It listens on 127.0.0.1 as a plain HTTP/1.1 proxy: Mono's HttpWebRequest and WebClient send
 ' "GET http://host/path HTTP/1.1" to it when http_proxy (or the program's own proxy setting)
 ' names it. Origin-form requests ("GET /path" with a Host header) are answered too. CONNECT
-' (https) is refused. Each request goes to the handlers of its host (see Handler.vb), then to
-' the static file data/<host>/<path> ("index.html" for a folder), else 404.
+' (https) is served for a host with a certificate data/<host>.pfx (joysound.com, self-signed:
+' data/<host>.pem is the certificate Mono must trust) and refused for others. Each request goes
+' to the handlers of its host (see Handler.vb), then to the static file data/<host>/<path>
+' ("index.html" for a folder), else 404.
 '   mono WebServer.exe [port]        (port 8080 when not given)
 '   WEBSERVER_DATA     the data folder (default: <this exe>/../../../data, the project's data/)
 Imports System.Net
+Imports System.Net.Security
 Imports System.Net.Sockets
 Imports System.Reflection
+Imports System.Security.Cryptography.X509Certificates
 Imports System.Threading
 
 Public Module Server
@@ -50,14 +54,24 @@ Public Module Server
     Private Sub Serve(ByVal client As TcpClient)
         Try
             client.ReceiveTimeout = 30000
-            Dim ns As NetworkStream = client.GetStream()
+            Dim ns As Stream = client.GetStream()
             Dim rd As New BufferedStream(ns)
             Do
                 Dim req As Request = ReadRequest(rd, ns)
                 If req Is Nothing Then Exit Do
                 Dim res As Response
                 Dim bKeep As Boolean = KeepAlive(req)
-                If req.Method = "CONNECT" Then
+                If req.Method = "CONNECT" AndAlso File.Exists(Path.Combine(DataDir, req.Host & ".pfx")) Then
+                    ' The tunnel: TLS as the host, then its requests as usual over the decrypted stream.
+                    Dim b() As Byte = Latin1.GetBytes("HTTP/1.1 200 Connection established" & vbCrLf & vbCrLf)
+                    ns.Write(b, 0, b.Length)
+                    Dim ssl As New SslStream(ns)
+                    ssl.AuthenticateAsServer(New X509Certificate2(Path.Combine(DataDir, req.Host & ".pfx"), ""))
+                    Console.WriteLine(DateTime.Now.ToString("HH:mm:ss") & " " & req.RequestLine & " -> TLS")
+                    ns = ssl
+                    rd = New BufferedStream(ssl)
+                    Continue Do
+                ElseIf req.Method = "CONNECT" Then
                     res = Response.Text(501, "CONNECT (https) is not served by this stand-in" & vbLf)
                     bKeep = False
                 ElseIf req.Url Is Nothing Then
@@ -140,7 +154,10 @@ Public Module Server
             Dim i As Integer = h.IndexOf(":"c)
             If i > 0 Then req.Headers(h.Substring(0, i).Trim()) = h.Substring(i + 1).Trim()
         Loop
-        If req.Method = "CONNECT" Then Return req
+        If req.Method = "CONNECT" Then
+            req.Host = sTarget.Split(":"c)(0).ToLowerInvariant()
+            Return req
+        End If
 
         Dim sUrl As String = sTarget
         If Not sTarget.StartsWith("http://", StringComparison.OrdinalIgnoreCase) Then sUrl = "http://" & req.Header("Host") & sTarget

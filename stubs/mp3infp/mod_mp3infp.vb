@@ -72,7 +72,8 @@ Public Module mod_mp3infp
         End If
         Select Case sKey
             Case "INAM" : buf = t.Title
-            Case "IART" : buf = t.JoinedPerformers
+            ' TagLib splits an ID3v2 artist on "/", which mp3infp gives as the tag holds it.
+            Case "IART" : buf = If(TypeOf t Is TagLib.Id3v2.Tag, String.Join("/", t.Performers), t.JoinedPerformers)
             Case "IPRD" : buf = t.Album
             Case "TRACK" : If t.Track > 0 Then buf = t.Track.ToString
             Case "ISBJ"
