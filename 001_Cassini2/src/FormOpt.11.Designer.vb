@@ -1652,33 +1652,32 @@ Partial Public Class FormOpt
         Me.tbpgViewLyrics.Text = "ViewLyrics"
         Me.tbpgViewLyrics.AutoScroll = True
         Me.lblEditMode.AutoSize = True
-        Me.lblEditMode.Location = New System.Drawing.Point(8, 20)
+        Me.lblEditMode.Location = New System.Drawing.Point(0, 14)
         Me.lblEditMode.Text = "lblEditMode"
-        Me.GroupBox14.Controls.Add(Me.lblEditMode)
-        Me.btnLyricsFont.Location = New System.Drawing.Point(8, 44)
+        Me.Panel20.Controls.Add(Me.lblEditMode)
+        Me.Panel20.Location = New System.Drawing.Point(8, 18)
+        Me.Panel20.Size = New System.Drawing.Size(584, 44)
+        Me.GroupBox14.Controls.Add(Me.Panel20)
+        Me.btnLyricsFont.Location = New System.Drawing.Point(8, 66)
         Me.btnLyricsFont.Size = New System.Drawing.Size(110, 24)
         Me.btnLyricsFont.Text = "btnLyricsFont"
         Me.GroupBox14.Controls.Add(Me.btnLyricsFont)
-        Me.btnLyricsColor.Location = New System.Drawing.Point(124, 44)
+        Me.btnLyricsColor.Location = New System.Drawing.Point(124, 66)
         Me.btnLyricsColor.Size = New System.Drawing.Size(110, 24)
         Me.btnLyricsColor.Text = "btnLyricsColor"
         Me.GroupBox14.Controls.Add(Me.btnLyricsColor)
-        Me.btnLyricsBackColor.Location = New System.Drawing.Point(240, 44)
+        Me.btnLyricsBackColor.Location = New System.Drawing.Point(240, 66)
         Me.btnLyricsBackColor.Size = New System.Drawing.Size(110, 24)
         Me.btnLyricsBackColor.Text = "btnLyricsBackColor"
         Me.GroupBox14.Controls.Add(Me.btnLyricsBackColor)
-        Me.btnLyricsVerticalPosition.Location = New System.Drawing.Point(356, 44)
+        Me.btnLyricsVerticalPosition.Location = New System.Drawing.Point(356, 66)
         Me.btnLyricsVerticalPosition.Size = New System.Drawing.Size(110, 24)
         Me.btnLyricsVerticalPosition.Text = "btnLyricsVerticalPosition"
         Me.GroupBox14.Controls.Add(Me.btnLyricsVerticalPosition)
         Me.chkLyricsWordWrap.AutoSize = True
-        Me.chkLyricsWordWrap.Location = New System.Drawing.Point(8, 72)
+        Me.chkLyricsWordWrap.Location = New System.Drawing.Point(8, 94)
         Me.chkLyricsWordWrap.Text = "chkLyricsWordWrap"
         Me.GroupBox14.Controls.Add(Me.chkLyricsWordWrap)
-        Me.lblTest.AutoSize = True
-        Me.lblTest.Location = New System.Drawing.Point(8, 90)
-        Me.lblTest.Text = "lblTest"
-        Me.GroupBox14.Controls.Add(Me.lblTest)
         Me.GroupBox14.Location = New System.Drawing.Point(8, 8)
         Me.GroupBox14.Size = New System.Drawing.Size(600, 126)
         Me.GroupBox14.Text = "GroupBox14"
@@ -1693,47 +1692,49 @@ Partial Public Class FormOpt
         Me.cmbViewMode.Items.AddRange(New Object() {"連携中・タイムタグ付き", "表示しない"})
         Me.GroupBox15.Controls.Add(Me.cmbViewMode)
         Me.lblViewMode1.AutoSize = True
-        Me.lblViewMode1.Location = New System.Drawing.Point(8, 4)
+        Me.lblViewMode1.Location = New System.Drawing.Point(0, 0)
         Me.lblViewMode1.Text = "lblViewMode1"
         Me.Panel21.Controls.Add(Me.lblViewMode1)
-        Me.btnViewFont.Location = New System.Drawing.Point(8, 39)
+        Me.lblViewMode2.AutoSize = True
+        Me.lblViewMode2.Location = New System.Drawing.Point(0, 28)
+        Me.lblViewMode2.Text = "lblViewMode2"
+        Me.Panel21.Controls.Add(Me.lblViewMode2)
+        Me.lblViewMode3.AutoSize = True
+        Me.lblViewMode3.Location = New System.Drawing.Point(0, 56)
+        Me.lblViewMode3.Text = "lblViewMode3"
+        Me.Panel21.Controls.Add(Me.lblViewMode3)
+        Me.lblTest.AutoSize = True
+        Me.lblTest.Location = New System.Drawing.Point(0, 0)
+        Me.lblTest.Text = "lblTest"
+        Me.lblTest.Visible = False
+        Me.Panel21.Controls.Add(Me.lblTest)
+        Me.Panel21.Location = New System.Drawing.Point(8, 48)
+        Me.Panel21.Size = New System.Drawing.Size(584, 96)
+        Me.GroupBox15.Controls.Add(Me.Panel21)
+        Me.btnViewFont.Location = New System.Drawing.Point(8, 148)
         Me.btnViewFont.Size = New System.Drawing.Size(110, 24)
         Me.btnViewFont.Text = "btnViewFont"
-        Me.Panel21.Controls.Add(Me.btnViewFont)
-        Me.btnViewForeColor.Location = New System.Drawing.Point(124, 39)
+        Me.GroupBox15.Controls.Add(Me.btnViewFont)
+        Me.btnViewForeColor.Location = New System.Drawing.Point(124, 148)
         Me.btnViewForeColor.Size = New System.Drawing.Size(110, 24)
         Me.btnViewForeColor.Text = "btnViewForeColor"
-        Me.Panel21.Controls.Add(Me.btnViewForeColor)
-        Me.btnViewBackColor.Location = New System.Drawing.Point(240, 39)
+        Me.GroupBox15.Controls.Add(Me.btnViewForeColor)
+        Me.btnViewBackColor.Location = New System.Drawing.Point(240, 148)
         Me.btnViewBackColor.Size = New System.Drawing.Size(110, 24)
         Me.btnViewBackColor.Text = "btnViewBackColor"
-        Me.Panel21.Controls.Add(Me.btnViewBackColor)
-        Me.btnViewVerticalPosition.Location = New System.Drawing.Point(356, 39)
+        Me.GroupBox15.Controls.Add(Me.btnViewBackColor)
+        Me.btnViewVerticalPosition.Location = New System.Drawing.Point(356, 148)
         Me.btnViewVerticalPosition.Size = New System.Drawing.Size(110, 24)
         Me.btnViewVerticalPosition.Text = "btnViewVerticalPosition"
-        Me.Panel21.Controls.Add(Me.btnViewVerticalPosition)
-        Me.Panel21.Location = New System.Drawing.Point(8, 48)
-        Me.Panel21.Size = New System.Drawing.Size(584, 67)
-        Me.GroupBox15.Controls.Add(Me.Panel21)
-        Me.lblViewMode2.AutoSize = True
-        Me.lblViewMode2.Location = New System.Drawing.Point(8, 4)
-        Me.lblViewMode2.Text = "lblViewMode2"
-        Me.Panel20.Controls.Add(Me.lblViewMode2)
-        Me.btnTagForeColor.Location = New System.Drawing.Point(162, 4)
+        Me.GroupBox15.Controls.Add(Me.btnViewVerticalPosition)
+        Me.btnTagForeColor.Location = New System.Drawing.Point(8, 176)
         Me.btnTagForeColor.Size = New System.Drawing.Size(110, 24)
         Me.btnTagForeColor.Text = "btnTagForeColor"
-        Me.Panel20.Controls.Add(Me.btnTagForeColor)
-        Me.btnTagBackColor.Location = New System.Drawing.Point(278, 4)
+        Me.GroupBox15.Controls.Add(Me.btnTagForeColor)
+        Me.btnTagBackColor.Location = New System.Drawing.Point(124, 176)
         Me.btnTagBackColor.Size = New System.Drawing.Size(110, 24)
         Me.btnTagBackColor.Text = "btnTagBackColor"
-        Me.Panel20.Controls.Add(Me.btnTagBackColor)
-        Me.lblViewMode3.AutoSize = True
-        Me.lblViewMode3.Location = New System.Drawing.Point(394, 4)
-        Me.lblViewMode3.Text = "lblViewMode3"
-        Me.Panel20.Controls.Add(Me.lblViewMode3)
-        Me.Panel20.Location = New System.Drawing.Point(8, 119)
-        Me.Panel20.Size = New System.Drawing.Size(584, 97)
-        Me.GroupBox15.Controls.Add(Me.Panel20)
+        Me.GroupBox15.Controls.Add(Me.btnTagBackColor)
         Me.Label45.AutoSize = True
         Me.Label45.Location = New System.Drawing.Point(8, 220)
         Me.Label45.Text = "Label45"
