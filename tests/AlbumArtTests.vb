@@ -100,37 +100,6 @@ Public Class AlbumArtTests
         AppHost.CallPrivate(frm, sHandler, frm, EventArgs.Empty)
     End Sub
 
-    Private Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
-    ' Runs the action, answering each message box with the given button and each input box with
-    ' the given text (OK); returns the message boxes' texts.
-    Private Shared Function Answering(ByVal sButton As String, ByVal sInput As String, ByVal action As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Using t As New Windows.Forms.Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   For Each fm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       Dim sAnswer As String = Nothing
-                                       If fm.GetType().Name = "MessageBoxForm" Then
-                                           seen.Add(CStr(AppHost.GetField(fm, "msgbox_text")))
-                                           sAnswer = sButton
-                                       ElseIf AllControls(fm).OfType(Of TextBox).Count = 1 AndAlso fm.Modal AndAlso fm.GetType().Assembly IsNot GetType(FormMain).Assembly Then
-                                           AllControls(fm).OfType(Of TextBox).First().Text = sInput
-                                           sAnswer = "OK"
-                                       End If
-                                       If sAnswer IsNot Nothing Then
-                                           Dim b As Button = AllControls(fm).OfType(Of Button).FirstOrDefault(Function(x) x.Text = sAnswer)
-                                           If b IsNot Nothing Then b.PerformClick() Else fm.Close()
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            action()
-        End Using
-        Return seen
-    End Function
-
     Private Shared Function PicturesOf(ByVal sFile As String) As Integer
         Using tf As TagLib.File = TagLib.File.Create(sFile)
             Return tf.Tag.Pictures.Length
@@ -226,7 +195,7 @@ Public Class AlbumArtTests
                     Assert.False(File.Exists(sCover))
                     Assert.Equal(1, PicturesOf(sSong))
                 End If
-                Dim msgs As List(Of String) = Answering("OK", "", Sub() Click(fa, "tbPicPreviewDelete_Click"))
+                Dim msgs As List(Of String) = AppHost.Answering("OK", "", Sub() Click(fa, "tbPicPreviewDelete_Click"))
                 Assert.Single(msgs)
                 If sWhere = "file" Then
                     Assert.False(File.Exists(sCover))
@@ -315,7 +284,7 @@ Public Class AlbumArtTests
         fs.Show()
         Application.DoEvents()
         Assert.Equal(80, AppHost.Ctl(Of TrackBar)(fs, "trbSaveFormatQuality").Value)
-        Answering("OK", "Covers", Sub() Click(fs, "btnSettingName_Click"))
+        AppHost.Answering("OK", "Covers", Sub() Click(fs, "btnSettingName_Click"))
         AppHost.Ctl(Of CheckBox)(fs, "chkAutoSave").Checked = False
         AppHost.Ctl(Of TextBox)(fs, "txtSaveFormatSize").Text = "300"
         Click(fs, "btnOK_Click")

@@ -173,6 +173,37 @@ Public Class AppHost
         End If
     End Sub
 
+    Public Shared Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ' Runs the action, answering each message box with the given button (closed when it has none,
+    ' e.g. "") and each input box with the given text (OK); returns the message boxes' texts.
+    Public Shared Function Answering(ByVal sButton As String, ByVal sInput As String, ByVal action As Action) As List(Of String)
+        Dim seen As New List(Of String)
+        Using t As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   For Each fm As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                       Dim sAnswer As String = Nothing
+                                       If fm.GetType().Name = "MessageBoxForm" Then
+                                           seen.Add(CStr(AppHost.GetField(fm, "msgbox_text")))
+                                           sAnswer = sButton
+                                       ElseIf AllControls(fm).OfType(Of TextBox).Count = 1 AndAlso fm.Modal AndAlso fm.GetType().Assembly IsNot GetType(FormMain).Assembly Then
+                                           AllControls(fm).OfType(Of TextBox).First().Text = sInput
+                                           sAnswer = "OK"
+                                       End If
+                                       If sAnswer IsNot Nothing Then
+                                           Dim b As Button = AllControls(fm).OfType(Of Button).FirstOrDefault(Function(x) x.Text = sAnswer)
+                                           If b IsNot Nothing Then b.PerformClick() Else fm.Close()
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return seen
+    End Function
+
     ''' <summary>A control (or menu/toolbar item) of a form by its field name, e.g. "txtTitle", "tbConnect".</summary>
     Public Shared Function Ctl(Of T)(form As Form, name As String) As T
         Return CType(GetField(form, name), T)

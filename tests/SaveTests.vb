@@ -71,25 +71,6 @@ Public Class SaveTests
         AppHost.CallPrivate(f, sHandler, f, EventArgs.Empty)
     End Sub
 
-    ' Runs the action and answers every message box it shows with its default button; returns
-    ' their texts.
-    Private Shared Function Answering(ByVal action As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   For Each fm As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                       If fm.GetType().Name = "MessageBoxForm" Then
-                                           seen.Add(CStr(AppHost.GetField(fm, "msgbox_text")))
-                                           fm.Close()
-                                       End If
-                                   Next
-                               End Sub
-            t.Start()
-            action()
-        End Using
-        Return seen
-    End Function
-
     Private Shared Function TagOf(ByVal sFile As String) As TagLib.Tag
         Using f As TagLib.File = TagLib.File.Create(sFile)
             Return f.Tag
@@ -209,7 +190,7 @@ Public Class SaveTests
 
         SelectSong(f, Path.Combine(d, "song1.mp3"))
         ShowLyrics(f, "lyrics")
-        Dim seen As List(Of String) = Answering(Sub() Click(f, "tbSave_Click"))
+        Dim seen As List(Of String) = AppHost.Answering("", "", Sub() Click(f, "tbSave_Click"))
         Assert.Equal(Not bCompliance, File.Exists(Path.Combine(d, "song1.txt")))
         Assert.Equal(If(bCompliance, {"法令遵守のため、保存機能はなくなりました。"}, New String() {}), seen.ToArray())
 
@@ -230,7 +211,7 @@ Public Class SaveTests
         SelectSong(f, sSong)
         Directory.CreateDirectory(Path.Combine(d, "song1.txt"))
         ShowLyrics(f, "lyrics")
-        Assert.Equal({"保存に失敗しました"}, Answering(Sub() Click(f, "tbSave_Click")).ToArray())
+        Assert.Equal({"保存に失敗しました"}, AppHost.Answering("", "", Sub() Click(f, "tbSave_Click")).ToArray())
 
         SelectSong(f, Path.Combine(d, "song2.mp3"))
         Assert.True(Lyrics(f).ReadOnly)
@@ -275,7 +256,7 @@ Public Class SaveTests
 
         ' Job 28: deleting the embedded lyrics through the same control empties them.
         Dim bDeleted As Boolean
-        Answering(Sub() bDeleted = CBool(AppHost.CallPrivate(f, "DeleteUSLTLyricsFile", LV(f).Items(sSong), False)))
+        AppHost.Answering("", "", Sub() bDeleted = CBool(AppHost.CallPrivate(f, "DeleteUSLTLyricsFile", LV(f).Items(sSong), False)))
         Assert.True(bDeleted)
         Assert.True(String.IsNullOrEmpty(TagOf(sSong).Lyrics))
         AppHost.DropForm()
@@ -309,7 +290,7 @@ Public Class SaveTests
 
             Dim itm As ListViewItem = SelectSong(f, sSong)
             Dim bDeleted As Boolean
-            Answering(Sub() bDeleted = CBool(AppHost.CallPrivate(f, "DeleteUSLTLyricsFile", itm, False)))
+            AppHost.Answering("", "", Sub() bDeleted = CBool(AppHost.CallPrivate(f, "DeleteUSLTLyricsFile", itm, False)))
             Assert.True(bDeleted)
             Assert.True(String.IsNullOrEmpty(TagOf(sSong).Lyrics))
             AppHost.DropForm()

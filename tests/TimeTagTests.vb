@@ -138,27 +138,14 @@ Public Class TimeTagTests
         Dim sDir As String = MakeSong(LYRICS)
         Dim f As FormMain = StartOn(sDir)
         Dim ed As Form = AppHost.DefaultForm("FormTimeTagEditor")
-        Dim bAsked As Boolean = False
-        ' Mono's message box is a form of the program's own; its No button is pressed.
-        Dim tmr As New Timer With {.Interval = 200}
-        AddHandler tmr.Tick,
-            Sub()
-                For Each frm As Form In Application.OpenForms
-                    For Each btn As Button In frm.Controls.OfType(Of Button)()
-                        If btn.Text = "No" Then bAsked = True : btn.PerformClick() : Return
-                    Next
-                Next
-            End Sub
-        tmr.Start()
-        AppHost.Ctl(Of ToolStripButton)(f, "tbTimeTag").PerformClick()
-        tmr.Dispose()
+        Dim msgs As List(Of String) = AppHost.Answering("No", "", Sub() AppHost.Ctl(Of ToolStripButton)(f, "tbTimeTag").PerformClick())
         Application.DoEvents()
         Assert.NotSame(ed, AppHost.DefaultForm("FormTimeTagEditor"))
         ed = Nothing
         GC.Collect()
         GC.WaitForPendingFinalizers()
         Application.DoEvents()
-        Assert.True(bAsked)
+        Assert.Single(msgs)
         Assert.False(f.IsDisposed)
         Assert.Equal(LYRICS, AppHost.Ctl(Of TextBox)(f, "txtLyrics").Text)
         AppHost.DropForm()
