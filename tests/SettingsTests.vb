@@ -102,6 +102,7 @@ Public Class SettingsTests
         AppHost.Opt.bSubFolder = True
         AppHost.Opt.lTimeOut = 15000
         AppHost.Opt.sLastSettingPage = "ndmnGetInformation"
+        AppHost.Opt.bToWindowOnConnectEnd = False
         Dim d As Form = AppHost.DefaultForm("FormOpt")
         d.Show()
         Application.DoEvents()
@@ -111,12 +112,14 @@ Public Class SettingsTests
 
         AppHost.Ctl(Of CheckBox)(d, "chkSubFolder").Checked = False
         AppHost.Ctl(Of MaskedTextBox)(d, "txtTimeOut").Text = "20"
+        AppHost.Ctl(Of ComboBox)(d, "cmbCNTDisplayConnectEnd").SelectedIndex = 1
         AppHost.Ctl(Of TreeView)(d, "TVMenu").SelectedNode = AppHost.Ctl(Of TreeView)(d, "TVMenu").Nodes("ndmnGeneral")
         AppHost.Ctl(Of Button)(d, "OK_Button").PerformClick()
         Application.DoEvents()
         Assert.True(d.IsDisposed)
         Assert.False(AppHost.Opt.bSubFolder)
         Assert.Equal(20000, AppHost.Opt.lTimeOut)
+        Assert.True(AppHost.Opt.bToWindowOnConnectEnd)
         Assert.Equal("ndmnGeneral", AppHost.Opt.sLastSettingPage)
         AppHost.DropForm()
     End Sub

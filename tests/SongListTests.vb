@@ -260,6 +260,15 @@ Public Class SongListTests
         Dim C As New clsInfo With {.sFilePath = Path.Combine(d, "a.mp3")}
         f.GetInfoTotal(C.sFilePath, C)
         Assert.Equal({"さくら", "歌手A", "Album of さくら", "3"}, {C.sTitle, C.sArtist, C.sAlbum, CInt(C.sTrack).ToString})
+        ' a Japanese ID3v2 title in a file without an ID3v1 tag
+        C = New clsInfo With {.sFilePath = Path.Combine(NewDir(), "v2.mp3")}
+        Mp3(C.sFilePath, "桜の歌", "歌手B")
+        Using t As TagLib.File = TagLib.File.Create(C.sFilePath)
+            t.RemoveTags(TagLib.TagTypes.Id3v1)
+            t.Save()
+        End Using
+        f.GetInfoTotal(C.sFilePath, C)
+        Assert.Equal("桜の歌", C.sTitle)
     End Sub
 
     ' Job 10: with both readers on, the longer value wins, so each must give the tag's text: an

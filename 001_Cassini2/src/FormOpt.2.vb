@@ -359,6 +359,7 @@ Partial Public Class FormOpt
 
         Opt.bToWindowOnUndecieded = (cmbCNTDisplayUndecided.SelectedIndex = 1)
         Opt.bToWindowOnNotfound = (cmbCNTDisplayNotFound.SelectedIndex = 1)
+        Opt.bToWindowOnConnectEnd = (cmbCNTDisplayConnectEnd.SelectedIndex = 1)
 
         Opt.bAutoScroll = chkAutoScroll.Checked
         Opt.lAutoScrollPitch = cmbAutoScrollPitch.Text

@@ -63,7 +63,8 @@ Namespace Shell32
             Try
                 Using f As TagLib.File = TagLib.File.Create(CType(vItem, FolderItem).Path)
                     t = f.Tag
-                    v1 = f.GetTag(TagLib.TagTypes.Id3v1)
+                    ' TagLib keeps an ID3v1 tag for every MPEG file; only one on disk counts.
+                    If (f.TagTypesOnDisk And TagLib.TagTypes.Id3v1) <> 0 Then v1 = f.GetTag(TagLib.TagTypes.Id3v1)
                 End Using
             Catch ex As Exception
                 Return ""
