@@ -292,7 +292,7 @@ Public Class clsNavi
         End If
 
         Randomize()
-        iCnt = Int(Rnd() * (dSong.Count - 1))
+        iCnt = Int(Rnd() * dSong.Count)
         sKeynum = dSong(iCnt)
 
         sURL = "http://kashinavi.com/" & sTarget & sKeynum
@@ -343,6 +343,7 @@ Public Class clsNavi
         'Set the Accept header of the WebRequest
         r1.Headers.Add("Accept-Language", "ja")
         r1.Accept = "image/gif, image/x-xbitmap, image/jpeg, image/pjpeg, application/x-shockwave-flash, */*"
+        Dim res As HttpWebResponse = Nothing
         Try
             'プロキシユーザーを作成する
             If Opt.bUseProxy Then
@@ -356,7 +357,7 @@ Public Class clsNavi
                 r1.Proxy = wproxy
             End If
 
-            Dim res As HttpWebResponse = CType(r1.GetResponse(), _
+            res = CType(r1.GetResponse(), _
                     HttpWebResponse)
             Dim enc As System.Text.Encoding = _
                     System.Text.Encoding.GetEncoding(sEnc)
@@ -370,6 +371,7 @@ Public Class clsNavi
 
         Catch ex As Exception
 
+            If res IsNot Nothing Then res.Close()
             Return ""
 
         End Try
