@@ -641,9 +641,9 @@ Partial Public Class FormAlbumArt
         Dim sUrl As String = "http://ecs.amazonaws." & sSufix & "/onca/xml?Service=AWSECommerceService&AWSAccessKeyId=YOUR_AWS_ACCESS_KEY_ID&" _
                            & "SearchIndex=Music&Sort=&ResponseGroup=Medium&Operation=ItemSearch&Keywords="
         ' UrlEncode writes spaces as + and uses lowercase hex; ToUpper turns escapes such as
-        ' %c3%a9 into %C3%A9, and the Replace calls turn + into %20 and escape * and ~. ToUpper
-        ' also upper-cases the plain letters of the keywords.
-        sUrl &= UrlEncode(Encoding.GetEncoding("UTF-8").GetBytes(sKey)).ToUpper.Replace("+", "%20").Replace("*", "%2A").Replace("~", "%7E")
+        ' %c3%a9 into %C3%A9, and the Replace calls turn + into %20 and escape *, ~ and
+        ' parentheses. ToUpper also upper-cases the plain letters of the keywords.
+        sUrl &= UrlEncode(Encoding.GetEncoding("UTF-8").GetBytes(sKey)).ToUpper.Replace("+", "%20").Replace("*", "%2A").Replace("~", "%7E").Replace("(", "%28").Replace(")", "%29")
         ' Page 1 is requested without ItemPage.
         If iPage > 1 Then
             sUrl &= "&ItemPage=" & iPage.ToString
