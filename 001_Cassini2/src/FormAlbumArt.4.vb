@@ -613,11 +613,18 @@ ending:
                 ' image becomes 500×333 and an 800×600 one becomes 375 tall and 500 wide.
                 If imgBac.Width < cAAO.iSaveFormatSize And imgBac.Height < cAAO.iSaveFormatSize Then
                     If cAAO.bSaveFormatExpand Then
-                        imgBac = createNewSize(imgBac, cAAO.iSaveFormatSize)
+                        Dim imgOrg As Image = imgBac
+                        imgBac = createNewSize(imgOrg, cAAO.iSaveFormatSize)
+                        imgOrg.Dispose()
                     End If
                 ElseIf cAAO.bSaveFormatShrink Then
-                    imgBac = createNewSize(imgBac, cAAO.iSaveFormatSize)
+                    Dim imgOrg As Image = imgBac
+                    imgBac = createNewSize(imgOrg, cAAO.iSaveFormatSize)
+                    imgOrg.Dispose()
                 End If
+                Dim imgTmp As Image = imgBac
+                imgBac = New Bitmap(imgTmp)
+                imgTmp.Dispose()
                 bChange = True
             Catch ex As Exception
                 bChangeStatusLV = False
@@ -637,15 +644,16 @@ ending:
             ' The image is drawn into a new Bitmap before it goes to the clipboard. Passing True
             ' to SetDataObject keeps the data there after the program exits.
             bm = New Bitmap(imgBac)
+            imgBac.Dispose()
             ' A failed clipboard call jumps to the next pass, so the copy is tried up to 11 times,
-            ' and Exit For stops after the first success. Any failed pass leaves the result False
-            ' even if a later pass succeeds.
+            ' and Exit For stops after the first success. The result is False only when every
+            ' pass fails.
             For i As Integer = 0 To 10
                 'クリップボードにコピーする
                 Try
                     Clipboard.SetDataObject(bm, True)
                 Catch ex As Exception
-                    bChangeStatusLV = False
+                    If i = 10 Then bChangeStatusLV = False
                     GoTo ending
                 End Try
                 Exit For
