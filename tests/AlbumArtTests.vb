@@ -210,6 +210,22 @@ Public Class AlbumArtTests
         End Try
     End Sub
 
+    ' Job 36: a cover dropped as a link whose URL ends in a query is saved by the template with
+    ' the extension of the image's file name, not with the query.
+    <Fact>
+    Public Sub DroppedLinkWithAQuerySavesTheCoverByItsExtension()
+        Dim d As String = MakeAlbums()
+        StartOn(Path.Combine(d, "lanterns/01.mp3"))
+        AppHost.Opt.AlbumArt(1).bSaveFormatChange = False
+        Dim fa As FormAlbumArt = OpenAlbumArt()
+        Try
+            AppHost.CallPrivate(fa, "PicDDUrl", "http://www.albumart.org/images/AA0002_600x600.jpg?size=large")
+            Assert.Equal({"cover.jpg"}, Directory.GetFiles(Path.Combine(d, "lanterns"), "cover*").Select(Function(s) Path.GetFileName(s)))
+        Finally
+            fa.Close()
+        End Try
+    End Sub
+
     ' Job 36: with the covers in iTunes (its stand-in), choosing another album shows its cover
     ' at once: the end of the cleared preview's load must not delete the cover just extracted.
     <Fact>

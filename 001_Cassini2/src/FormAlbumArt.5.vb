@@ -50,6 +50,9 @@ Partial Public Class FormAlbumArt
                 Dim sAry() As String = Split(cAAO.sExt, "/")
                 sExt = "." & sAry(0)
             End If
+        ElseIf cAAO.bSaveFormatChange Then
+            Dim sAry() As String = Split(cAAO.sExt, "/")
+            sExt = "." & sAry(0)
         ElseIf sURL > "" Then
             sExt = GetExtFromUrl(sURL)
         End If
@@ -105,6 +108,11 @@ Partial Public Class FormAlbumArt
                         imgRet = createNewSize(imgRet, cAAO.iSaveFormatSize)
                     End If
                 End If
+                If st IsNot Nothing Then
+                    Dim imgTmp As Drawing.Image = imgRet
+                    imgRet = New Drawing.Bitmap(imgTmp)
+                    imgTmp.Dispose()
+                End If
                 bImgRet = True
             Catch ex As Exception
                 bRet = False
@@ -142,7 +150,7 @@ Partial Public Class FormAlbumArt
                 If SFD.ShowDialog = Windows.Forms.DialogResult.OK Then
                     bRet = SaveFile(SFD.FileName, Byt, imgRet, False)
                     If cAAO.bSameTimeStamp Then
-                        SameTimeStamp(sFil0, cAD)
+                        SameTimeStamp(SFD.FileName, cAD)
                     End If
                 End If
             Else
@@ -516,6 +524,7 @@ Partial Public Class FormAlbumArt
         If sUrl.EndsWith("/") = True Then Return ""
         Dim i As Integer = sUrl.LastIndexOf("/")
         Dim sTmp As String = sUrl.Substring(i, sUrl.Length - i)
+        If sTmp.Contains("?") Then sTmp = sTmp.Substring(0, sTmp.IndexOf("?"))
         If sTmp.Contains(".") = False Then Return ""
         If sTmp.EndsWith(".") = True Then Return ""
         Dim j As Integer = sTmp.LastIndexOf(".")
