@@ -361,6 +361,10 @@ Partial Public Class FormAlbumArt
             s = img.Size
         Catch ex As Exception
         Finally
+            If img IsNot Nothing Then
+                img.Dispose()
+            End If
+
             If fileReader IsNot Nothing Then
                 fileReader.Close()
             End If
