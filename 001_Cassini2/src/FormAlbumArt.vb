@@ -221,9 +221,9 @@ Partial Public Class FormAlbumArt
 
     Private Sub StockWindowSize()
         ' Record the state before restoring to Normal. Otherwise the saved bounds would be the
-        ' maximized bounds. Maximized is 2, which SetWindowSize checks for.
+        ' maximized or minimized bounds. Maximized is 2, which SetWindowSize checks for.
         Opt.lAlbumArtWindowState = WindowState
-        If WindowState = FormWindowState.Maximized Then
+        If WindowState <> FormWindowState.Normal Then
             WindowState = FormWindowState.Normal
         End If
         Opt.lAlbumArtLeft = Me.Left
