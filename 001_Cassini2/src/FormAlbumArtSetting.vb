@@ -353,10 +353,10 @@ Public Class FormAlbumArtSetting
             AO = dAO(i)
             If AO.sName = cmbSettingIndex.Text Then
                 AO.sName = sName
-                cmbSettingIndex.Items(cmbSettingIndex.SelectedIndex) = sName
-                ' Tag follows the new name (Mono raises no SelectedIndexChanged here), so the
-                ' controls are still written back to this profile.
+                ' Tag follows the new name before the item is replaced, so a SelectedIndexChanged
+                ' raised by it still writes the controls back to this profile.
                 cmbSettingIndex.Tag = sName
+                cmbSettingIndex.Items(cmbSettingIndex.SelectedIndex) = sName
                 Exit For
             End If
         Next
