@@ -394,6 +394,18 @@ Public Class SearchTests
         AppHost.DropForm()
     End Sub
 
+    ' Job 19: the sites menu marks the my-select list (as the options dialog stores it) that
+    ' the sites in use match.
+    <Fact>
+    Public Sub SiteMenuMarksTheMatchingMySelect()
+        Dim f As FormMain = Start()
+        AppHost.Opt.dSite("mania").bUse = False
+        AppHost.Opt.sMySelect1 = "az|map"
+        AppHost.CallPrivate(f, "conFavorite2_Opening", Nothing, New CancelEventArgs())
+        Assert.True(AppHost.Ctl(Of ToolStripMenuItem)(f, "mnSelectMySelectSites1").Checked)
+        AppHost.DropForm()
+    End Sub
+
     ' Jobs 19 and 20: a left click on a site in the sites menu opens its top page in the browser
     ' the settings name; a right click switches the site on or off instead.
     <Fact>

@@ -142,7 +142,7 @@ Partial Public Class FormMain
         For lCount = 0 To sL.Count - 1
             S3 &= sL.Keys(lCount) & "|"
         Next
-        If Strings.Right(S3, 1) = "|" Then Strings.Left(S3, S3.Length - 1)
+        If Strings.Right(S3, 1) = "|" Then S3 = Strings.Left(S3, S3.Length - 1)
 
         Return S3
     End Function
@@ -182,7 +182,7 @@ Partial Public Class FormMain
         For lCount = 0 To sL.Count - 1
             S3 &= sL.Keys(lCount) & "|"
         Next
-        If Strings.Right(S3, 1) = "|" Then Strings.Left(S3, S3.Length - 1)
+        If Strings.Right(S3, 1) = "|" Then S3 = Strings.Left(S3, S3.Length - 1)
 
         Return S3
     End Function
