@@ -278,6 +278,13 @@ Public Class ConnectTests
         Assert.Equal(sLanterns, AppHost.GetField(f, "sNowConnectFile"))
     End Sub
 
+    ' Job 30: the player's file passes the list's filters also when its path is short.
+    <Fact>
+    Public Sub AShortPathPassesTheFilters()
+        Dim f As FormMain = AppHost.Start()
+        Assert.True(CBool(AppHost.CallPrivate(f, "CheckPassFileFilter", "/a.mp3")))
+    End Sub
+
     ' Jobs 30 and 32: time-tagged lyrics follow the play position (the line sung now is
     ' marked), and a double-click on a line seeks the player to the line's time (the offset
     ' added, -500 ms by default).

@@ -82,6 +82,7 @@ Partial Public Class FormMain
         bEditLV = True
         Me.Cursor = Cursors.WaitCursor
         Me.Enabled = False
+        Try
 
         NowFol = S
         lblPath.Text = NowFol
@@ -113,6 +114,7 @@ Partial Public Class FormMain
             End If
         End If
         LV.BeginUpdate()
+        Try
         Dim sLF As String
         Dim cI As clsInfo
         For Each KW In dList.Keys
@@ -319,7 +321,9 @@ Partial Public Class FormMain
                 Application.DoEvents()
             Next
         Next
-        LV.EndUpdate()
+        Finally
+            LV.EndUpdate()
+        End Try
         ' Selecting the first item refreshes the detail fields. With an empty list they are
         ' cleared instead.
         If LV.Items.Count > 0 Then
@@ -328,10 +332,12 @@ Partial Public Class FormMain
             ClearEtc()
         End If
 
-        bEditLV = False
+        Finally
+            bEditLV = False
 
-        Me.Cursor = Cursors.Default
-        Me.Enabled = True
+            Me.Cursor = Cursors.Default
+            Me.Enabled = True
+        End Try
 
     End Sub
     Public Sub ConnectITUNES()
@@ -546,11 +552,11 @@ Partial Public Class FormMain
         Dim bFil As Boolean     'Filter通過
         ' Stream and CD sources bypass both filters.
         If sFileName.Length > 5 Then
-            If sFileName.Substring(0, 7) = "http://" _
-                OrElse sFileName.Substring(0, 7) = "cdda://" _
-                OrElse sFileName.Substring(0, 8) = "wmpcd://" _
-                OrElse sFileName.Substring(0, 6) = "cda://" _
-                Or sFileName.Substring(0, 6) = "cda:\\" Then
+            If Strings.Left(sFileName, 7) = "http://" _
+                OrElse Strings.Left(sFileName, 7) = "cdda://" _
+                OrElse Strings.Left(sFileName, 8) = "wmpcd://" _
+                OrElse Strings.Left(sFileName, 6) = "cda://" _
+                Or Strings.Left(sFileName, 6) = "cda:\\" Then
                 Return True
             End If
         End If
