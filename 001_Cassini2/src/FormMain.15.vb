@@ -236,7 +236,7 @@ Partial Public Class FormMain
                                     lvwItem.SubItems.Add("")
                                 End If
                             Catch ex As Exception
-
+                                Do While lvwItem IsNot Nothing AndAlso lvwItem.SubItems.Count < 9 : lvwItem.SubItems.Add("") : Loop
                             End Try
 
                         End If
@@ -491,6 +491,7 @@ Partial Public Class FormMain
                                     lvwItem.SubItems.Add("")
                                 End If
                             Catch ex As Exception
+                                Do While lvwItem IsNot Nothing AndAlso lvwItem.SubItems.Count < 9 : lvwItem.SubItems.Add("") : Loop
 
 
                             End Try
