@@ -139,8 +139,9 @@ Partial Public Class FormMain
     Private Function GetInternalCueFromTak(sFileName As String) As String
         GetInternalCueFromTak = ""
 
+        Dim FS As System.IO.FileStream = Nothing
         Try
-            Dim FS As New System.IO.FileStream(sFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            FS = New System.IO.FileStream(sFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             Dim bLenB As Byte() = New Byte(3) {}
             Dim lMetaDataLen As Long
@@ -216,6 +217,8 @@ Partial Public Class FormMain
             FS.Close()
         Catch ex As Exception
 
+        Finally
+            If FS IsNot Nothing Then FS.Close()
         End Try
 
     End Function
@@ -232,8 +235,9 @@ Partial Public Class FormMain
             Exit Function
         End If
 
+        Dim FS As System.IO.FileStream = Nothing
         Try
-            Dim FS As New System.IO.FileStream(sFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            FS = New System.IO.FileStream(sFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             Dim bSS As Byte()
             ReDim bSS(3)
@@ -308,6 +312,8 @@ Partial Public Class FormMain
 
         Catch ex As Exception
 
+        Finally
+            If FS IsNot Nothing Then FS.Close()
         End Try
 
     End Function
@@ -319,8 +325,9 @@ Partial Public Class FormMain
     Private Function GetInternalCueFromFlac(sFileName As String) As String
         GetInternalCueFromFlac = ""
 
+        Dim FS As System.IO.FileStream = Nothing
         Try
-            Dim FS As New System.IO.FileStream(sFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            FS = New System.IO.FileStream(sFileName, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             Dim bSS As Byte()
             ReDim bSS(3)
@@ -402,6 +409,8 @@ Partial Public Class FormMain
             FS.Close()
         Catch ex As Exception
 
+        Finally
+            If FS IsNot Nothing Then FS.Close()
         End Try
 
     End Function
@@ -430,9 +439,14 @@ Partial Public Class FormMain
             'Set whether to use the shell when executing this process
             si.UseShellExecute = False
 
-            ' The output is read as UTF-8. Cases 1 and 2 turn those characters back into UTF-8
-            ' bytes and reinterpret them as Shift_JIS or UTF-16.
+            ' The output is read as UTF-8, except that options 1 and 2 read it directly as
+            ' Shift_JIS or UTF-16.
             si.StandardOutputEncoding = System.Text.Encoding.UTF8
+            If Opt.lCueCode = 1 Then
+                si.StandardOutputEncoding = System.Text.Encoding.GetEncoding("shift_jis")
+            ElseIf Opt.lCueCode = 2 Then
+                si.StandardOutputEncoding = System.Text.Encoding.GetEncoding("UTF-16")
+            End If
             'Set whether to create a window for the new process
             si.CreateNoWindow = True
             si.WorkingDirectory = System.IO.Path.GetDirectoryName(Opt.sMkvextract)
@@ -447,9 +461,9 @@ Partial Public Class FormMain
                 Case 0
                     GetInternalCueFromMkv = clsJ.TransStrCode(Trim(p.StandardOutput.ReadToEnd()))
                 Case 1
-                    GetInternalCueFromMkv = System.Text.Encoding.GetEncoding("shift_jis").GetString(System.Text.Encoding.UTF8.GetBytes(Trim(p.StandardOutput.ReadToEnd())))
+                    GetInternalCueFromMkv = Trim(p.StandardOutput.ReadToEnd())
                 Case 2
-                    GetInternalCueFromMkv = System.Text.Encoding.GetEncoding("UTF-16").GetString(System.Text.Encoding.UTF8.GetBytes(Trim(p.StandardOutput.ReadToEnd())))
+                    GetInternalCueFromMkv = Trim(p.StandardOutput.ReadToEnd())
                 Case 3
                     GetInternalCueFromMkv = Trim(p.StandardOutput.ReadToEnd())
             End Select
@@ -460,6 +474,8 @@ Partial Public Class FormMain
 
         Catch ex As Exception
 
+        Finally
+            If p IsNot Nothing Then p.Dispose()
         End Try
 
     End Function
@@ -469,8 +485,9 @@ Partial Public Class FormMain
     ''' after the whole block has been parsed, so a read error leaves it untouched.
     ''' </summary>
     Private Sub GetTagFromFlac(ByRef CI As clsInfo)
+        Dim FS As System.IO.FileStream = Nothing
         Try
-            Dim FS As New System.IO.FileStream(CI.sFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
+            FS = New System.IO.FileStream(CI.sFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
             Dim bSS As Byte()
             ReDim bSS(3)
@@ -567,6 +584,8 @@ Partial Public Class FormMain
 
         Catch ex As Exception
 
+        Finally
+            If FS IsNot Nothing Then FS.Close()
         End Try
     End Sub
 
