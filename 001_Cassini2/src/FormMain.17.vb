@@ -553,8 +553,8 @@ Partial Public Class FormMain
         sFilePath = RemoveCueTrack(sFilePath)
 
         Try
-            Dim sFileName As String = Path.GetFileName(C.sFilePath)
-            Dim sFolderName As String = Path.GetDirectoryName(C.sFilePath)
+            Dim sFileName As String = Path.GetFileName(sFilePath)
+            Dim sFolderName As String = Path.GetDirectoryName(sFilePath)
             Dim shellObject As Shell32.Shell = New Shell32.ShellClass()
             Dim objFolder As Shell32.Folder = shellObject.NameSpace(sFolderName)
             Dim objFile As Shell32.FolderItem = objFolder.ParseName(sFileName)
@@ -570,6 +570,7 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
+            Return False
         End Try
 
         If bOverWrite Then
