@@ -188,6 +188,22 @@ Public Class SearchTests
         AppHost.DropForm()
     End Sub
 
+    ' Job 15: a search ends by ranking the sites (SortSitePoint); their times rank as numbers, as
+    ' an INI file gives them back (trimmed): 9.00 seconds before 10.00.
+    <Fact>
+    Public Sub SitesRankByTheirTimesAsNumbers()
+        Dim f As FormMain = Start()
+        For Each c As clsSite In AppHost.Opt.dSite.Values
+            c.sTime = "******" : c.lScore = 0
+        Next
+        AppHost.Opt.dSite("map").sTime = "10.00"
+        AppHost.Opt.dSite("mania").sTime = "9.00"
+        AppHost.CallPrivate(f, "SortSitePoint")
+        Dim order As List(Of String) = AppHost.Opt.dSiteOrder.Values.ToList()
+        Assert.True(order.IndexOf("mania") < order.IndexOf("map"))
+        AppHost.DropForm()
+    End Sub
+
     ' Job 15: after the search AutoCut trims the title (the simple cut) and searches once more;
     ' the trimmed search is not trimmed again.
     <Fact>

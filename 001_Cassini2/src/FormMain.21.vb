@@ -23,8 +23,8 @@ Partial Public Class FormMain
         Dim sSortedList As SortedList(Of Single, String)
         Dim sTmp As String
         Dim i As Integer
-        Dim sDicT As New SortedDictionary(Of String, Integer)
-        Dim dicTOrder As New Dictionary(Of String, Integer)
+        Dim sDicT As New SortedDictionary(Of Single, Integer)
+        Dim dicTOrder As New Dictionary(Of Single, Integer)
         Dim dicPOrder As New Dictionary(Of String, Integer)
         Dim sSiteN As String
         Dim sKeyS As Single
@@ -53,10 +53,10 @@ Partial Public Class FormMain
             ' A blank or "******" time counts as the slowest. All such sites share one time rank
             ' but still appear in dSiteOrder.
             If sT = "******" Or sT = "" Then sT = "999999"
-            If sDicT.ContainsKey(sT) = False Then
-                sDicT.Add(sT, 1)
+            If sDicT.ContainsKey(CSng(sT)) = False Then
+                sDicT.Add(CSng(sT), 1)
             Else
-                sDicT(sT) += 1
+                sDicT(CSng(sT)) += 1
             End If
             If sDicD.ContainsKey(c.lScore) = False Then
                 sDicD.Add(c.lScore, 1)
@@ -68,9 +68,9 @@ Partial Public Class FormMain
         ' Tied keys share one rank and the next key skips past them. With times "1.2", "1.2",
         ' "3.0" the ranks are 1, 1, 3.
         iNum = 1
-        For Each sTmp In sDicT.Keys
-            i = sDicT(sTmp)
-            dicTOrder.Add(sTmp, iNum)
+        For Each sKeyT In sDicT.Keys
+            i = sDicT(sKeyT)
+            dicTOrder.Add(sKeyT, iNum)
             iNum += i
         Next
         iNum = 1
@@ -86,7 +86,7 @@ Partial Public Class FormMain
             If sK = "******" Or sK = "" Then sK = "999999"
             ' Times are ranked ascending, so the fastest time gets rank 1 and the highest
             ' TimeLunk; with lSiteMax 5, rank 1 gives 5 and rank 3 gives 3.
-            dSiteSort(sKey).TimeLunk = lSiteMax + 1 - dicTOrder(sK)
+            dSiteSort(sKey).TimeLunk = lSiteMax + 1 - dicTOrder(CSng(sK))
             'point
             dSiteSort(sKey).ScoreLunk = dicPOrder(c.lScore)
         Next
