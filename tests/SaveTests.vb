@@ -301,10 +301,14 @@ Public Class SaveTests
 
     ' ---- job 27: run a program after saving ----
 
-    ' Job 27: after a save the set program runs with %fullpath% %folder% %filename% %ext% filled in.
-    <Fact>
-    Public Sub SavingRunsTheSetProgram()
+    ' Job 27: after a save the set program runs with %fullpath% %folder% %filename% %ext% filled in,
+    ' unaltered also where a folder name holds "$$".
+    <Theory>
+    <InlineData("")>
+    <InlineData(" $$")>
+    Public Sub SavingRunsTheSetProgram(ByVal sFolderEnd As String)
         Dim d As String = MakeSongs()
+        If sFolderEnd > "" Then Directory.Move(d, d & sFolderEnd) : d &= sFolderEnd
         Dim sOut As String = Path.Combine(d, "ran.txt")
         Dim f As FormMain = StartOn(d)
         With AppHost.Opt

@@ -160,10 +160,10 @@ Partial Public Class FormMain
 
         sCommand = Opt.sCommandLineOnSaved
         ' Placeholders are matched without regard to case, so "%FullPath%" is also replaced.
-        sCommand = Regex.Replace(sCommand, "%fullpath%", sSavedPath, RegexOptions.IgnoreCase)
-        sCommand = Regex.Replace(sCommand, "%folder%", sFolder, RegexOptions.IgnoreCase)
-        sCommand = Regex.Replace(sCommand, "%filename%", sFname, RegexOptions.IgnoreCase)
-        sCommand = Regex.Replace(sCommand, "%ext%", sExt, RegexOptions.IgnoreCase)
+        sCommand = Regex.Replace(sCommand, "%fullpath%", Function(m As Match) sSavedPath, RegexOptions.IgnoreCase)
+        sCommand = Regex.Replace(sCommand, "%folder%", Function(m As Match) sFolder, RegexOptions.IgnoreCase)
+        sCommand = Regex.Replace(sCommand, "%filename%", Function(m As Match) sFname, RegexOptions.IgnoreCase)
+        sCommand = Regex.Replace(sCommand, "%ext%", Function(m As Match) sExt, RegexOptions.IgnoreCase)
 
         If bExecute Then
             Try
