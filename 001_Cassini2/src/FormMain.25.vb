@@ -43,7 +43,7 @@ Partial Public Class FormMain
                 Process.Start(mod_Cassini2.Opt.sTagEditorPath, sFiles)
             Catch ex As Exception
                 ' Only a launch failure with this exact message text offers the playlist fallback;
-                ' any other exception is caught here and the launch simply does not happen.
+                ' any other exception is reported as a launch failure.
                 If ex.Message = "アクセスが拒否されました。" Then
                     If MsgBox("アクセスが拒否されました。" & vbCrLf & vbCrLf & _
                               "コマンドラインとして設定するにはファイル数が多すぎる可能性があります。" & vbCrLf & _
@@ -64,6 +64,8 @@ Partial Public Class FormMain
                             MsgBox("保存に失敗しました", MsgBoxStyle.Exclamation)
                         End If
                     End If
+                Else
+                    MsgBox("起動に失敗しました" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
                 End If
             End Try
         ElseIf conMenu_2.Tag = "reload" Then
@@ -139,6 +141,8 @@ Partial Public Class FormMain
                             MsgBox("保存に失敗しました", MsgBoxStyle.Exclamation)
                         End If
                     End If
+                Else
+                    MsgBox("起動に失敗しました" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
                 End If
             End Try
         ElseIf conMenu_2.Tag = "reload" Then
@@ -231,6 +235,7 @@ Partial Public Class FormMain
                 mod_Cassini2.Opt.sOutputPlayList = SFD.FileName
                 Return SFD.FileName
             Catch ex As Exception
+                MsgBox("保存に失敗しました" & vbCrLf & ex.Message, MsgBoxStyle.Exclamation)
                 Return ""
             End Try
         End If
