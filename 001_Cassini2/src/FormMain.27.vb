@@ -380,8 +380,9 @@ Partial Public Class FormMain
         '# 準備
         sFileName = sFileName.Substring(10, sFileName.Length - 10)
 
+        Dim mi As MediaInfo = Nothing
         Try
-            Dim mi As New MediaInfo
+            mi = New MediaInfo
             mi.Open(sFileName)
 
             '# 画像の有無
@@ -394,6 +395,7 @@ Partial Public Class FormMain
                     ' Decoding the bytes here sends undecodable cover data into the Catch, which
                     ' leaves Bi Nothing.
                     ImageContent = System.Drawing.Image.FromStream(ms)
+                    ImageContent.Dispose()
 
                     If ms IsNot Nothing Then ms.Dispose
 
@@ -408,6 +410,8 @@ Partial Public Class FormMain
           Catch ex As Exception
             ImageContent = Nothing
             Bi = Nothing
+        Finally
+            If mi IsNot Nothing Then mi.Close()
         End Try
 
     End Sub
