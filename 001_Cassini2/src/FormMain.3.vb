@@ -108,6 +108,7 @@ Partial Public Class FormMain
             ' Only the presence of the key counts. Any exception is treated as not installed.
             If iTunesKey IsNot Nothing Then
                 bInstalled = True
+                iTunesKey.Close()
             End If
 
         Catch ex As Exception
@@ -133,6 +134,7 @@ Partial Public Class FormMain
 
             If Not mmKey Is Nothing Then
                 Dim sPath As String = CStr(mmKey.GetValue("", ""))
+                mmKey.Close()
 
                 If sPath > "" Then
                     ' Cuts the arguments after the exe name and removes quotes. Example:
