@@ -277,9 +277,6 @@ Partial Public Class FormMain
     Private Sub FormMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         bBoot = True
 
-        Dim dUA As New Net.Configuration.HttpWebRequestElement
-        dUA.UseUnsafeHeaderParsing = True
-
         '画像プレビューファイル
         PicTmpPath = System.IO.Path.Combine(Application.StartupPath, "_pic.tmp")
         Call DeletePicTmp()
@@ -396,6 +393,7 @@ Partial Public Class FormMain
             End If
         End If
         bInitMax = False
+        If Opt.bCompliance Then Call NoSaveModeCompliance()
         ' A string comparison with "" that is true for any non-empty site name.
         If CmdLine.sSite > "" Then ChangeSite(CmdLine.sSite)
         If CmdLine.bConnectMode = True Then
@@ -462,8 +460,6 @@ Partial Public Class FormMain
                     End If
                 End If
                 CmdLine.Clear()
-
-                If Opt.bCompliance Then Call NoSaveModeCompliance()
 
                 GC.Collect()
 
