@@ -107,7 +107,8 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Default
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
         Return bRet
     End Function
@@ -164,7 +165,8 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Default
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
         Return bRet
     End Function
@@ -220,6 +222,7 @@ Partial Public Class FormMain
                         ' Success requires the stored lyrics to match S exactly.
                         If S = WMP2.currentMedia.getItemInfo("WM/Lyrics") Then
                             bCorrectly = True
+                            WMP2.URL = ""
                             Exit While
                         End If
                     End If
@@ -250,7 +253,8 @@ Partial Public Class FormMain
             End If
 
         Catch ex As Exception
-
+            WMP2.URL = ""
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
         Return bRet
     End Function
