@@ -45,7 +45,7 @@ Public Class FormNewVersion
         Try
 
         'レスポンスを得る
-        Dim objRes As HttpWebResponse = _
+        Using objRes As HttpWebResponse = _
             CType(objWebReq.GetResponse(), HttpWebResponse)
         'レスポンス用ストリームを得る
         Dim stEncoding As Encoding = Encoding.GetEncoding(sEnc)
@@ -53,6 +53,7 @@ Public Class FormNewVersion
         Dim objSR As New StreamReader(objResStm, stEncoding)
         strHTML = objSR.ReadToEnd()
         objSR.Close()
+        End Using
 
         Catch
 
