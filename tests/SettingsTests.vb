@@ -143,6 +143,24 @@ Public Class SettingsTests
         AppHost.DropForm()
     End Sub
 
+    ' A read extension given twice, as in "txt|.TXT", is kept once, and a save extension typed in
+    ' capitals is stored in lower case like the read extensions.
+    <Fact>
+    Public Sub SettingsDialogTakesRepeatedAndCapitalExtensions()
+        AppHost.Start()
+        Dim d As Form = AppHost.DefaultForm("FormOpt")
+        d.Show()
+        Application.DoEvents()
+        AppHost.Ctl(Of TextBox)(d, "txtLyricsExt").Text = "txt|.TXT|srt"
+        AppHost.Ctl(Of ComboBox)(d, "cmbTxtExt").Text = "SRT"
+        AppHost.Ctl(Of Button)(d, "OK_Button").PerformClick()
+        Application.DoEvents()
+        Assert.True(d.IsDisposed)
+        Assert.Equal({"txt", "srt"}, AppHost.Opt.dLyricsExt.Keys.ToArray())
+        Assert.Equal("srt", AppHost.Opt.sTxtExt)
+        AppHost.DropForm()
+    End Sub
+
     ' The site speed test times each listed site against the stand-in sites and writes the time
     ' (or "******" when a site fails) to the list and to the site's settings.
     <Fact>

@@ -88,9 +88,10 @@ Partial Public Class FormOpt
             ' becomes "txt". Blank pieces such as the middle of "txt||lrc" are skipped.
             sExt = LCase(Trim(Replace(sExt, ".", "")))
             If sExt > "" Then
-                ' Dictionary.Add throws ArgumentException on a repeated key, so input like
-                ' "txt|.TXT" ends here with an exception instead of a message.
-                dLyricsExt.Add(sExt.ToLower, 0)
+                ' A repeated key, as in "txt|.TXT", is added only once.
+                If dLyricsExt.ContainsKey(sExt) = False Then
+                    dLyricsExt.Add(sExt.ToLower, 0)
+                End If
                 ' Keeps the leftmost non-blank extension: "lrc|txt" gives "lrc".
                 If sExts = "" Then
                     sExts = sExt.ToLower
@@ -99,9 +100,10 @@ Partial Public Class FormOpt
         Next
 
         '歌詞ファイル保存拡張子が指定する読込拡張子に含まれていない場合
-        s = s.Substring(0, s.Length - 1)
+        If s > "" Then s = s.Substring(0, s.Length - 1)
         ' The keys are lowercase and the default string comparer is case-sensitive, so the save
-        ' extension only matches when it is typed in lowercase.
+        ' extension is lowercased before the lookup and stored so.
+        cmbTxtExt.Text = LCase(cmbTxtExt.Text)
         If dLyricsExt.ContainsKey(cmbTxtExt.Text) = False Then
             ' When bCompliance is off this rejects the input. When it is on, the save extension is
             ' silently replaced by the leftmost read extension, and that extension is added to the
@@ -144,8 +146,8 @@ Partial Public Class FormOpt
            (Opt.bGetUSLT <> chkGetUSLT.Checked) Or _
            (Opt.bIncludingLyrics <> chkIncludingLyrics.Checked) Or _
            (Opt.bReadUSLTAtFirst <> chkReadUSLTAtFirst.Checked) Or _
-           (Opt.sLyricsFileNameFormat <> txtLyricsFileNameFormat.Text) Or _
-           (Opt.sLyricsFolderPlusPath <> txtLyricsFolderPlusPath.Text) Then
+           (Opt.sLyricsFileNameFormat <> Trim(txtLyricsFileNameFormat.Text)) Or _
+           (Opt.sLyricsFolderPlusPath <> Trim(txtLyricsFolderPlusPath.Text)) Then
 
             ' Every test above compares against Opt before it is overwritten further down, so this
             ' check has to stay ahead of the writes to the lyrics settings. The song list is
@@ -560,7 +562,8 @@ Partial Public Class FormOpt
         For Each itm In LVPicExt.Items
             s = s & itm.Text & "/"
         Next
-        Opt.sAlbumArtPreviewExt = s.Substring(0, s.Length - 1)
+        If s > "" Then s = s.Substring(0, s.Length - 1)
+        Opt.sAlbumArtPreviewExt = s
         ' 0 means always show; any other choice stores 1.
         Opt.lAlbumArtPreviewViewMode = IIf(rdoPicPreviewAlways.Checked, 0, 1)
         Opt.lAlbumArtPreviewNextPicSec = txtPicPreviewNextPicSec.Text
