@@ -211,7 +211,7 @@ Partial Public Class FormOpt
             cmbFAllAfterMethod.SelectedIndex = 0
         ElseIf Opt.bFAllAfterSimpleTitle Then
             cmbFAllAfterMethod.SelectedIndex = 1
-        ElseIf Opt.bFAfterAllTitle = False Then
+        ElseIf Opt.bFAllAfterAllTitle = False Then
             cmbFAllAfterMethod.SelectedIndex = 2
         Else
             cmbFAllAfterMethod.SelectedIndex = 3
