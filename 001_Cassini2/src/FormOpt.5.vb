@@ -247,10 +247,10 @@ Partial Class FormOpt
         Dim ext As String = InputBox("拡張子を入力してください")
         If ext = "" Then Exit Sub
         ext = LCase(ext)
-        If ext = "txt" Then Exit Sub
         If Strings.Left(ext, 1) = "." Then
             ext = Strings.Right(ext, Len(ext) - 1)
         End If
+        If ext = "txt" Then Exit Sub
         If Me.lstExtFilter.Items.Contains(ext) Then Exit Sub
         Me.lstExtFilter.Items.Add(ext)
         Me.lstExtFilter.SelectedIndex = Me.lstExtFilter.Items.Count - 1
@@ -346,6 +346,7 @@ Partial Class FormOpt
 TRYAGAIN:
 
                 sTarget = ""
+                sBody = ""
                 ' Seven random capitals, then cut by iRnd (1 to 10): 9 or 10 keeps 5 letters, 6 to
                 ' 8 keeps 6, and 1 to 5 keeps all 7.
                 For j = 1 To 7
@@ -395,9 +396,9 @@ TRYAGAIN:
                     Me.Cursor = Cursors.WaitCursor
                     System.Windows.Forms.Application.DoEvents()
                 Loop
-                ' An elapsed time of zero or less cannot be shown as a duration, so the site is
-                ' timed again with a new title.
-                If t1 <= 0 Then GoTo TRYAGAIN
+                ' An elapsed time of zero or less cannot be shown as a duration, so a site that
+                ' returned a body is timed again with a new title.
+                If t1 <= 0 And Len(sBody) > 0 And sBody <> "タイムアウト" Then GoTo TRYAGAIN
                 ' clsWebAccess answers "タイムアウト" on every failure.
                 If Len(sBody) = 0 Or sBody = "タイムアウト" Then
                     lvi1.SubItems(3).Text = "******"
