@@ -130,6 +130,7 @@ Public Class SettingsTests
     <InlineData("0", "1")>
     <InlineData("007", "7")>
     <InlineData("abc", "abc")>
+    <InlineData("99999999999", "99999999999")>
     Public Sub TimeOutBoxMendsWrongValues(ByVal sTyped As String, ByVal sShown As String)
         AppHost.Start()
         Dim d As Form = AppHost.DefaultForm("FormOpt")

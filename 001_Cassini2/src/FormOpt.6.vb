@@ -417,8 +417,10 @@ Partial Public Class FormOpt
         If IsNumeric(txtMaxPage.Text) = False Then
             txtMaxPage.Focus()
         Else
-            If CType(txtMaxPage.Text, Integer) < 1 Then
+            If CType(txtMaxPage.Text, Double) < 1 Then
                 txtMaxPage.Text = "1"
+            ElseIf Math.Round(CType(txtMaxPage.Text, Double)) > Integer.MaxValue Then
+                txtMaxPage.Focus()
             Else
                 txtMaxPage.Text = CType(CType(txtMaxPage.Text, Integer), String)
             End If
@@ -432,8 +434,10 @@ Partial Public Class FormOpt
         If IsNumeric(txtTimeOut.Text) = False Then
             txtTimeOut.Focus()
         Else
-            If CInt(txtTimeOut.Text) < 1 Then
+            If CDbl(txtTimeOut.Text) < 1 Then
                 txtTimeOut.Text = "1"
+            ElseIf Math.Round(CDbl(txtTimeOut.Text)) > Integer.MaxValue Then
+                txtTimeOut.Focus()
             Else
                 txtTimeOut.Text = CStr(CInt(txtTimeOut.Text))
             End If
