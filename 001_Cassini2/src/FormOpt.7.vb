@@ -90,7 +90,8 @@ Partial Public Class FormOpt
         For Each lviSite In LVSite.Items
             If InStr(Opt.sMySelect3, lviSite.Tag) > 0 And
                 (Not Opt.dSite.Item(lviSite.Tag).bNoUse) AndAlso
-                Not (lviSite.Text = "歌詞ナビ" And Opt.bUseNaviNow = False) Then
+                Not (lviSite.Text = "歌詞ナビ" And Opt.bUseNaviNow = False) AndAlso
+                Not (lviSite.Text = "lyricz" And Opt.bUseLyriczNow = False) Then
                 bEnabled = True
                 Exit For
             End If
@@ -393,7 +394,12 @@ CHILD_SELECT:
                           MsgBoxStyle.Question Or MsgBoxStyle.OkCancel) = MsgBoxResult.Cancel Then _
                     Exit Sub
             End If
-            Dim sInit As String = GetDirectoryName(lblIniFile.Text)
+            Dim sInit As String = ""
+            Try
+                sInit = GetDirectoryName(lblIniFile.Text)
+            Catch ex As Exception
+
+            End Try
             If sInit = "" Then sInit = Application.StartupPath
             OFD.InitialDirectory = sInit
             OFD.Filter = IIf(rdoIni.Checked, "*.ini|*.ini", "*.xml|*.xml")
