@@ -518,7 +518,7 @@ Partial Public Class FormOpt
 
             ' CInt rounds to the nearest even integer on .5, so "2.5" becomes 2 and "3.5" becomes
             ' 4; negatives are clamped to 0.
-            i = CInt(.Text)
+            i = CInt(Math.Max(Math.Min(CDbl(.Text), Integer.MaxValue \ 1000), Integer.MinValue))
             If i < 0 Then i = 0
 
             .Text = i.ToString
