@@ -815,6 +815,7 @@ Public Class FormVersion
 
             If IO.File.Exists(Opt.dPlayerPath.Item("MediaMonkey")) Then
                 cVI.sPath = Opt.dPlayerPath.Item("MediaMonkey")
+                Call GetVer(cVI)
             Else
                 Dim regkey As Microsoft.Win32.RegistryKey = _
                 Microsoft.Win32.Registry.ClassesRoot.OpenSubKey( _
