@@ -273,9 +273,9 @@ Public Class FormWizard
         Select Case dAns(2)
             Case 0
 
-            Case 1
-
             Case 2
+
+            Case 1
                 If Not Opt.dExt.ContainsKey("flac") Then Opt.dExt.Add("flac", 1)
                 If Not Opt.dExt.ContainsKey("tak") Then Opt.dExt.Add("tak", 1)
         End Select
@@ -671,6 +671,7 @@ Public Class FormWizard
             wc = New WebClient
             Do
                 sTitle = ""
+                sHTML = ""
                 For I2 = 1 To 5
                     ' Rnd is in [0, 1), so the position is 1 to 26 and each character is one
                     ' uppercase letter.
