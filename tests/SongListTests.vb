@@ -503,6 +503,9 @@ Public Class SongListTests
         File.WriteAllText(sPl, "<smil><body><seq>" & vbCrLf & "<media src=""..\b.flac""/>" & vbCrLf & "<media src=""R&amp;B&apos;s.mp3""/>" & vbCrLf & "<media src=""no.mp3""/>" & vbCrLf & "<media src=""" & Path.Combine(d, "a.mp3") & """/></seq></body></smil>", Encoding.UTF8)
         Dim r As Dictionary(Of Integer, String) = New GetPlayListFile().GetWPL(sPl)
         Assert.Equal({Path.Combine(d, "b.flac"), Path.Combine(d, "sub", "R&B's.mp3"), Path.Combine(d, "a.mp3")}, r.Values.ToArray())
+        ' the tag is found in any letter case
+        File.WriteAllText(sPl, "<Media Src=""..\b.flac""/>", Encoding.UTF8)
+        Assert.Equal({Path.Combine(d, "b.flac")}, New GetPlayListFile().GetWPL(sPl).Values.ToArray())
     End Sub
 
     <Fact>
@@ -525,6 +528,8 @@ Public Class SongListTests
         Assert.Equal({"One", "A &#38; B", "7"}, {r(1).sTitle, r(1).sArtist, r(1).sTrack})
         Assert.Equal(Path.Combine(d, "a+b.mp3").Replace("/", "\"), r(2).sFilePath)
         Assert.Equal("Two", r(2).sTitle)
+        ' a key the track lacks stays empty, not the track before's
+        Assert.Equal({"", ""}, {r(2).sArtist, r(2).sTrack})
     End Sub
 
     ' ---- cue sheets ----

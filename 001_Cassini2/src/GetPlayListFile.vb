@@ -16,8 +16,8 @@ Public Class GetPlayListFile
         Const Dsep2 As String = "\\"
         Dim sBase As String = sOrgPath
 
-        ' The base must end in a separator so the Uri below treats it as a folder; without it
-        ' "C:\Music" plus "a.mp3" would resolve to "C:\a.mp3".
+        ' The base must end in a separator so it is treated as a folder; without it
+        ' "C:\Music" plus "\a.mp3" would be joined as "C:\Musica.mp3".
         If Right$(sBase, 1) <> Sep Then
             sBase &= Sep
         Else
@@ -32,12 +32,11 @@ Public Class GetPlayListFile
                     sRelativePath = sBase & sRelativePath
                     If File.Exists(sRelativePath) Then Return sRelativePath
                 Else
-                    ' Going through Uri collapses "." and ".." segments. A malformed entry makes
-                    ' Uri throw, and the function then returns the empty result.
+                    ' Path.GetFullPath collapses "." and ".." segments. A malformed entry makes
+                    ' it throw, and the function then returns the empty result.
                     Try
-                        Dim orgUri As New System.Uri(sBase)
-                        Dim relUri As New System.Uri(orgUri, sRelativePath)
-                        If File.Exists(relUri.LocalPath) Then Return relUri.LocalPath
+                        Dim sFull As String = Path.GetFullPath(Path.Combine(sBase, sRelativePath))
+                        If File.Exists(sFull) Then Return sFull
                     Catch ex As Exception
                     End Try
                 End If
@@ -219,7 +218,7 @@ Public Class GetPlayListFile
             If InStr(LCase$(sLine), "<media src=""") = 0 Then
                 Exit Do
             End If
-            Dim TArr() As String = Split(sLine, "<media src=""", 2)
+            Dim TArr() As String = Split(sLine, "<media src=""", 2, CompareMethod.Text)
             If InStr(TArr(1), """") = 0 Then
                 Exit Do
             End If
@@ -267,6 +266,7 @@ Public Class GetPlayListFile
             Dim N As String = ""
             Dim I As Integer
             For I = 1 To UBound(TArr1)
+                T = "" : B = "" : Ab = "" : N = ""
                 If InStr(TArr1(I), "<key>Name</key><string>") > 0 And Opt.bNDPLFxml = True Then
                     sTmp = Split(TArr1(I), "<key>Name</key><string>", 2)(1)
                     sTmp = Split(sTmp, "</string>", 2)(0)
