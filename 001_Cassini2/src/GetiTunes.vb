@@ -54,6 +54,7 @@ Public Class GetiTunes
                 Next
                 myiTunes = Nothing
             Catch ex As System.Exception
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
             End Try
         End If
 
