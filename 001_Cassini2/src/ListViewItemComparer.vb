@@ -124,12 +124,13 @@ Public Class ListViewItemComparer
 
         If _cancel Then Return 0
 
+        Dim currentMode As ComparerMode = _mode
         If Not _columnModes Is Nothing AndAlso _columnModes.Length > _column Then
-            ' This overwrites _mode, so Mode afterwards shows the last looked-up column's mode.
-            _mode = _columnModes(_column)
+            ' The column's own mode applies to this comparison only; Mode keeps the caller's choice.
+            currentMode = _columnModes(_column)
         End If
 
-        Select Case _mode
+        Select Case currentMode
             Case ComparerMode.Integer
                 ' Parse throws on empty text or "1,000". The subtraction overflows for far-apart
                 ' values, such as 2,000,000,000 minus -2,000,000,000.
