@@ -42,7 +42,7 @@ Partial Public Class FormMain
     Private Function TrimDQ(ByVal S As String) As String
         S = Trim(S)
         ' After trimming, one pair of surrounding double quotes is removed; inner quotes are kept.
-        If Microsoft.VisualBasic.Left(S, 1) = Chr(34) And Microsoft.VisualBasic.Right(S, 1) = Chr(34) Then
+        If S.Length > 1 AndAlso Microsoft.VisualBasic.Left(S, 1) = Chr(34) And Microsoft.VisualBasic.Right(S, 1) = Chr(34) Then
             S = Microsoft.VisualBasic.Right(S, S.Length - 1)
             S = Microsoft.VisualBasic.Left(S, S.Length - 1)
         End If

@@ -175,7 +175,7 @@ ExitIF:
         Private Function TrimDQ(ByVal S As String) As String
             S = Trim(S)
             ' Removes one pair of surrounding quotes after trimming, so ` "a b" ` gives `a b`.
-            If Left(S, 1) = """" And Right(S, 1) = """" Then
+            If S.Length > 1 AndAlso Left(S, 1) = """" And Right(S, 1) = """" Then
                 S = Right(S, S.Length - 1)
                 S = Left(S, S.Length - 1)
             End If
