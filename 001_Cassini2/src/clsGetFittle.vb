@@ -91,6 +91,7 @@ Public Class clsGetFittle
                     Dim ptrHndl As IntPtr
                     ptrHndl = OpenProcess(PROCESS_VM_READ, False, threadID)
                     If IsNullPtr(ptrHndl) = False Then
+                        Try
                         Dim bytBuf As Byte() = New Byte(1000) {}
                         Dim nRead As Int32
                         If ReadProcessMemory(ptrHndl, ptrRet, bytBuf, bytBuf.Length, nRead) = True Then
@@ -98,9 +99,11 @@ Public Class clsGetFittle
                             ' With no NUL in the 1001 bytes, InStr gives 0 and Left(-1) throws.
                             ' The exception is caught and "" is returned.
                             s2 = Left(s2, InStr(s2, Chr(0)) - 1)
-                            CloseHandle(ptrHndl)
                             Return s2
                         End If
+                        Finally
+                            CloseHandle(ptrHndl)
+                        End Try
                     End If
                 End If
             End If
