@@ -141,8 +141,8 @@ Public Class clsGetHuygens
                         If InStr(s2, Chr(0)) > 0 Then
                             sRet = Left(s2, InStr(s2, Chr(0)) - 1)
                         End If
-                        CloseHandle(ptrHndl)
                     End If
+                    CloseHandle(ptrHndl)
                 End If
             End If
         End If
