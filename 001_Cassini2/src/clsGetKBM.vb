@@ -17,6 +17,7 @@ Public Class clsGetKBM
         "Software\Kobarin's Soft\KbMedia Player\Path", False)
         If Not regkey Is Nothing Then
             sExePath = regkey.GetValue("Kbmplay", "").ToString
+            regkey.Close()
         End If
 
         If sExePath = "" Then
@@ -24,6 +25,7 @@ Public Class clsGetKBM
             "Software\Kobarin's Soft\KbMIDI Player\SearchPath", False)
             If Not regkey Is Nothing Then
                 sExePath = regkey.GetValue("Kbmplay", "").ToString
+                regkey.Close()
             End If
         End If
 
@@ -71,6 +73,7 @@ Public Class clsGetKBM
         End If
 
         Try
+            If Not objDDE Is Nothing Then objDDE.Dispose()
             ' FormMain is the synchronizing object, so DDE events are raised on its thread.
             objDDE = New DdeClient("KbMedia Player", "KbMedia Player", FormMain)
             ' TryConnect returns 0 on success; any nonzero value is treated as failure.

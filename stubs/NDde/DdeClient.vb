@@ -10,6 +10,7 @@ Namespace NDde.Client
     End Class
 
     Public Class DdeClient
+        Implements IDisposable
 
         Private ReadOnly sService As String
         Private ReadOnly sTopic As String
@@ -73,6 +74,10 @@ Namespace NDde.Client
         End Function
 
         Public Sub Disconnect()
+            CloseLink()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
             CloseLink()
         End Sub
 
