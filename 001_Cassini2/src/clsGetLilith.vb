@@ -52,6 +52,7 @@ Public Class clsGetLilith
             End If
         End If
 
+        If objDDE IsNot Nothing Then objDDE.Dispose()
         If bULilith Then
             objDDE = New DdeClient("uLilithDdeControl", _
             "uLilithDdeControl", FormMain)
