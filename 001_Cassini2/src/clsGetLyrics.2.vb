@@ -250,9 +250,11 @@ Partial Public Class clsGetLyrics
                     If dtN < dtS Then
                         dtS = dtN
                     ElseIf dtN > dtS + 100000 Then
+                        Exit Do
                     End If
-                    ' The loop leaves only when modbPetitGet turns True. modsPetitHTML is read
-                    ' after that, so Form2 must set the HTML before it sets the flag.
+                    ' The loop leaves when modbPetitGet turns True, or after about 100 seconds
+                    ' without it. modsPetitHTML is read after that, so Form2 must set the HTML before
+                    ' it sets the flag.
                     If modbPetitGet = True Then Exit Do
                     Application.DoEvents()
                     Threading.Thread.Sleep(100)
@@ -299,8 +301,8 @@ Partial Public Class clsGetLyrics
                             a = Split(a(1), "&nbsp;", 2)
                             sL = cs.UnicodeUnEscaping(TrimF(a(0)), clsStringTreat.EscapePattern.Dec)
                         End If
-                        If a(1).Contains("<b>作曲：</b>") Then
-                            a = Split(a(1), "<b>作曲：</b>", 2)
+                        If a(1).Contains("<B>作曲：</B>") Then
+                            a = Split(a(1), "<B>作曲：</B>", 2)
                             a = Split(a(1), "&nbsp;", 2)
                             sM = cs.UnicodeUnEscaping(TrimF(a(0)), clsStringTreat.EscapePattern.Dec)
                         End If
@@ -312,6 +314,7 @@ Partial Public Class clsGetLyrics
 
                     If bRepeatTreat = True Then Html = TreatRepeat(Html)
                     Result = CombineLyrics(sA, sT, sL, sM, Html)
+                    GetLyrics = True
                 End If
             Case "gyao"
                 sCarr = "utf-8"
@@ -2152,7 +2155,7 @@ Partial Public Class clsGetLyrics
                             ' 作詞 or 作詩 is split into the two names. A line that starts with a
                             ' 3-character label such as 作曲： fills a single field.
                             If sLine.Trim.Contains("作曲") AndAlso (sLine.Contains("作詞") Or sLine.Contains("作詩")) Then
-                                If System.Text.RegularExpressions.Regex.IsMatch(sLine, "作曲.+[(作詞)|(作詩)].+") Then
+                                If System.Text.RegularExpressions.Regex.IsMatch(sLine, "作曲.+(作詞|作詩).+") Then
                                     '作曲/作詞が1行表記の場合
                                     If sLine.Contains("作詞") Then
                                         atJ = Split(sLine, "作詞", 2)
