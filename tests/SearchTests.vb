@@ -643,6 +643,16 @@ Public Class SearchTests
         AppHost.DropForm()
     End Sub
 
+    ' TreatRepeat: a repeat mark whose count is no digit it reads (here a full-width ２) is left
+    ' as it is, and the lyrics come back.
+    <Fact>
+    Public Sub RepeatMarkWithAFullWidthCountEnds()
+        Dim g As New clsGetLyrics
+        Dim t As Tasks.Task(Of Object) = Tasks.Task.Run(Function() AppHost.CallPrivate(g, "TreatRepeat", "※サビ※" & vbCrLf & "(※くり返し×２)"))
+        Assert.True(t.Wait(10000), "TreatRepeat did not end")
+        Assert.StartsWith("サビ", CStr(t.Result))
+    End Sub
+
 #End Region
 
 End Class

@@ -57,7 +57,7 @@ Partial Public Class clsGetLyrics
     Private Function USAscii(ByVal S As String) As String
         Dim byS() As Byte = System.Text.Encoding.GetEncoding("iso-8859-1").GetBytes(S)
         Dim i As Integer
-        For i = 0 To UBound(byS) - 18
+        For i = 0 To UBound(byS)
             If byS(i) = 145 Then
                 byS(i) = 96
             ElseIf byS(i) = 146 Or byS(i) = 180 Then
@@ -163,7 +163,11 @@ Partial Public Class clsGetLyrics
                             ' The first two characters after "×" are dropped: the digit and the
                             ' character after it.
                             S = Wk(0) + Str1 + Right(Wk(1), Len(Wk(1)) - 2)
+                        Else
+                            Exit Do
                         End If
+                    Else
+                        Exit Do
                     End If
                 Loop
 
@@ -470,7 +474,7 @@ Err:
         ' CRLF goes to LF first, so lone CR and lone LF are each converted once and CRLF is not
         ' doubled.
         S = Replace(S, vbNewLine, vbLf)
-        S = Replace(S, vbCr, vbNewLine)
+        S = Replace(S, vbCr, vbLf)
         S = Replace(S, vbLf, vbNewLine)
 
         S = Replace(S, "<br />", vbNewLine)
