@@ -104,8 +104,8 @@ Public Class clsGetMediaMonkey
                         C.bShoutCast = False
                         If Opt.bNDCNTMM Then
                             C.sTitle = mmSong.Title
-                            C.sArtist = mmSong.Artist.Name
-                            C.sAlbum = mmSong.Album.Name
+                            If mmSong.Artist IsNot Nothing Then C.sArtist = mmSong.Artist.Name
+                            If mmSong.Album IsNot Nothing Then C.sAlbum = mmSong.Album.Name
                             C.sTrack = mmSong.TrackOrder.ToString
                             C.sLyrics = mmSong.Lyrics
                         End If
