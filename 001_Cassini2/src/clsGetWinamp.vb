@@ -283,8 +283,8 @@ Public Class clsGetWinamp
                                 End If
                             End If
 Fin:
-                            CloseHandle(ipProcessHandle)
                         End If
+                        CloseHandle(ipProcessHandle)
                     End If
                 End If
             End If
@@ -352,12 +352,11 @@ Fin:
                                     sTitle = Left(sTitle, InStr(sTitle, Chr(0)) - 1)
                                     DevideTitleArtist(sTitle, C)
 
-                                    CloseHandle(ipProcessHandle)
-
                                     ' GetInfo5 strips a trailing cue track and passes the path to
                                     ' FormMain.GetInfoTotal only when the file exists.
                                     C = GetInfo5(C)
                                 End If
+                                CloseHandle(ipProcessHandle)
                             End If
                         End If
                     End If
