@@ -152,6 +152,18 @@ Public Class TimeTagTests
         Directory.Delete(sDir, True)
     End Sub
 
+    ' Job 34: plain ASCII lyrics with a "+" and a later "-" are shown as written, not read as
+    ' UTF-7.
+    <Fact>
+    Public Sub PlainLyricsWithPlusAndMinusAreShownAsWritten()
+        Const LYRICS As String = "You+Me - always" & vbCrLf & "One plus one is two"
+        Dim sDir As String = MakeSong(LYRICS)
+        Dim f As FormMain = StartOn(sDir)
+        Assert.Equal(LYRICS, AppHost.Ctl(Of TextBox)(f, "txtLyrics").Text)
+        AppHost.DropForm()
+        Directory.Delete(sDir, True)
+    End Sub
+
     ' Job 34: the lyrics pane switches between edit and view (chkEditLyrics), widens over the
     ' song list (chkExpand), and in view mode Ctrl+Down/Up and the wheel over the pane move the
     ' lyrics by a line; the wheel elsewhere and the keys in edit mode leave them.

@@ -89,11 +89,15 @@ Public Class clsJudge
         'ファイルのコードを返す
         'ファイルオープン
         Dim Fs As New IO.FileStream(sFil, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim bytCode() As Byte
 
-        '全バイトをbytCodeに入れる　大きすぎる？
-        Dim bytCode(CInt(Fs.Length) - 1) As Byte
-        Fs.Read(bytCode, 0, bytCode.Length)
-        Fs.Close()
+        Try
+            '全バイトをbytCodeに入れる　大きすぎる？
+            ReDim bytCode(CInt(Fs.Length) - 1)
+            Fs.Read(bytCode, 0, bytCode.Length)
+        Finally
+            Fs.Close()
+        End Try
 
         '文字コードを判定
         JudgeFileCode = JudgeCode(bytCode)
@@ -251,7 +255,7 @@ Public Class clsJudge
                     ' nothing.
                     If (i <= UBound(bytCode) - 2) Then  '終端チェック
 
-                        If (bytCode(i + 1) = &H28 And bytCode(i + 1) <= &H42) Then
+                        If (bytCode(i + 1) = &H28 And bytCode(i + 2) = &H42) Then
                             stat = JISMODE.asci
                             Val2byte = Val2byte + (3 * Multi_ByteWeight)
                             i = i + 2
@@ -260,7 +264,7 @@ Public Class clsJudge
                                 Exit Function
                             End If
                         End If
-                        If (bytCode(i + 1) = &H28 And bytCode(i + 1) <= &H4A) Then
+                        If (bytCode(i + 1) = &H28 And bytCode(i + 2) = &H4A) Then
                             stat = JISMODE.roma
                             Val2byte = Val2byte + (3 * Multi_ByteWeight)
                             i = i + 2
@@ -269,7 +273,7 @@ Public Class clsJudge
                                 Exit Function
                             End If
                         End If
-                        If (bytCode(i + 1) = &H28 And bytCode(i + 1) <= &H49) Then
+                        If (bytCode(i + 1) = &H28 And bytCode(i + 2) = &H49) Then
                             stat = JISMODE.kana
                             Val2byte = Val2byte + (3 * Multi_ByteWeight)
                             i = i + 2
@@ -278,7 +282,7 @@ Public Class clsJudge
                                 Exit Function
                             End If
                         End If
-                        If (bytCode(i + 1) = &H24 And bytCode(i + 1) <= &H40) Then
+                        If (bytCode(i + 1) = &H24 And bytCode(i + 2) = &H40) Then
                             stat = JISMODE.kanO
                             Val2byte = Val2byte + (3 * Multi_ByteWeight)
                             i = i + 2
@@ -288,7 +292,7 @@ Public Class clsJudge
                             End If
                         End If
 
-                        If (bytCode(i + 1) = &H24 And bytCode(i + 1) <= &H42) Then
+                        If (bytCode(i + 1) = &H24 And bytCode(i + 2) = &H42) Then
                             stat = JISMODE.kanN
                             Val2byte = Val2byte + (3 * Multi_ByteWeight)
                             i = i + 2
@@ -297,7 +301,7 @@ Public Class clsJudge
                                 Exit Function
                             End If
                         End If
-                        If (bytCode(i + 1) = &H24 And bytCode(i + 1) <= &H44) Then
+                        If (bytCode(i + 1) = &H24 And bytCode(i + 2) = &H44) Then
                             stat = JISMODE.kanH
                             Val2byte = Val2byte + (3 * Multi_ByteWeight)
                             i = i + 2
@@ -465,8 +469,10 @@ Public Class clsJudge
     ''' <summary>
     ''' Outside a run, ASCII and control bytes score 1 point each, and bytes of 0x80 and above score
     ''' nothing. A run from '+' to '-' scores its counted length times 2, where only '+', '-' and
-    ''' Base64 characters count. "+ZeVnLIqe-" is 10 bytes and scores 20 points, as much as five
-    ''' two-byte characters. A run never closed by '-' scores nothing.
+    ''' Base64 characters count, if its Base64 count can encode whole 16-bit units; otherwise it
+    ''' scores its counted length once. "+ZeVnLIqe-" is 10 bytes and scores 20 points, as much as
+    ''' five two-byte characters. A non-Base64 byte ends a run, whose counted length then scores
+    ''' once. A run cut off by another '+' or by the end of the sample scores nothing.
     ''' </summary>
     Private Function JudgeUTF7(ByRef bytCode() As Byte, Optional ByVal fixFlag As Boolean = False) As Integer
         '7ビット平文かどうかを判定。U+0021-U+007e(!-~)で使用可
@@ -494,12 +500,22 @@ Public Class clsJudge
                     '-はBASE64文字列の終端
                     If cntInV > 0 Then
                         cntInV = cntInV + 1
-                        Val2byte = Val2byte + (cntInV * Multi_ByteWeight)
+                        If IsUTF7RunLength(cntInV - 2) Then
+                            Val2byte = Val2byte + (cntInV * Multi_ByteWeight)
+                        Else
+                            Val2byte = Val2byte + (cntInV * SingleByteWeight)
+                        End If
                     End If
                     ' A '-' outside a run scores nothing, not even as ASCII.
                     cntInV = 0
                     flgBase64Str = False
                 Else
+                    ' A byte outside the Base64 set ends the run, which then counts as plain text.
+                    If flgBase64Str AndAlso InStr(chvalue, Chr(bytCode(i))) = 0 Then
+                        Val2byte = Val2byte + (cntInV * SingleByteWeight)
+                        cntInV = 0
+                        flgBase64Str = False
+                    End If
                     '+と-に挟まれている場合はBase64文字列
                     If flgBase64Str Then
                         If InStr(chvalue, Chr(bytCode(i))) > 0 Then
@@ -525,6 +541,11 @@ Public Class clsJudge
 
         End Try
 
+    End Function
+
+    Private Function IsUTF7RunLength(ByVal cntBase64 As Integer) As Boolean
+        ' Each Base64 character carries 6 bits; a run holds whole 16-bit units with under 6 bits left.
+        Return cntBase64 >= 3 AndAlso (cntBase64 * 6) Mod 16 < 6
     End Function
 
     ''' <summary>
