@@ -486,6 +486,7 @@ Public Class clsRomaji
         D.Add("twa", "とぁ")
 
         D.Add("tho", "てょ")
+        D.Add("the", "てぇ")
         D.Add("thu", "てゅ")
         D.Add("thi", "てぃ")
         D.Add("tha", "てゃ")
