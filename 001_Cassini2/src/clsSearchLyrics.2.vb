@@ -257,11 +257,20 @@ Partial Public Class clsSearchLyrics
     Private Function RemoveSymbol(ByVal S As String) As String
         Dim RetStr As String = ""
         Dim C As String
-        For Each C In S
+        Dim i As Integer = 0
+        Do While i < S.Length
             ' Each symbol becomes a space, then runs of spaces collapse and the ends are trimmed,
             ' so "Hello!!World" gives "Hello World".
-            RetStr += IIf(IsSymbolChar(CChar(C)), " ", C)
-        Next
+            If Char.IsSurrogatePair(S, i) Then
+                C = S.Substring(i, 2)
+                RetStr += IIf(IsSymbolPair(C), " ", C)
+                i += 2
+            Else
+                C = S(i)
+                RetStr += IIf(IsSymbolChar(CChar(C)), " ", C)
+                i += 1
+            End If
+        Loop
         RetStr = Regex.Replace(RetStr, " +", " ").Trim
         Return RetStr
     End Function
@@ -279,6 +288,11 @@ Partial Public Class clsSearchLyrics
         If Regex.IsMatch(CC, "[\p{IsCJKUnifiedIdeographs}\p{IsCJKCompatibilityIdeographs}\p{IsCJKUnifiedIdeographsExtensionA}]|[\uD840-\uD869][\uDC00-\uDFFF]|\uD869[\uDC00-\uDEDF]") Then Return False
         If Regex.IsMatch(CC, "々") Then Return False
         Return True
+    End Function
+
+    ''' <summary>サロゲートペアが記号の場合、True</summary>
+    Private Function IsSymbolPair(ByVal P As String) As Boolean
+        Return Not Regex.IsMatch(P, "^([\uD840-\uD869][\uDC00-\uDFFF]|\uD869[\uDC00-\uDEDF])$")
     End Function
 
 #End Region
