@@ -320,18 +320,25 @@ Public Class clsStringTreat
   ''' new Excel instance.
   ''' </summary>
   Public Function Kanji2KanaExcel(ByVal S As String) As String
-    Dim mk As Object
+    Dim mk As Object = Nothing
     Try
 
       Kanji2KanaExcel = S
       mk = CreateObject("Excel.Application")
       Kanji2KanaExcel = mk.getphonetic(Kanji2KanaExcel) 'もしくは Application.GetPhonetic()
-      Runtime.InteropServices.Marshal.ReleaseComObject(mk)
-      mk = Nothing
       Kanji2KanaExcel = StrConv(Kanji2KanaExcel, VbStrConv.Hiragana)
 
     Catch ex As Exception
       Kanji2KanaExcel = S
+    Finally
+      If mk IsNot Nothing Then
+        Try
+          mk.Quit()
+        Catch
+        End Try
+        Runtime.InteropServices.Marshal.ReleaseComObject(mk)
+        mk = Nothing
+      End If
     End Try
   End Function
 
@@ -437,7 +444,7 @@ Public Class clsStringTreat
       If Format = EscapePattern.Std Then
         Target = Target.Replace("\u" + m.Groups("Code").Value, ChrW(Code).ToString())
       ElseIf Format = EscapePattern.Hex Then
-        Target = Target.Replace("\&#x" + m.Groups("Code").Value + ";", ChrW(Code).ToString())
+        Target = Target.Replace("&#x" + m.Groups("Code").Value + ";", ChrW(Code).ToString())
       ElseIf Format = EscapePattern.Dec Then
         Target = Target.Replace("&#" + m.Groups("Code").Value + ";", ChrW(CInt(m.Groups("Code").Value)).ToString())
       End If
