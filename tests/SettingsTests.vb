@@ -190,9 +190,11 @@ Public Class SettingsTests
     End Sub
 
     ' The Utasuki login test (btnUtasuki -> FormUtasuki -> ログイン確認) signs in over https through
-    ' the stand-in: the account in utasuki-accounts.txt succeeds, a wrong password fails.
+    ' the stand-in: the accounts in utasuki-accounts.txt (one with "&" in its password) succeed, a
+    ' wrong password fails.
     <Theory>
     <InlineData("pass1234", "ログインに成功しました")>
+    <InlineData("pass&1234", "ログインに成功しました")>
     <InlineData("wrong", "ログインに失敗しました")>
     Public Sub UtasukiLoginTestSignsIn(ByVal sPass As String, ByVal sMessage As String)
         Using srv As New StubServer()

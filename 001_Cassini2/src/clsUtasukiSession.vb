@@ -70,23 +70,24 @@ Public Class clsUtasukiSession ' Utasuki Session Class
         Dim html As String
         ' Every request shares cc, so the cookie set by Login is sent with later GETs and POSTs.
         request.CookieContainer = cc
-        Dim response As WebResponse = request.GetResponse()
+        Using response As WebResponse = request.GetResponse()
         Dim st As Stream = response.GetResponseStream()
         Dim r As StreamReader = New StreamReader(st, Enc)
         html = r.ReadToEnd()
         r.Close()
         st.Close()
+        End Using
 
         Return html
     End Function 'GetHtmlInner
 
     Private Function PostHtmlInner(ByVal url As String, ByVal vals As Hashtable) As String
         Dim postDataQuery As String = ""
-        ' Keys and values are sent as given, not URL-encoded, with a trailing "&". Hashtable order
-        ' is not fixed. Encoding.ASCII turns non-ASCII characters into "?".
+        ' Keys and values are URL-encoded as UTF-8, with a trailing "&". Hashtable order
+        ' is not fixed. The encoded text is pure ASCII.
         For Each key As String In vals.Keys
             postDataQuery &= _
-                String.Format("{0}={1}&", key, vals(key))
+                String.Format("{0}={1}&", Uri.EscapeDataString(key), Uri.EscapeDataString(Convert.ToString(vals(key))))
         Next key
 
         Dim postData As Byte() = System.Text.Encoding.ASCII.GetBytes(postDataQuery)
@@ -101,12 +102,13 @@ Public Class clsUtasukiSession ' Utasuki Session Class
         reqStream.Write(postData, 0, postData.Length)
         reqStream.Close()
 
-        Dim response As WebResponse = request.GetResponse()
+        Using response As WebResponse = request.GetResponse()
         Dim st As Stream = response.GetResponseStream()
         Dim r As StreamReader = New StreamReader(st, Enc)
         retHTML = r.ReadToEnd()
         r.Close()
         st.Close()
+        End Using
 
         Return retHTML
     End Function 'PostHtmlInner
@@ -143,7 +145,7 @@ Public Class clsUtasukiSession ' Utasuki Session Class
         myWebClient.Headers.Add("Content-Type", "application/x-www-form-urlencoded")
         myWebClient.Headers.Add("Referer", "http://joysound.com/")
         myWebClient.Headers.Add("Accept-Language", "ja")
-        myWebClient.Headers.Add("Accept-Encoding", "gzip, deflate")
+        myWebClient.Headers.Add("Accept-Encoding", "identity")
         myWebClient.Headers.Add("Accept", "image/gif, image/x-xbitmap, image/jpeg, image/pjpeg, application/x-shockwave-flash, */*")
         ' Any network or parse error is swallowed, and the caller gets an empty clsLyricsInfo.
         Try
