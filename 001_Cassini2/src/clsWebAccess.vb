@@ -135,6 +135,7 @@ Public Class clsWebAccess
             End If
 
             response = CType(request.GetResponse, HttpWebResponse)
+            Try
             st = response.GetResponseStream
             ' Holding the raw bytes lets the same body be decoded a second time without fetching
             ' again.
@@ -152,6 +153,9 @@ Public Class clsWebAccess
                 sHTML = retHTML
             End If
             st.Close()
+            Finally
+                response.Close()
+            End Try
         Catch ex As Exception
             sHTML = "タイムアウト"
         End Try
@@ -208,12 +212,16 @@ Public Class clsWebAccess
             End If
 
             Dim response As HttpWebResponse = CType(request.GetResponse, HttpWebResponse)
+            Try
             Dim enc As System.Text.Encoding = System.Text.Encoding.GetEncoding(sEnc)
             Dim st As Stream = response.GetResponseStream
             Dim r As New StreamReader(st, enc)
             Dim retHTML As String = r.ReadToEnd
             r.Close()
             Return retHTML
+            Finally
+                response.Close()
+            End Try
 
         Catch ex As Exception
             Return "タイムアウト"
