@@ -8,34 +8,35 @@ Imports VB = Microsoft.VisualBasic
 Module modREGSVR
       Private Declare Function CreateThread Lib "kernel32" (ByVal lpThreadAttributes As IntPtr, ByVal dwStackSize As IntPtr, ByVal lpStartAddress As IntPtr, ByVal lpParameter As IntPtr, ByVal dwCreationFlags As IntPtr, ByVal lpThreadId As IntPtr) As IntPtr
       Private Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As IntPtr) As IntPtr
-      Private Declare Function GetExitCodeThread Lib "kernel32" (ByVal hThread As IntPtr, ByVal lpExitCode As IntPtr) As IntPtr
+      Private Declare Function GetExitCodeThread Lib "kernel32" (ByVal hThread As IntPtr, ByRef lpExitCode As IntPtr) As IntPtr
       Private Declare Sub ExitThread Lib "kernel32" (ByVal dwExitCode As IntPtr)
+      Private Declare Function TerminateThread Lib "kernel32" (ByVal hThread As IntPtr, ByVal dwExitCode As IntPtr) As IntPtr
       Private Declare Function CloseHandle Lib "kernel32" (ByVal hObject As IntPtr) As IntPtr
       Private Declare Function FreeLibrary Lib "kernel32" (ByVal hLibModule As IntPtr) As IntPtr
-      Private Declare Function CreateProcess Lib "kernel32" Alias "CreateProcessA" (ByVal lpApplicationName As String, ByVal lpCommandLine As String, ByVal lpProcessAttributes As IntPtr, ByVal lpThreadAttributes As IntPtr, ByVal bInheritHandles As IntPtr, ByVal dwCreationFlags As IntPtr, ByVal lpEnvironment As IntPtr, ByVal lpCurrentDriectory As String, ByVal lpStartupInfo As STARTUPINFO, ByVal lpProcessInformation As PROCESS_INFORMATION) As IntPtr
+      Private Declare Function CreateProcess Lib "kernel32" Alias "CreateProcessA" (ByVal lpApplicationName As String, ByVal lpCommandLine As String, ByVal lpProcessAttributes As IntPtr, ByVal lpThreadAttributes As IntPtr, ByVal bInheritHandles As IntPtr, ByVal dwCreationFlags As IntPtr, ByVal lpEnvironment As IntPtr, ByVal lpCurrentDriectory As String, ByRef lpStartupInfo As STARTUPINFO, ByRef lpProcessInformation As PROCESS_INFORMATION) As IntPtr
 
       Private Structure PROCESS_INFORMATION
-            Private hProcess As IntPtr
-            Private hThread As IntPtr
-            Private dwProcessId As IntPtr
-            Private dwThreadId As IntPtr
+            Public hProcess As IntPtr
+            Public hThread As IntPtr
+            Private dwProcessId As Integer
+            Private dwThreadId As Integer
         End Structure
 
       Private Structure STARTUPINFO
-            Private cb As IntPtr
+            Public cb As Integer
             Private lpReserved As IntPtr
             Private lpDesktop As IntPtr
             Private lpTitle As IntPtr
-            Private dwX As IntPtr
-            Private dwY As IntPtr
-            Private dwXSize As IntPtr
-            Private dwYSize As IntPtr
-            Private dwXCountChars As IntPtr
-            Private dwYCountChars As IntPtr
-            Private dwFillAttribute As IntPtr
-            Private dwFlags As IntPtr
-            Private wShowWindow As IntPtr
-            Private cbReserved2 As IntPtr
+            Private dwX As Integer
+            Private dwY As Integer
+            Private dwXSize As Integer
+            Private dwYSize As Integer
+            Private dwXCountChars As Integer
+            Private dwYCountChars As Integer
+            Private dwFillAttribute As Integer
+            Private dwFlags As Integer
+            Private wShowWindow As Short
+            Private cbReserved2 As Short
             Private lpReserved2 As IntPtr
             Private hStdInput As IntPtr
             Private hStdOutput As IntPtr
@@ -93,8 +94,11 @@ Module modREGSVR
         Dim currentDriectory As String = Left(FileName, InStrRev(FileName, "\") - 1)
 
         'アプリケーションの実行
+        SInfo.cb = System.Runtime.InteropServices.Marshal.SizeOf(GetType(STARTUPINFO))
         If CreateProcess(FileName, Cmd, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero, currentDriectory, SInfo, PInfo) <> IntPtr.Zero Then
             '成功
+            CloseHandle(PInfo.hThread)
+            CloseHandle(PInfo.hProcess)
             Return True
         Else
             'エラー
@@ -151,7 +155,7 @@ Module modREGSVR
                 If Not ff Then
                     ' Bad thing happened in the thread
                     GetExitCodeThread(ret_thd, Res)
-                    ExitThread(Res)
+                    TerminateThread(ret_thd, Res)
                 End If
 
                 CloseHandle(ret_thd)
