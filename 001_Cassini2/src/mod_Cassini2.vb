@@ -85,7 +85,7 @@ Public Class clsLyricz
                             sArtist = HttpUtility.HtmlDecode(Trim(sTmpA(0)))
 
                             '20150502
-                            If sArtist.Substring(sArtist.Length - 1, 1) = ")" Then sArtist = sArtist.Substring(0, InStrRev(sArtist, " ") - 1)
+                            If sArtist.EndsWith(")") AndAlso InStrRev(sArtist, " ") > 0 Then sArtist = sArtist.Substring(0, InStrRev(sArtist, " ") - 1)
 
                         ElseIf sTmp.Contains("<a href=") And sTmp.Contains(".txt>") Then
                             'タイトル名とそのURL
@@ -167,15 +167,15 @@ Public Class clsLyricz
         sTitle = Trim(sTitle)
         sArtist = Trim(sArtist)
 
+        sTitle = Replace(sTitle, "[", "[[]")
         sTitle = Replace(sTitle, "*", "[*]")
         sTitle = Replace(sTitle, "?", "[?]")
         sTitle = Replace(sTitle, "#", "[#]")
-        sTitle = Replace(sTitle, "[", "[[]")
 
+        sArtist = Replace(sArtist, "[", "[[]")
         sArtist = Replace(sArtist, "*", "[*]")
         sArtist = Replace(sArtist, "?", "[?]")
         sArtist = Replace(sArtist, "#", "[#]")
-        sArtist = Replace(sArtist, "[", "[[]")
 
         ' Example: artist "abc" and title "xyz" give "*abc* - *xyz*". With both empty the pattern
         ' is "** - *", which matches every key containing " - ".
