@@ -155,8 +155,9 @@ Public Class Form1
         objRes.Timeout = 10000
         objRes.UserAgent = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.2; .NET CLR 1.0.3705;)"
 
+        Dim objResponse As System.Net.HttpWebResponse = Nothing
         Try
-            Dim objResponse As System.Net.HttpWebResponse = _
+            objResponse = _
                 CType(objRes.GetResponse(), System.Net.HttpWebResponse)
 
             '文字エンコーディング指定
@@ -175,6 +176,8 @@ Public Class Form1
         Catch ex As Exception
             '例外が発生したとき
             Return ""
+        Finally
+            If objResponse IsNot Nothing Then objResponse.Close()
         End Try
     End Function
 
@@ -193,6 +196,7 @@ Public Class Form1
         If Not sBaseDir.EndsWith(Path.DirectorySeparatorChar.ToString()) Then
             sBaseDir &= Path.DirectorySeparatorChar
         End If
+        Try
         While (True)
             zipEntry = zipSourceStream.GetNextEntry()
             If zipEntry Is Nothing Then Exit While
@@ -212,15 +216,23 @@ Public Class Form1
                         FileAccess.Write, FileShare.Write)
                     Dim Size As Integer
                     Dim dat() As Byte = New Byte(2048 - 1) {}
+                    Try
                     While (True)
                         Size = zipSourceStream.Read(dat, 0, dat.Length)
                         If (Size <= 0) Then Exit While
                         fsDestination.Write(dat, 0, Size)
                     End While
-                    fsDestination.Close()
+                    Finally
+                        fsDestination.Close()
+                    End Try
                 End If
             End If
         End While
+        Catch ex As Exception
+            zipSourceStream.Close()
+            fsSource.Close()
+            MissEnd()
+        End Try
         zipSourceStream.Close()
         fsSource.Close()
         Label2.Font = New Font(Label2.Font.FontFamily, Label2.Font.Size, FontStyle.Regular)
