@@ -374,10 +374,8 @@ Partial Public Class FormMain
                 sTemp = sTemp & s & "|"
             Next
         End With
-        ' Precondition: dLyricsExt holds at least one key. With none, sTemp is empty and
-        ' Substring(0, -1) throws ArgumentOutOfRangeException. That ends the save before the
-        ' Connect, Info and AlbumArt sections and before casver.
-        sTemp = sTemp.Substring(0, sTemp.Length - 1)
+        ' With no key in dLyricsExt, sTemp stays empty and is saved so.
+        If sTemp > "" Then sTemp = sTemp.Substring(0, sTemp.Length - 1)
 
         Ini.SaveIniSetting(sIniPath, sSec, "ReadExt", sTemp)
 

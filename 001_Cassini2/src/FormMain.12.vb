@@ -504,7 +504,7 @@ Partial Public Class FormMain
                 Next
                 ' This drops the trailing "|" left by the loop: extensions txt and lrc give
                 ' "txt|lrc|" and then "txt|lrc".
-                sReadExt = sReadExt.Substring(0, sReadExt.Length - 1)
+                If sReadExt > "" Then sReadExt = sReadExt.Substring(0, sReadExt.Length - 1)
                 .ReadExt = sReadExt
                 '保存時の文字コード
                 .SaveCharType = Opt.lSaveCharType

@@ -454,9 +454,8 @@ Partial Public Class FormMain
             sExt &= v & "|"
         Next
         ' This strips the trailing "|". For example, keys "txt" and "lrc" give "txt|lrc".
-        ' dLyricsExt must hold at least one key. With none, sExt is empty, and Substring is called
-        ' with length -1, which throws ArgumentOutOfRangeException.
-        sExt = sExt.Substring(0, sExt.Length - 1)
+        ' With no key in dLyricsExt, sExt stays empty and is saved so.
+        If sExt > "" Then sExt = sExt.Substring(0, sExt.Length - 1)
         SaveSetting(MyAppName, MySection, "ReadExt", sExt)
 
         SaveSetting(MyAppName, MySection, "SaveCharType", CStr(Opt.lSaveCharType))

@@ -249,9 +249,9 @@ Partial Public Class FormOpt
         For Each sKey As String In Opt.dLyricsExt.Keys
             sLyricsExt &= sKey & "|"
         Next
-        ' This cuts the trailing "|", so keys lrc and txt give "lrc|txt". It relies on dLyricsExt
-        ' holding at least one key, because Substring with a length of -1 throws.
-        txtLyricsExt.Text = sLyricsExt.Substring(0, sLyricsExt.Length - 1)
+        ' This cuts the trailing "|", so keys lrc and txt give "lrc|txt". With no key in
+        ' dLyricsExt, the box keeps its text.
+        If sLyricsExt > "" Then txtLyricsExt.Text = sLyricsExt.Substring(0, sLyricsExt.Length - 1)
         '歌詞保存後実行ファイルの設定
         chkExecuteOnSaved.Checked = Opt.bExecuteOnSaved
         pnlExecuteOnSaved.Enabled = Opt.bExecuteOnSaved
