@@ -486,7 +486,7 @@ CHILD_SELECT:
  Handles txtTitleTopCutLength.Leave
         ' Non-numeric input sends focus back so the box cannot be left. Negatives become 0. CInt
         ' rounds decimals to even, e.g. "3.7" gives "4" and "2.5" gives "2".
-        If Not IsNumeric(txtTitleTopCutLength.Text) Then
+        If Not IsNumeric(txtTitleTopCutLength.Text) OrElse Math.Abs(Math.Round(CDbl(txtTitleTopCutLength.Text))) > Integer.MaxValue Then
             txtTitleTopCutLength.Focus()
         ElseIf CInt(txtTitleTopCutLength.Text) < 0 Then
             txtTitleTopCutLength.Text = "0"

@@ -195,7 +195,7 @@ Partial Public Class FormOpt
 	
 	Private Sub txtOffset_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtOffset.Leave
 		
-		If IsNumeric(txtOffset.Text) = False Then
+		If IsNumeric(txtOffset.Text) = False OrElse Math.Abs(Math.Round(CDbl(txtOffset.Text))) > Integer.MaxValue Then
 			' Focus goes back to the box while the text is not numeric, so the user stays here
 			' until it parses.
 			txtOffset.Focus()
@@ -271,7 +271,7 @@ Partial Public Class FormOpt
 	
 	Private Sub txtSHOUTscrollspeed_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtSHOUTscrollspeed.Leave
 		
-		If IsNumeric(txtSHOUTscrollspeed.Text) = False Then
+		If IsNumeric(txtSHOUTscrollspeed.Text) = False OrElse Math.Abs(Math.Round(CDbl(txtSHOUTscrollspeed.Text))) > Integer.MaxValue Then
 			txtSHOUTscrollspeed.Focus()
 			Exit Sub
 		End If
