@@ -714,8 +714,8 @@ Public Class FormWizard
                     Application.DoEvents()
                 End While
                 ' Repeats the request with a fresh random title when the stopwatch read 0 ms, so a
-                ' stored time is always above zero.
-                If sw.ElapsedMilliseconds > 0 Then
+                ' stored time is always above zero; a failed request is not repeated.
+                If sw.ElapsedMilliseconds > 0 Or Len(sHTML) = 0 Or sHTML = "タイムアウト" Then
                     Exit Do
                 End If
             Loop
