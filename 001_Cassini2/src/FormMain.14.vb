@@ -313,6 +313,7 @@ Partial Public Class FormMain
 
                                 End If
                             Catch ex As Exception
+                                Do While LI IsNot Nothing AndAlso LI.SubItems.Count < 9 : LI.SubItems.Add("") : Loop
                             End Try
                         End If
                     End If
