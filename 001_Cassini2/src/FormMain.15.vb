@@ -25,6 +25,7 @@ Partial Public Class FormMain
         ' accepting input.
         Me.Cursor = Cursors.WaitCursor
         Me.Enabled = False
+        Try
 
         ' Key 1 must exist or this throws. The label shows the folder of that first entry, even
         ' when files come from several folders.
@@ -42,6 +43,7 @@ Partial Public Class FormMain
         listViewItemSorter.Order = SortOrder.None
 
         LV.BeginUpdate()
+        Try
 
         diKeys = Infos.Keys
         For Each iFil In diKeys
@@ -247,8 +249,9 @@ Partial Public Class FormMain
                 Application.DoEvents()
             End If
         Next iFil
-
-        LV.EndUpdate()
+        Finally
+            LV.EndUpdate()
+        End Try
 
         If LV.Items.Count > 0 Then
             ' Selecting the first row raises ItemSelectionChanged.
@@ -279,10 +282,12 @@ Partial Public Class FormMain
         ' biKara applies to one load only.
         biKara = False
 
-        bEditLV = False
+        Finally
+            bEditLV = False
 
-        Me.Cursor = Cursors.Default
-        Me.Enabled = True
+            Me.Cursor = Cursors.Default
+            Me.Enabled = True
+        End Try
     End Sub
 
     Public Sub OpenFiles(ByVal Fils As Dictionary(Of Integer, String))
@@ -298,6 +303,7 @@ Partial Public Class FormMain
 
         Me.Cursor = Cursors.WaitCursor
         Me.Enabled = False
+        Try
 
         ' Key 1 must exist. LV_DragDrop numbers entries from 1 in drop order.
         NowFol = Path.GetDirectoryName(Fils.Item(1))
@@ -312,6 +318,7 @@ Partial Public Class FormMain
         listViewItemSorter.Order = SortOrder.None
 
         LV.BeginUpdate()
+        Try
 
         diKeys = Fils.Keys
         For Each iFil In diKeys
@@ -503,8 +510,9 @@ Partial Public Class FormMain
                 Application.DoEvents()
             End If
         Next iFil
-
-        LV.EndUpdate()
+        Finally
+            LV.EndUpdate()
+        End Try
 
         If LV.Items.Count > 0 Then
 
@@ -532,10 +540,12 @@ Partial Public Class FormMain
 
         biKara = False
 
-        bEditLV = False
+        Finally
+            bEditLV = False
 
-        Me.Cursor = Cursors.Default
-        Me.Enabled = True
+            Me.Cursor = Cursors.Default
+            Me.Enabled = True
+        End Try
     End Sub
 
 #Region "UpdateLVInfos"
