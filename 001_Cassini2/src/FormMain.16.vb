@@ -717,10 +717,10 @@ Partial Public Class FormMain
             sRet = Regex.Replace(sRet, "%album%", ReplaceInvalidFileChar(strAlbum, False, "_"c), RegexOptions.IgnoreCase)
             sRet = Regex.Replace(sRet, "%title%", ReplaceInvalidFileChar(strTitle, False, "_"c), RegexOptions.IgnoreCase)
             sRet = Regex.Replace(sRet, "%artist%", ReplaceInvalidFileChar(strArtist, False, "_"c), RegexOptions.IgnoreCase)
-            sRet = Regex.Replace(sRet, "%filename%", System.IO.Path.GetFileNameWithoutExtension(sPath), RegexOptions.IgnoreCase)
+            sRet = Regex.Replace(sRet, "%filename%", Function(m As Match) System.IO.Path.GetFileNameWithoutExtension(sPath), RegexOptions.IgnoreCase)
             ' Folder values are not sanitised because they contain path separators.
-            sRet = Regex.Replace(sRet, "%folder%", fPath, RegexOptions.IgnoreCase)
-            sRet = Regex.Replace(sRet, "%eachfolder%", fPath, RegexOptions.IgnoreCase)
+            sRet = Regex.Replace(sRet, "%folder%", Function(m As Match) fPath, RegexOptions.IgnoreCase)
+            sRet = Regex.Replace(sRet, "%eachfolder%", Function(m As Match) fPath, RegexOptions.IgnoreCase)
             If Regex.IsMatch(sRet, "%albumartist%", RegexOptions.IgnoreCase) Then
                 Dim strAlbumArtist As String = strArtist
 

@@ -102,9 +102,9 @@ Public Class clsAlbumData
             sName = Regex.Replace(sName, "%title%", ReplaceInvalidFileChar(cAS.sTitle, False), RegexOptions.IgnoreCase)
             sName = Regex.Replace(sName, "%artist%", ReplaceInvalidFileChar(DecideArtist(False), False), RegexOptions.IgnoreCase)
             sName = Regex.Replace(sName, "%eachartist%", ReplaceInvalidFileChar(cAS.sArtist, False), RegexOptions.IgnoreCase)
-            sName = Regex.Replace(sName, "%filename%", Path.GetFileNameWithoutExtension(cAS.sFileName), RegexOptions.IgnoreCase)
-            sName = Regex.Replace(sName, "%folder%", sFolderPath, RegexOptions.IgnoreCase)
-            sName = Regex.Replace(sName, "%eachfolder%", cAS.sFolder, RegexOptions.IgnoreCase)
+            sName = Regex.Replace(sName, "%filename%", Function(m As Match) Path.GetFileNameWithoutExtension(cAS.sFileName), RegexOptions.IgnoreCase)
+            sName = Regex.Replace(sName, "%folder%", Function(m As Match) sFolderPath, RegexOptions.IgnoreCase)
+            sName = Regex.Replace(sName, "%eachfolder%", Function(m As Match) cAS.sFolder, RegexOptions.IgnoreCase)
             ' Trim removes spaces left at either end when a tag at the edge of the template is
             ' empty.
             sName = sName.Trim
@@ -144,9 +144,9 @@ Public Class clsAlbumData
             sFOLDER = sEachFolder
         End If
         sBaseName = System.IO.Path.GetFileNameWithoutExtension(sFILENAME)
-        sName = Regex.Replace(sName, "%filename%", sBaseName, RegexOptions.IgnoreCase)
-        sName = Regex.Replace(sName, "%folder%", sFolderPath, RegexOptions.IgnoreCase)
-        sName = Regex.Replace(sName, "%eachfolder%", sFOLDER, RegexOptions.IgnoreCase)
+        sName = Regex.Replace(sName, "%filename%", Function(m As Match) sBaseName, RegexOptions.IgnoreCase)
+        sName = Regex.Replace(sName, "%folder%", Function(m As Match) sFolderPath, RegexOptions.IgnoreCase)
+        sName = Regex.Replace(sName, "%eachfolder%", Function(m As Match) sFOLDER, RegexOptions.IgnoreCase)
 
         sName = sName.Trim
         If bRemoveWildCard Then
@@ -165,7 +165,7 @@ Public Class clsAlbumData
         Dim sCommandLine As String
         sCommandLine = Opt.sAlbumArtOuterExeCommandLine
 
-        sCommandLine = Regex.Replace(sCommandLine, "%folder%", sFolderPath, RegexOptions.IgnoreCase)
+        sCommandLine = Regex.Replace(sCommandLine, "%folder%", Function(m As Match) sFolderPath, RegexOptions.IgnoreCase)
         If sAlbum2 = "" Then sAlbum2 = sAlbum
         sAlbum2 = sAlbum2.Trim
         sCommandLine = Regex.Replace(sCommandLine, "%album%", ReplaceInvalidFileChar(sAlbum2, False), RegexOptions.IgnoreCase)
@@ -174,11 +174,11 @@ Public Class clsAlbumData
         sCommandLine = Regex.Replace(sCommandLine, "%artist%", ReplaceInvalidFileChar(sArtist2, False), RegexOptions.IgnoreCase)
         sFILENAME = dSongFile.Item(1).sFileName
         sBaseName = System.IO.Path.GetFileNameWithoutExtension(sFILENAME)
-        sCommandLine = Regex.Replace(sCommandLine, "%filename%", sBaseName, RegexOptions.IgnoreCase)
+        sCommandLine = Regex.Replace(sCommandLine, "%filename%", Function(m As Match) sBaseName, RegexOptions.IgnoreCase)
         Dim bUseImagePath As Boolean
         bUseImagePath = (Not Opt.AlbumArt(Opt.lAlbumArtIndex).biTunes) And (Not Opt.AlbumArt(Opt.lAlbumArtIndex).bMediaMonkey)
         If bUseImagePath Then
-            sCommandLine = Regex.Replace(sCommandLine, "%imagefilepath%", GetImagePath(True, dSongFile.Item(1)), RegexOptions.IgnoreCase)
+            sCommandLine = Regex.Replace(sCommandLine, "%imagefilepath%", Function(m As Match) GetImagePath(True, dSongFile.Item(1)), RegexOptions.IgnoreCase)
         Else
             sCommandLine = Regex.Replace(sCommandLine, "%imagefilepath%", "", RegexOptions.IgnoreCase)
         End If
