@@ -403,8 +403,8 @@ Public Class clsStringTreat
   ''' </summary>
   Private Function RemoveSymbol(ByVal S As String) As String
     RemoveSymbol = ""
-    For Each c As Char In S
-      RemoveSymbol += IIf(IsSymbolChar(c), " ", c)
+    For Each c As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(S, "[\uD800-\uDBFF][\uDC00-\uDFFF]|.", System.Text.RegularExpressions.RegexOptions.Singleline)
+      RemoveSymbol += IIf(IsSymbolChar(c.Value), " ", c.Value)
     Next c
     RemoveSymbol = System.Text.RegularExpressions.Regex.Replace(RemoveSymbol, " +", " ").Trim()
   End Function
@@ -412,8 +412,7 @@ Public Class clsStringTreat
   ''' <summary>
   ''' Digits, Latin letters, kana, kanji and 々 are kept. Everything else counts as a symbol.
   ''' </summary>
-  Private Function IsSymbolChar(ByVal C As Char) As Boolean
-    Dim S As String = C.ToString()
+  Private Function IsSymbolChar(ByVal S As String) As Boolean
     If System.Text.RegularExpressions.Regex.IsMatch(S, "[\p{N}a-zA-Zａ-ｚＡ-Ｚ]") Then Return False '数字・英字
     If System.Text.RegularExpressions.Regex.IsMatch(S, "[\p{IsHiragana}\u30FC\p{IsKatakana}\uFF65-\uFF9F]") Then Return False 'かな
     If System.Text.RegularExpressions.Regex.IsMatch(S, "[\p{IsCJKUnifiedIdeographs}\p{IsCJKCompatibilityIdeographs}\p{IsCJKUnifiedIdeographsExtensionA}]|[\uD840-\uD869][\uDC00-\uDFFF]|\uD869[\uDC00-\uDEDF]") Then Return False '漢字
