@@ -50,6 +50,7 @@ Public Class GetWMPList
             Next
             objWMP = Nothing
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical)
         End Try
 
         Return d
