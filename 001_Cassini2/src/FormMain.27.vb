@@ -178,7 +178,7 @@ Partial Public Class FormMain
             .Add("user-agent", Opt.sUA)
             .Add("Referer", "http://www.lyriget.jp/viewer/viewLyrics.swf?sd=" & sD)
             .Add("Accept-Language", "ja")
-            .Add("Accept-Encoding", "gzip, deflate")
+            .Add("Accept-Encoding", "identity")
             .Add("Accept", "image/gif, image/x-xbitmap, image/jpeg, image/pjpeg, application/x-shockwave-flash, */*")
         End With
 
