@@ -16,7 +16,7 @@ Public Class StartTests
 
     Private Shared ReadOnly Replacements As New Dictionary(Of String, String) From {{"ａ　ｂ", "a b"}, {"１００％", "100%"}, {"＆", "&"}}
 
-    ' Jobs 1 and 5 (and issue 3's replacement table): settings saved by the program to the
+    ' Jobs 1 and 5 (and the replacement table): settings saved by the program to the
     ' registry, an INI file or an XML file load back into Opt and the window at the next start
     ' (the ini: switch picks the file; a bare file name is taken in the program's folder, for
     ' loading as for saving), and closing the window saves the changes to the same place.
