@@ -439,7 +439,7 @@ Public Class SongListTests
         Dim d As String = Library()
         File.WriteAllText(Path.Combine(d, "album.cue"), "FILE ""a.mp3"" MP3" & vbCrLf & "TRACK 01 AUDIO" & vbCrLf & "TITLE ""一""" & vbCrLf & "TRACK 02 AUDIO" & vbCrLf & "TITLE ""二""" & vbCrLf, SJIS)
         Dim f As FormMain = AppHost.Start()
-        AppHost.Opt.lLyricsFileName = 2
+        AppHost.Opt.lLyricsFileName = eLyricsFileName.artistAndTitle
         f.OpenFolder(d)
         Dim sOut As String = Path.Combine(d, "出力.m3u")
         AppHost.Opt.sOutputPlayList = sOut
@@ -591,7 +591,7 @@ Public Class SongListTests
         File.WriteAllText(Path.Combine(d, "album.cue"), "PERFORMER ""キュー歌手""" & vbCrLf & "TITLE ""アルバム""" & vbCrLf & "FILE ""x.wav"" WAVE" & vbCrLf &
             "  TRACK 01 AUDIO" & vbCrLf & "    TITLE ""一曲目""" & vbCrLf & "  TRACK 02 AUDIO" & vbCrLf & "    TITLE ""二曲目""" & vbCrLf, Encoding.GetEncoding(sEnc))
         Dim f As FormMain = AppHost.Start()
-        AppHost.Opt.lLyricsFileName = 2
+        AppHost.Opt.lLyricsFileName = eLyricsFileName.artistAndTitle
         AppHost.Opt.lCueCode = lCode
         f.OpenFolder(d)
         Assert.Equal({"album.cue/001|一曲目|キュー歌手", "album.cue/002|二曲目|キュー歌手"}, LV(f).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text & "|" & i.SubItems(3).Text & "|" & i.SubItems(4).Text).ToArray())
@@ -604,7 +604,7 @@ Public Class SongListTests
         Flac(Path.Combine(d, "disc.flac"), "TITLE=Whole", "CUESHEET=PERFORMER ""Band""" & vbCrLf & "TRACK 01 AUDIO" & vbCrLf & "TITLE ""Alpha""" & vbCrLf & "TRACK 02 AUDIO" & vbCrLf & "TITLE ""Beta""" & vbCrLf)
         Flac(Path.Combine(d, "plain.flac"), "TITLE=Plain", "ARTIST=Solo")
         Dim f As FormMain = AppHost.Start()
-        AppHost.Opt.lLyricsFileName = 2
+        AppHost.Opt.lLyricsFileName = eLyricsFileName.artistAndTitle
         f.OpenFolder(d)
         Assert.Equal({"disc.flac/001|Alpha|Band", "disc.flac/002|Beta|Band", "plain.flac|Plain|Solo"}, Rows(f).OrderBy(Function(s) s).ToArray())
     End Sub
