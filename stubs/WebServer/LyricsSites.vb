@@ -51,7 +51,7 @@ Public Class LyricsSites
             If sLine.StartsWith("#") And Not bBody Then Continue For
             If sLine = "%%" Then
                 s.No = lst.Count + 1
-                s.Lyrics = s.Lyrics.TrimEnd(ChrW(10))
+                s.Lyrics = s.Lyrics.TrimEnd(ControlChars.Lf)
                 lst.Add(s)
                 s = New Song
                 bBody = False
@@ -100,7 +100,7 @@ Public Class LyricsSites
     End Function
 
     Private Function FirstLine(ByVal s As Song) As String
-        Return s.Lyrics.Split(ChrW(10))(0)
+        Return s.Lyrics.Split(ControlChars.Lf)(0)
     End Function
 
 #Region "うたまっぷ (map)"
@@ -178,7 +178,7 @@ Public Class LyricsSites
             sb.Append("Title: " & H(s.Title) & "</td></tr></table>" & vbLf)
             sb.Append("<strong>Lyrics to " & H(s.Title) & "</strong>" & vbLf)
             sb.Append("<div class=""lyrics-body"">" & vbLf)
-            For Each sLine As String In s.Lyrics.Split(ChrW(10))
+            For Each sLine As String In s.Lyrics.Split(ControlChars.Lf)
                 sb.Append(H(sLine) & "<br />" & vbLf)
             Next
             sb.Append("</div>" & vbLf & "</body></html>" & vbLf)
@@ -211,7 +211,7 @@ Public Class LyricsSites
         If s Is Nothing Then Return Response.NotFound(req)
         sb.Append("<html><head><title>" & H(s.Artist.ToUpperInvariant()) & " LYRICS - " & H(s.Title) & "</title></head><body>" & vbLf)
         sb.Append("<b>""" & H(s.Title) & """</b><br>" & vbLf)
-        For Each sLine As String In s.Lyrics.Split(ChrW(10))
+        For Each sLine As String In s.Lyrics.Split(ControlChars.Lf)
             sb.Append(H(sLine) & "<br>" & vbLf)
         Next
         sb.Append("<!-- end of lyrics -->" & vbLf & "</body></html>" & vbLf)

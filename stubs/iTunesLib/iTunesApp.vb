@@ -99,7 +99,7 @@ Namespace iTunesLib
         Private Function LibraryPlaylist() As IITPlaylist
             Dim s As String = Ask("playlist")
             Dim l As New List(Of String)
-            If s > "" Then l.AddRange(s.Split(ChrW(10)))
+            If s > "" Then l.AddRange(s.Split(ControlChars.Lf))
             Return New iTunesPlaylist("Library", l, False)
         End Function
 
