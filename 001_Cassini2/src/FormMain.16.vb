@@ -460,11 +460,7 @@ Partial Public Class FormMain
             Select Case lOpt
                 Case 0
                     GetInternalCueFromMkv = clsJ.TransStrCode(Trim(p.StandardOutput.ReadToEnd()))
-                Case 1
-                    GetInternalCueFromMkv = Trim(p.StandardOutput.ReadToEnd())
-                Case 2
-                    GetInternalCueFromMkv = Trim(p.StandardOutput.ReadToEnd())
-                Case 3
+                Case 1, 2, 3
                     GetInternalCueFromMkv = Trim(p.StandardOutput.ReadToEnd())
             End Select
 
