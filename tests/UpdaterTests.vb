@@ -29,6 +29,9 @@ Public Class UpdaterTests
             Assert.True(File.Exists(sInstalled))
             Assert.True(File.Exists(Path.Combine(dir, "cassini2980a.EXE")))
             Assert.False(File.Exists(Path.Combine(dir, "cassini2980a.zip")))
+            ' both requests went through the tunnel (https), none in plain http
+            Assert.Contains(srv.Log, Function(s) s.Contains("CONNECT updates.example:443"))
+            Assert.DoesNotContain(srv.Log, Function(s) s.Contains("http://updates.example/"))
         End Using
     End Sub
 
@@ -39,6 +42,7 @@ Public Class UpdaterTests
         Dim data As String = Path.Combine(Path.GetTempPath(), "web" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(Path.Combine(data, "updates.example"))
         File.WriteAllText(Path.Combine(data, "updates.example/ver.txt"), sServed)
+        File.Copy(Path.Combine(StubServer.Root, "stubs/WebServer/data/updates.example.pfx"), Path.Combine(data, "updates.example.pfx"))
         Using srv As New StubServer(data)
             Using f As New CassiniUpdater.Form1
                 Assert.Equal(sExpected, f.GetVer())

@@ -85,7 +85,7 @@ Public Class Form1
             sDownFile = Path.Combine(strTemp, sFileName)
 
             'ダウンロード開始
-            uriFile = New Uri("http://updates.example/dl/downc.cgi?" & sNewVer & "a")
+            uriFile = New Uri("https://updates.example/dl/downc.cgi?" & sNewVer & "a")
             If downloadClient Is Nothing Then
                 '初回のみ設定する。
                 downloadClient = New WebClient
@@ -136,7 +136,7 @@ Public Class Form1
     Public Function GetVer() As String
         Dim sEnc, sRes, sURL As String
         sEnc = "shift-jis"
-        sURL = "http://updates.example/ver.txt"
+        sURL = "https://updates.example/ver.txt"
 
         sRes = GetHTML(sURL, sEnc)
 

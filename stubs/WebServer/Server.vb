@@ -3,10 +3,10 @@
 ' It listens on 127.0.0.1 as a plain HTTP/1.1 proxy: Mono's HttpWebRequest and WebClient send
 ' "GET http://host/path HTTP/1.1" to it when http_proxy (or the program's own proxy setting)
 ' names it. Origin-form requests ("GET /path" with a Host header) are answered too. CONNECT
-' (https) is served for a host with a certificate data/<host>.pfx (joysound.com, self-signed:
-' data/<host>.pem is the certificate Mono must trust) and refused for others. Each request goes
-' to the handlers of its host (see Handler.vb), then to the static file data/<host>/<path>
-' ("index.html" for a folder), else 404.
+' (https) is served for a host with a certificate data/<host>.pfx (joysound.com, updates.example;
+' self-signed: data/<host>.pem is the certificate Mono must trust) and refused for others.
+' Each request goes to the handlers of its host (see Handler.vb), then to the static file
+' data/<host>/<path> ("index.html" for a folder), else 404.
 '   mono WebServer.exe [port]        (port 8080 when not given)
 '   WEBSERVER_DATA     the data folder (default: <this exe>/../../../data, the project's data/)
 Imports System.Net
