@@ -165,6 +165,12 @@ Public Class AlbumArtTests
             Assert.Empty(Results(AlbumOf(fa, "Nowhere Album")))
             Assert.Equal("", Fld(AlbumOf(fa, "Nowhere Album"), "sFoundPerfect"))
             Assert.NotEmpty(Results(AlbumOf(fa, "Night Harbor")))
+            ' the list's menu keeps the albums with results, then those without (none: it closes)
+            Dim dAlbums As Dictionary(Of String, clsAlbumData) = CType(AppHost.GetField(fa, "dAlbums"), Dictionary(Of String, clsAlbumData))
+            Click(fa, "mnExtractFoundAlbum_Click")
+            Assert.Equal({"Night Harbor", "夏の終わりのメロディ"}, dAlbums.Keys.OrderBy(Function(k) k).ToArray())
+            AppHost.Answering("OK", "", Sub() Click(fa, "mnExtractNotFoundAlbum_Click"))
+            Assert.Empty(dAlbums)
         Finally
             fa.Close()
         End Try

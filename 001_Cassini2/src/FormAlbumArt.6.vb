@@ -109,9 +109,8 @@ Partial Public Class FormAlbumArt
 			Dim sID As String = OneItem.Tag.Substring(6, OneItem.Tag.Length - 6)
 			Dim AA As clsAlbumData = dAlbums.Item(sID)
 
-			' Albums with at least one search result are removed, leaving only albums with no
-			' results.
-			If AA.dResult.Count > 0 Then dID.Add(sID, "")
+			' Albums with no search results are removed, leaving only albums with results.
+			If AA.dResult.Count = 0 Then dID.Add(sID, "")
 		Next
 
 		For Each ID As String In dID.Keys
@@ -138,8 +137,8 @@ Partial Public Class FormAlbumArt
 			Dim sID As String = OneItem.Tag.Substring(6, OneItem.Tag.Length - 6)
 			Dim AA As clsAlbumData = dAlbums.Item(sID)
 
-			' Albums with no search results are removed, leaving only albums with results.
-			If AA.dResult.Count = 0 Then dID.Add(sID, "")
+			' Albums with search results are removed, leaving only albums with none.
+			If AA.dResult.Count > 0 Then dID.Add(sID, "")
 		Next
 
 		For Each ID As String In dID.Keys
