@@ -175,6 +175,16 @@ Public Class SongListTests
         Assert.Equal({"c live.mp3"}, LV(f).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
     End Sub
 
+    ' A click on the track column sorts the list by number; a song without one comes first.
+    <Fact>
+    Public Sub TrackColumnSortsASongWithoutANumberFirst()
+        Dim d As String = Library()
+        Flac(Path.Combine(d, "e.flac"), "TITLE=No Number")
+        Dim f As FormMain = AppHost.Start(d)
+        AppHost.CallPrivate(f, "LV_ColumnClick", LV(f), New ColumnClickEventArgs(6))
+        Assert.Equal({"e.flac", "a.mp3", "b.flac"}, LV(f).Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+    End Sub
+
     <Fact>
     Public Sub Job7_FileButtonOpensTheChosenSongs()
         Dim d As String = Library()

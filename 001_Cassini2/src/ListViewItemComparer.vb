@@ -132,9 +132,9 @@ Public Class ListViewItemComparer
 
         Select Case currentMode
             Case ComparerMode.Integer
-                ' Parse throws on empty text or "1,000". The subtraction overflows for far-apart
-                ' values, such as 2,000,000,000 minus -2,000,000,000.
-                result = Integer.Parse(itemX.SubItems(_column).Text) - Integer.Parse(itemY.SubItems(_column).Text)
+                ' Val reads an empty or non-numeric cell (a song without a track number) as 0, and
+                ' comparing, unlike subtracting, can't overflow.
+                result = Val(itemX.SubItems(_column).Text).CompareTo(Val(itemY.SubItems(_column).Text))
                 Exit Select
             Case ComparerMode.DateTime
                 ' Text is parsed with the current culture, so "03/04" depends on locale.
