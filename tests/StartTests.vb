@@ -53,6 +53,8 @@ Public Class StartTests
         AppHost.Opt.sProxyPort = "8181"
         AppHost.Opt.sTagEditorPath = "/usr/bin/tagger"
         mod_Cassini2.dStrReplace = New Dictionary(Of String, String)(Replacements)
+        ' a read extension stored twice, as "TXT" beside "txt" (a capital save extension added it)
+        AppHost.Opt.dLyricsExt = New Dictionary(Of String, Integer) From {{"txt", 0}, {"TXT", 0}}
         If sFile = "" Then f.SaveSet() Else Assert.True(f.SaveSetIni(sFile))
 
         f = AppHost.Restart(args)
@@ -64,6 +66,7 @@ Public Class StartTests
         Assert.Equal("8181", AppHost.Opt.sProxyPort)
         Assert.Equal("/usr/bin/tagger", AppHost.Opt.sTagEditorPath)
         Assert.Equal(Replacements, mod_Cassini2.dStrReplace)
+        Assert.Equal({"txt"}, AppHost.Opt.dLyricsExt.Keys.ToArray())
 
         AppHost.Opt.sProxyPort = "8282"
         AppHost.CloseForm()

@@ -2468,13 +2468,14 @@ Partial Public Class FormMain
         '-4.16.25------------------------------------------------------------------
         Opt.dLyricsExt.Clear()
         ' ReadExt is a "|" list. Dots and spaces are removed and each entry is lowercased. For
-        ' example, ".TXT| lrc" gives txt and lrc. An empty key falls back to TxtExt.
+        ' example, ".TXT| lrc" gives txt and lrc, and "txt|.TXT" gives txt once. An empty key falls
+        ' back to TxtExt.
         Code = Ini.GetIniSettingS(CIniFile, SecName, "ReadExt", "txt")
         If Code = "" Then Code = Opt.sTxtExt
         Dim sAry() As String = Split(Code, "|")
         For Each Code In sAry
             Code = LCase(Trim(Replace(Code, ".", "")))
-            If Code > "" Then
+            If Code > "" AndAlso Not Opt.dLyricsExt.ContainsKey(Code) Then
                 Opt.dLyricsExt.Add(Code, 0)
             End If
         Next

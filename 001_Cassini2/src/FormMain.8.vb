@@ -2185,9 +2185,9 @@ Partial Public Class FormMain
             For Each s As String In sExt
                 ' Entries are normalised by removing dots, trimming and lower-casing. For example,
                 ' ".TXT| lrc |" gives "txt" and "lrc". Two entries that normalise to the same text
-                ' make Add throw.
+                ' are taken once.
                 s = LCase(Trim(Replace(s, ".", ""))) '堅牢化
-                If s > "" Then
+                If s > "" AndAlso Not Opt.dLyricsExt.ContainsKey(s) Then
                     Opt.dLyricsExt.Add(s, 0)
                 End If
             Next

@@ -2189,9 +2189,9 @@ Partial Public Class FormMain
         arrExt = Split(s, "|")
         For Each s In arrExt
             ' Dots are removed, spaces trimmed and letters lowered. For example ".TXT| lrc" gives
-            ' "txt" and "lrc".
+            ' "txt" and "lrc"; a repeated one is taken once.
             s = LCase(Trim(Replace(s, ".", "")))
-            If s > "" Then Opt.dLyricsExt.Add(s, 0)
+            If s > "" AndAlso Not Opt.dLyricsExt.ContainsKey(s) Then Opt.dLyricsExt.Add(s, 0)
         Next
         '保険
         If Opt.dLyricsExt.Count = 0 Then Opt.dLyricsExt.Add(Opt.sTxtExt, 0)
